@@ -1,0 +1,52 @@
+Partial Class Ajustes
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents WinPopup1 As WinPopup.WinPopup
+    Friend WithEvents txtFocus As System.Windows.Forms.TextBox
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents Volcar2 As System.Windows.Forms.PictureBox
+    Friend WithEvents Nuevo2 As System.Windows.Forms.PictureBox
+    Friend WithEvents Volcar1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Borrar2 As System.Windows.Forms.PictureBox
+    Friend WithEvents Borrar1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Copiar2 As System.Windows.Forms.PictureBox
+    Friend WithEvents Zoom2 As System.Windows.Forms.PictureBox
+    Friend WithEvents Copiar1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Zoom1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Nuevo1 As System.Windows.Forms.PictureBox
+    Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
+    Friend WithEvents dgDetalle As System.Windows.Forms.DataGrid
+    Friend WithEvents Linea5 As System.Windows.Forms.Label
+    Friend WithEvents Linea3 As System.Windows.Forms.Label
+    Friend WithEvents Linea4 As System.Windows.Forms.Label
+    Friend WithEvents Linea6 As System.Windows.Forms.Label
+    Friend WithEvents Linea1 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents TopLeftColor As LaMarvin.Windows.Forms.ColorPicker
+    Friend WithEvents BottomRightColor As LaMarvin.Windows.Forms.ColorPicker
+    Friend WithEvents Linea2 As System.Windows.Forms.Label
+    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents VsNetMenuProvider1 As vbWindowsUI.VSNetMenuProvider
+    Friend WithEvents TxtMoneda3 As TxtMoneda.TxtMoneda
+    Friend WithEvents TxtMoneda4 As TxtMoneda.TxtMoneda
+    Friend WithEvents TxtMoneda6 As TxtMoneda.TxtMoneda
+    Friend WithEvents TxtMoneda12 As TxtMoneda.TxtMoneda
+    Friend WithEvents TxtMoneda15 As TxtMoneda.TxtMoneda
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents cmdEliminar As System.Windows.Forms.Button
+    Friend WithEvents cmdNuevo As System.Windows.Forms.Button
+    Friend WithEvents cmdPrimero As System.Windows.Forms.Button
+    Friend WithEvents cmdBuscar As System.Windows.Forms.Button
+    Friend WithEvents cmdCancelar As System.Windows.Forms.Button
+    Friend WithEvents cmdGrabar As System.Windows.Forms.Button
+End Class

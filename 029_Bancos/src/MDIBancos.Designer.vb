@@ -1,0 +1,50 @@
+Partial Class MDIBancos
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblEmpresa As MetroFormCustomControls.CustomControl1
+    Friend WithEvents msMenuPrincipal As System.Windows.Forms.MenuStrip
+    Friend WithEvents BancosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfiguraciónDelSistemaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MadreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MódulosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EmpresaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CambiarDeEmpresaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SalirToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ArchivosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MovimientosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProcesosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BancoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CuentaBancariaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TablasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoDeCuentaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoDeChequeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TipoDeDébitoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TipoDeCréditoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TipoComprobanteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BilletesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChequesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DepósitosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ChequeraToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FormatoDeChequeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MonedasYCotizaciónToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfiguraciónPCToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MemoriaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AnularChequeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DesgloseDeBilletesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripMenuItem
+End Class
