@@ -1654,4 +1654,23 @@ Public Class Funcion
         End Try
     End Function
 
+    Public Function ExecuteScalar(ByVal sql As String) As String
+        Dim valor As Object
+        ser = New BD.ABD
+        cnn = ser.Abrir
+        Try
+            cmd = New SqlClient.SqlCommand(sql, cnn)
+            valor = cmd.ExecuteScalar
+            If valor Is Nothing OrElse IsDBNull(valor) Then
+                Return ""
+            End If
+            Return CStr(valor)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
+    End Function
+    Public Function CONTADOR(ByVal nombre_campo As String, ByVal nombre_tabla As String, ByVal condicion As String) As String
+        Return ExecuteScalar("SELECT COUNT(" & nombre_campo & ") AS CANTIDAD FROM " & nombre_tabla & " WHERE " & condicion)
+    End Function
+
 End Class
