@@ -1,9 +1,12 @@
 #!/bin/bash
-# Builds every part and runs all tests (under Mono, es-PY culture, on Xvfb).
+# Builds every part and runs all tests (under Mono, es-PY culture, on Xvfb) against a new
+# database bancos_pruebas, served by the SQL Server stand-in on port 14330.
 set -uo pipefail
 cd "$(dirname "$0")"
 export LANG=es_PY.UTF-8 MONO_IOMAP=all
 dotnet build Bancos.sln -nologo -v q -clp:ErrorsOnly || exit 1
+servidor=$(bash stubs/SqlServer/iniciar.sh 14330 bancos_pruebas nueva) || exit 1
+trap '[ -n "$servidor" ] && kill $servidor' EXIT
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 salida=$(mktemp)
 xvfb-run -a mono "$runner" tests/bin/Debug/Bancos.Tests.dll -noshadow 2>&1 | grep -v -e 'Gtk-WARNING' -e "Using the fallback 'C' locale" | tee "$salida"

@@ -239,7 +239,7 @@ Public Class CambioUbiCheque
             F.lblMensaje.Text = "Esta seguro de que desea modificar la ubicacion del cheque Nº " & TextBox3.Text & " ?"
             F.ShowDialog()
             If F.DialogResult = DialogResult.Yes Then
-                If sentDebito.ModificarUbicacion(CLng(TextBox3.Tag), TextBox3.Text, Label2.Text.Trim, TextBox2.Text, Label9.Text.Trim, TxtMoneda1.TxtMonedaBase, Fecha1.FechaCadena, TextBox4.Text.Trim, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, UsuCodigo, EmpCodigo, CStr(TextBox23.Tag)) Then
+                If New SentTransferencia.SentTransferencia().ModificarUbicacion(CLng(TextBox3.Tag), TextBox3.Text, Label2.Text.Trim, TextBox2.Text, Label9.Text.Trim, TxtMoneda1.TxtMonedaBase, Fecha1.FechaCadena, TextBox4.Text.Trim, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, UsuCodigo, EmpCodigo, CStr(TextBox23.Tag)) Then
                     Mensaje("Ubicacion del Cheque Modificado")
                     ' The form is cleared only on success, so after a failure the entered data
                     ' stays for another try.

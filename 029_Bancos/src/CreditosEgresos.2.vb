@@ -96,7 +96,7 @@ Partial Public Class CreditosEgresos
                                         TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, _
                                         TxtMoneda4.TxtMonedaBase, TxtMoneda5.TxtMonedaBase, _
                                         UsuCodigo, EmpCodigo, TextBox10.Text, _
-                                        SucCodigo, dtCheque, dtBilletes, lblNumeroCaja.Text, lblDescobrador.Text, genera, saldo) Then
+                                        SucCodigo, dtCheque, dtBilletes) Then
 
                 Mensaje("Registro guardado correctamente", WinPopup1)
             Else
@@ -118,7 +118,7 @@ Partial Public Class CreditosEgresos
                                            TextBox4.Text, TextBox7.Text, _
                                            TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, _
                                            TxtMoneda4.TxtMonedaBase, TxtMoneda5.TxtMonedaBase, UsuCodigo, _
-                                           EmpCodigo, TextBox10.Text, SucCodigo, ID_Transaccion, genera) Then
+                                           EmpCodigo, TextBox10.Text, SucCodigo) Then
                     Mensaje("Registro Modificado", WinPopup1)
 
                 Else
@@ -147,8 +147,7 @@ Partial Public Class CreditosEgresos
                                            TextBox4.Text, TextBox7.Text, _
                                            TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, _
                                            TxtMoneda4.TxtMonedaBase, TxtMoneda5.TxtMonedaBase, UsuCodigo, _
-                                           EmpCodigo, TextBox10.Text, SucCodigo, dtCheque, dtBilletes, ID_Transaccion, genera, _
-                                           mensajeEgreso, numCaja, codTipoEgreso) Then
+                                           EmpCodigo, TextBox10.Text, SucCodigo, dtCheque, dtBilletes) Then
                     Mensaje("Registro Modificado", WinPopup1)
 
                 Else
@@ -252,7 +251,7 @@ Partial Public Class CreditosEgresos
                                      Val(TextBox5.Tag), _
                                      TxtMoneda4.Text, TxtMoneda5.Text, _
                                      RTrim(TextBox6.Text), _
-                                     TxtMoneda2.Text, TxtMoneda3.Text, Val(TextBox9.Tag), UsuCodigo, EmpCodigo) Then
+                                     TxtMoneda2.Text, TxtMoneda3.Text, Val(TextBox9.Tag), TextBox4.Text, UsuCodigo, EmpCodigo) Then
 
                 Limpiar()
                 CargarDatos = True

@@ -5,7 +5,7 @@ Imports BD
 
 Public Class PlanillaServicioFennobex
     Inherits System.Windows.Forms.Form
-    Dim objServicioFennobex As New SentServicioFennobex.ServicioFennobex
+    Dim objServicioFennobex As New SentOTFennobex.Orden
     Dim directorio As String = ""
     Dim Archivos As OpenFileDialog
     Public dtFennobex As New DataTable

@@ -376,17 +376,16 @@ Partial Public Class debitos
             Me.TextBox4.Focus()
         End If
 
-        ' The caption decides between insert and update. Only the insert receives the detail lines
-        ' in detordenpago and the debit currency.
+        ' The caption decides between insert and update.
         If Me.cmdGrabar.Text = "&Grabar" Then
-            If sentDebitos.Insertar(Me.TextBox14.Tag, Me.TextBox5.Text, Me.TextBox3.Text, Me.TextBox2.Tag, Me.TextBox4.Text, TxtMoneda1.TxtMonedaBase, Me.TextBox7.Text, Me.TextBox8.Text, Me.TextBox9.Text, Me.TextBox10.Text, Me.TextBox11.Text, Me.TextBox12.Text, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo, Me.TextBox15.Tag, Me.TextBox16.Text, GrabaFecha, Me.detordenpago, Me.TextBox13.Text, Principal.SucCodigo) Then
+            If sentDebitos.Insertar(Me.TextBox14.Tag, Me.TextBox5.Text, Me.TextBox3.Text, Me.TextBox2.Tag, Me.TextBox4.Text, TxtMoneda1.TxtMonedaBase, Me.TextBox7.Text, Me.TextBox8.Text, Me.TextBox9.Text, Me.TextBox10.Text, Me.TextBox11.Text, Me.TextBox12.Text, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo, Me.TextBox15.Tag, Me.TextBox16.Text, GrabaFecha, Me.detordenpago, Me.TextBox13.Text, Principal.SucCodigo, Val(Funcion.sentFuncion.Descripcion_Tabla("IMPRIMECHEQUE", "TIPODEBITO", "CODTIPODEBITO", Me.TextBox2.Tag, Bancos.Principal.EmpCodigo))) Then
                 Mensaje("Registro guardado correctamente")
             Else
                 Mensaje("El registro no se ha guardado")
                 Exit Sub
             End If
         Else
-            If sentDebitos.Modificar(Me.TextBox14.Tag, Me.TextBox1.Text, Me.TextBox5.Text, Me.TextBox3.Text, Me.TextBox2.Tag, Me.TextBox4.Text, TxtMoneda1.TxtMonedaBase, Me.TextBox7.Text, Me.TextBox8.Text, Me.TextBox9.Text, Me.TextBox10.Text, Me.TextBox11.Text, Me.TextBox12.Text, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo, Me.TextBox15.Tag, Me.TextBox16.Text, GrabaFecha) Then
+            If sentDebitos.Modificar(Me.TextBox14.Tag, Me.TextBox1.Text, Me.TextBox5.Text, Me.TextBox3.Text, Me.TextBox2.Tag, Me.TextBox4.Text, TxtMoneda1.TxtMonedaBase, Me.TextBox7.Text, Me.TextBox8.Text, Me.TextBox9.Text, Me.TextBox10.Text, Me.TextBox11.Text, Me.TextBox12.Text, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo, Me.TextBox15.Tag, Me.TextBox16.Text, GrabaFecha, Me.TextBox13.Text, Principal.SucCodigo, Me.detordenpago) Then
                 Mensaje("Registro Modificado")
             Else
                 Mensaje("Registro No se Modifico")

@@ -355,7 +355,7 @@ Partial Public Class debitos
         Dim dr_detalle As DataTable
         dr_detalle = New DataTable
         dr_detalle.Rows.Clear()
-        dr_detalle = sentDebitos.DtDetalle(Val(TextBox1.Text))
+        dr_detalle = sentDebitos.DsDetalle(Val(TextBox1.Text))
 
         Me.agregarNuevoDetalle()
         ' Clearing first keeps a reload from doubling the lines. Each row is pushed through the

@@ -404,6 +404,76 @@ Public Class SentDebitos
         End Try
     End Function
 
+    ''' <summary>
+    ''' Balance of payment order Nro_Orden when its purchase is not paid in instalments (the debit
+    ''' form reads the instalment balance of FACTURAPAGAR itself when MODALIDADPAGO is 1): the amount
+    ''' of the order. "0" when the order does not exist.
+    ''' </summary>
+    Public Function SaldoFacturaNUEVO(ByVal Nro_Orden As Long, ByVal empCodigo As Long) As String
+        cnn = New SqlConnection
+        Dim bd As New BD.ABD
+        cnn = bd.Abrir
+        sql = ""
+        sql = "SELECT ISNULL(SUM(OP.IMPORTE),0) AS CRED" & _
+            " FROM ORDENPAGO OP" & _
+            " WHERE OP.NROORDEN = @NROORDEN" & _
+            " AND OP.CODEMPRESA = @CODEMPRESA" & _
+            " GROUP BY OP.NROORDEN"
+        cmd = New SqlCommand(sql, cnn)
+        cmd.Parameters.AddWithValue("@NROORDEN", Nro_Orden)
+        cmd.Parameters.AddWithValue("@CODEMPRESA", empCodigo)
+        dr = cmd.ExecuteReader()
+        Try
+            If dr.HasRows Then
+                While dr.Read
+                    Return dr("CRED")
+                End While
+            Else
+                Return "0"
+            End If
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        Finally
+            dr.Close()
+            bd.Cerrar(cnn)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' SaldoPagoRetenFactura for a payment order instead of a purchase: the retentions (IVA and
+    ''' renta) already paid on the invoice of the order's purchase. "0" when there are none.
+    ''' </summary>
+    Public Function SaldoPagoRetenFacturaNUEVO(ByVal Nro_Orden As Long, ByVal empCodigo As Long) As String
+        cnn = New SqlConnection
+        Dim bd As New BD.ABD
+        cnn = bd.Abrir
+        sql = ""
+        sql = "SELECT ISNULL(SUM(ISNULL(P.IMPORTEIVA,0) + ISNULL(P.IMPORTERENTA,0)),0) AS CRED" & _
+            " FROM PAGORETENFACTURA P" & _
+            " INNER JOIN ORDENPAGO OP ON P.CODCOMPRA = OP.CODCOMPRA" & _
+            " WHERE OP.NROORDEN = @NROORDEN" & _
+            " AND OP.CODEMPRESA = @CODEMPRESA" & _
+            " GROUP BY OP.NROORDEN"
+        cmd = New SqlCommand(sql, cnn)
+        cmd.Parameters.AddWithValue("@NROORDEN", Nro_Orden)
+        cmd.Parameters.AddWithValue("@CODEMPRESA", empCodigo)
+        dr = cmd.ExecuteReader()
+        Try
+            If dr.HasRows Then
+                While dr.Read
+                    Return dr("CRED")
+                End While
+            Else
+                Return "0"
+            End If
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        Finally
+            dr.Close()
+            bd.Cerrar(cnn)
+        End Try
+    End Function
+
     Public Function drDetalle(ByVal Codigo_Busqueda As Long) As SqlDataReader
         Dim bd As New BD.ABD
         bd = New BD.ABD
@@ -616,6 +686,394 @@ Public Class SentDebitos
             MsgBox(ex.ToString)
             Try
                 myTrans.Rollback("DesconciliarDebitos")
+            Catch
+                If Not myTrans.Connection Is Nothing Then
+                    Return False
+                End If
+            End Try
+            Return False
+        Finally
+            bd.Cerrar(cnn)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Statements imported for the bank and account (IMPORTARDATOS) that still have lines not
+    ''' matched by the automatic reconciliation (IMPORTARDATOSDETALLE.REALIZADO null). No rows means
+    ''' there is nothing to reconcile.
+    ''' </summary>
+    Public Function DsValidar(ByVal codBanco As Long, ByVal numCuenta As String) As DataTable
+        dtCodigo = New DataTable
+        dtCodigo.Rows.Clear()
+        Dim bd As New BD.ABD
+        cnn = bd.Abrir
+        sql = ""
+        sql = " SELECT I.CODOPERACION AS CODOPERACION, RTRIM(I.NUMOPERACION) AS NUMOPERACION, " & _
+                " CONVERT(VARCHAR(10), I.FECHA, 103) AS FECHA " & _
+                " FROM IMPORTARDATOS I " & _
+                " WHERE I.CODBANCO = @CODBANCO AND RTRIM(I.NUMCUENTA) = @NUMCUENTA " & _
+                " AND EXISTS (SELECT ID.CODOPERACION FROM IMPORTARDATOSDETALLE ID " & _
+                " WHERE ID.CODOPERACION = I.CODOPERACION AND ID.REALIZADO IS NULL) "
+        Try
+            cmd = New SqlCommand(sql, cnn)
+            cmd.Parameters.AddWithValue("@CODBANCO", codBanco)
+            cmd.Parameters.AddWithValue("@NUMCUENTA", RTrim(If(numCuenta, "")))
+            da = New SqlDataAdapter(cmd)
+            da.Fill(dtCodigo)
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        Finally
+            bd.Cerrar(cnn)
+        End Try
+        Return dtCodigo
+    End Function
+
+    ''' <summary>
+    ''' Automatic reconciliation of debits against the statement imported for the bank, account and
+    ''' date fecha. A debit of condicion (alias D) that is not annulled is matched by a line of that
+    ''' statement not yet matched (REALIZADO null) whose COMPROBANTENRO is its cheque number and whose
+    ''' IMPORTED is its amount. Each match gets FECHACONCILIACION = fecha and its
+    ''' line REALIZADO = 1, with one audit row, in one transaction. False when nothing matched.
+    ''' </summary>
+    Public Function ConciliarDebitos_Automatico(ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
+                                                ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
+                                                ByVal condicion As String, ByVal nroOperacion As String) As Boolean
+        Dim cont As Integer
+        Dim dtConciliar As New DataTable
+        Dim bd As New BD.ABD
+        cnn = bd.Abrir
+        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "ConciliarDebitosAutomatico")
+        cmd.Connection = cnn
+        cmd.Transaction = myTrans
+        Try
+            sql = ""
+            sql = " SELECT D.CODDEBITO AS CODDEBITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                    " FROM DEBITOS D, IMPORTARDATOSDETALLE ID " & _
+                    " WHERE D.CODEMPRESA = @CODEMPRESA " & _
+                    " AND ID.CODOPERACION IN (SELECT I.CODOPERACION FROM IMPORTARDATOS I " & _
+                    " WHERE I.CODBANCO = @CODBANCO AND RTRIM(I.NUMCUENTA) = @NUMCUENTA AND I.FECHA = CAST(@FECHA AS DATETIME)) " & _
+                    " AND ID.REALIZADO IS NULL AND ID.IMPORTED > 0 " & _
+                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(D.NUMBOLETA AS VARCHAR(18)) " & _
+                    " AND ID.IMPORTED = D.IMPORTE " & _
+                    " AND ISNULL(D.ANULADO,0) <> 1 " & condicion & " "
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+            cmd.Parameters.AddWithValue("@CODBANCO", codBanco)
+            cmd.Parameters.AddWithValue("@NUMCUENTA", RTrim(If(cuenta, "")))
+            cmd.Parameters.AddWithValue("@FECHA", If(fecha, ""))
+            da = New SqlDataAdapter(cmd)
+            da.Fill(dtConciliar)
+            cmd.Parameters.Clear()
+
+            If dtConciliar.Rows.Count = 0 Then
+                myTrans.Rollback("ConciliarDebitosAutomatico")
+                Return False
+            End If
+
+            For i = 0 To dtConciliar.Rows.Count - 1
+                cmd.CommandText = "UPDATE DEBITOS SET FECHACONCILIACION = @FECHACONCILIACION " & _
+                                  " WHERE CODDEBITO = @CODDEBITO AND CODEMPRESA = @CODEMPRESA "
+                cmd.Parameters.AddWithValue("@FECHACONCILIACION", If(fecha, ""))
+                cmd.Parameters.AddWithValue("@CODDEBITO", dtConciliar.Rows(i).Item("CODDEBITO"))
+                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+
+                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = 1 " & _
+                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
+                cmd.Parameters.AddWithValue("@CODOPERACION", dtConciliar.Rows(i).Item("CODOPERACION"))
+                cmd.Parameters.AddWithValue("@LINEANUMERO", dtConciliar.Rows(i).Item("LINEANUMERO"))
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+                cont = cont + 1
+            Next
+
+            auditoria.InsertarMovimiento("Conciliación Automática de Débitos", _
+                                         "", _
+                                         "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
+                                         If(nroOperacion, ""), _
+                                         "", _
+                                         "", _
+                                         "", _
+                                         "Hasta Fecha = " & hastafecha, _
+                                         "Fecha Conciliación = " & fecha, _
+                                         "", _
+                                         "", _
+                                         cont, _
+                                         1, 0, 0, codUsuario, codEmpresa, _
+                                         cmd)
+            myTrans.Commit()
+            Return True
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+            Try
+                myTrans.Rollback("ConciliarDebitosAutomatico")
+            Catch
+                If Not myTrans.Connection Is Nothing Then
+                    Return False
+                End If
+            End Try
+            Return False
+        Finally
+            bd.Cerrar(cnn)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Automatic reconciliation of deposits (CREDITOS) against the statement of condicionid (a
+    ''' condition on IMPORTARDATOS). A deposit of condicion (alias C) is matched by a line not yet
+    ''' matched (REALIZADO null) whose COMPROBANTENRO is its deposit number and whose IMPORTEC is its
+    ''' cheque plus cash amount. A deposit number used by another deposit of condicionduplicado
+    ''' (alias C1) is left for manual reconciliation. Each match gets FECHACONCILIACION = fecha and its
+    ''' line REALIZADO = 1, with one audit row, in one transaction. False when nothing matched.
+    ''' </summary>
+    Public Function ConciliarCreditos_Automatico(ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
+                                                 ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
+                                                 ByVal condicion As String, ByVal condicionid As String, _
+                                                 ByVal condicionduplicado As String, ByVal nroOperacion As String) As Boolean
+        Dim cont As Integer
+        Dim dtConciliar As New DataTable
+        Dim bd As New BD.ABD
+        cnn = bd.Abrir
+        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "ConciliarDepositosAutomatico")
+        cmd.Connection = cnn
+        cmd.Transaction = myTrans
+        Try
+            sql = ""
+            sql = " SELECT C.CODCREDITO AS CODCREDITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                    " FROM CREDITOS C, IMPORTARDATOSDETALLE ID " & _
+                    " WHERE C.CODEMPRESA = @CODEMPRESA " & _
+                    " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
+                    " AND ID.REALIZADO IS NULL AND ID.IMPORTEC > 0 " & _
+                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(C.NUMDEPOSITO AS VARCHAR(18)) " & _
+                    " AND ID.IMPORTEC = ISNULL(C.IMPORTE,0) + ISNULL(C.EFECTIVO,0) " & _
+                    " AND NOT EXISTS (SELECT C1.CODCREDITO FROM CREDITOS C1 WHERE " & condicionduplicado & _
+                    " AND C1.CODEMPRESA = @CODEMPRESA AND C1.NUMDEPOSITO = C.NUMDEPOSITO AND C1.CODCREDITO <> C.CODCREDITO) " & _
+                    condicion & " "
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+            da = New SqlDataAdapter(cmd)
+            da.Fill(dtConciliar)
+            cmd.Parameters.Clear()
+
+            If dtConciliar.Rows.Count = 0 Then
+                myTrans.Rollback("ConciliarDepositosAutomatico")
+                Return False
+            End If
+
+            For i = 0 To dtConciliar.Rows.Count - 1
+                cmd.CommandText = "UPDATE CREDITOS SET FECHACONCILIACION = @FECHACONCILIACION " & _
+                                  " WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA "
+                cmd.Parameters.AddWithValue("@FECHACONCILIACION", If(fecha, ""))
+                cmd.Parameters.AddWithValue("@CODCREDITO", dtConciliar.Rows(i).Item("CODCREDITO"))
+                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+
+                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = 1 " & _
+                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
+                cmd.Parameters.AddWithValue("@CODOPERACION", dtConciliar.Rows(i).Item("CODOPERACION"))
+                cmd.Parameters.AddWithValue("@LINEANUMERO", dtConciliar.Rows(i).Item("LINEANUMERO"))
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+                cont = cont + 1
+            Next
+
+            auditoria.InsertarMovimiento("Conciliación Automática de Depósitos", _
+                                         "", _
+                                         "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
+                                         If(nroOperacion, ""), _
+                                         "", _
+                                         "", _
+                                         "", _
+                                         "Hasta Fecha = " & hastafecha, _
+                                         "Fecha Conciliación = " & fecha, _
+                                         "", _
+                                         "", _
+                                         cont, _
+                                         1, 0, 0, codUsuario, codEmpresa, _
+                                         cmd)
+            myTrans.Commit()
+            Return True
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+            Try
+                myTrans.Rollback("ConciliarDepositosAutomatico")
+            Catch
+                If Not myTrans.Connection Is Nothing Then
+                    Return False
+                End If
+            End Try
+            Return False
+        Finally
+            bd.Cerrar(cnn)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Undoes ConciliarDebitos_Automatico for the statement of condicionid: every debit of condicion
+    ''' (alias D) paired, by cheque number and amount, with a line of that statement already matched
+    ''' (REALIZADO = 1) loses its FECHACONCILIACION and the line goes back to REALIZADO null, with
+    ''' one audit row, in one transaction. False when nothing was released.
+    ''' </summary>
+    Public Function DesConciliarDebitos_Automatico(ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
+                                                   ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
+                                                   ByVal condicion As String, ByVal condicionid As String) As Boolean
+        Dim cont As Integer
+        Dim dtDesconciliar As New DataTable
+        Dim bd As New BD.ABD
+        cnn = bd.Abrir
+        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DesconciliarDebitosAutomatico")
+        cmd.Connection = cnn
+        cmd.Transaction = myTrans
+        Try
+            sql = ""
+            sql = " SELECT D.CODDEBITO AS CODDEBITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                    " FROM DEBITOS D, IMPORTARDATOSDETALLE ID " & _
+                    " WHERE D.CODEMPRESA = @CODEMPRESA " & _
+                    " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
+                    " AND ID.REALIZADO = 1 AND ID.IMPORTED > 0 " & _
+                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(D.NUMBOLETA AS VARCHAR(18)) " & _
+                    " AND ID.IMPORTED = D.IMPORTE " & _
+                    " AND ISNULL(D.ANULADO,0) <> 1 " & condicion & " "
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+            da = New SqlDataAdapter(cmd)
+            da.Fill(dtDesconciliar)
+            cmd.Parameters.Clear()
+
+            If dtDesconciliar.Rows.Count = 0 Then
+                myTrans.Rollback("DesconciliarDebitosAutomatico")
+                Return False
+            End If
+
+            For i = 0 To dtDesconciliar.Rows.Count - 1
+                cmd.CommandText = "UPDATE DEBITOS SET FECHACONCILIACION = NULL " & _
+                                  " WHERE CODDEBITO = @CODDEBITO AND CODEMPRESA = @CODEMPRESA "
+                cmd.Parameters.AddWithValue("@CODDEBITO", dtDesconciliar.Rows(i).Item("CODDEBITO"))
+                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+
+                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = NULL " & _
+                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
+                cmd.Parameters.AddWithValue("@CODOPERACION", dtDesconciliar.Rows(i).Item("CODOPERACION"))
+                cmd.Parameters.AddWithValue("@LINEANUMERO", dtDesconciliar.Rows(i).Item("LINEANUMERO"))
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+                cont = cont + 1
+            Next
+
+            auditoria.InsertarMovimiento("Desconciliación Automática de Débitos", _
+                                         "", _
+                                         "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
+                                         "", _
+                                         "", _
+                                         "", _
+                                         "", _
+                                         "Hasta Fecha = " & hastafecha, _
+                                         "Fecha Conciliación = " & fecha, _
+                                         "", _
+                                         "", _
+                                         cont, _
+                                         1, 0, 0, codUsuario, codEmpresa, _
+                                         cmd)
+            myTrans.Commit()
+            Return True
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+            Try
+                myTrans.Rollback("DesconciliarDebitosAutomatico")
+            Catch
+                If Not myTrans.Connection Is Nothing Then
+                    Return False
+                End If
+            End Try
+            Return False
+        Finally
+            bd.Cerrar(cnn)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Undoes ConciliarCreditos_Automatico for the statement of condicionid: every deposit of
+    ''' condicion (alias C; its unqualified REALIZADO is the statement line's) paired, by deposit
+    ''' number and amount, with a line of that statement already matched (REALIZADO = 1) loses its
+    ''' FECHACONCILIACION and the line goes back to REALIZADO null, with one audit row, in one
+    ''' transaction. False when nothing was released.
+    ''' </summary>
+    Public Function DesConciliarCreditos_Automatico(ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
+                                                    ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
+                                                    ByVal condicion As String, ByVal condicionid As String) As Boolean
+        Dim cont As Integer
+        Dim dtDesconciliar As New DataTable
+        Dim bd As New BD.ABD
+        cnn = bd.Abrir
+        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DesconciliarDepositosAutomatico")
+        cmd.Connection = cnn
+        cmd.Transaction = myTrans
+        Try
+            sql = ""
+            sql = " SELECT C.CODCREDITO AS CODCREDITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                    " FROM CREDITOS C, IMPORTARDATOSDETALLE ID " & _
+                    " WHERE C.CODEMPRESA = @CODEMPRESA " & _
+                    " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
+                    " AND ID.REALIZADO = 1 AND ID.IMPORTEC > 0 " & _
+                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(C.NUMDEPOSITO AS VARCHAR(18)) " & _
+                    " AND ID.IMPORTEC = ISNULL(C.IMPORTE,0) + ISNULL(C.EFECTIVO,0) " & _
+                    condicion & " "
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+            da = New SqlDataAdapter(cmd)
+            da.Fill(dtDesconciliar)
+            cmd.Parameters.Clear()
+
+            If dtDesconciliar.Rows.Count = 0 Then
+                myTrans.Rollback("DesconciliarDepositosAutomatico")
+                Return False
+            End If
+
+            For i = 0 To dtDesconciliar.Rows.Count - 1
+                cmd.CommandText = "UPDATE CREDITOS SET FECHACONCILIACION = NULL " & _
+                                  " WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA "
+                cmd.Parameters.AddWithValue("@CODCREDITO", dtDesconciliar.Rows(i).Item("CODCREDITO"))
+                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+
+                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = NULL " & _
+                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
+                cmd.Parameters.AddWithValue("@CODOPERACION", dtDesconciliar.Rows(i).Item("CODOPERACION"))
+                cmd.Parameters.AddWithValue("@LINEANUMERO", dtDesconciliar.Rows(i).Item("LINEANUMERO"))
+                cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
+                cont = cont + 1
+            Next
+
+            auditoria.InsertarMovimiento("Desconciliación Automática de Depósitos", _
+                                         "", _
+                                         "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
+                                         "", _
+                                         "", _
+                                         "", _
+                                         "", _
+                                         "Hasta Fecha = " & hastafecha, _
+                                         "Fecha Conciliación = " & fecha, _
+                                         "", _
+                                         "", _
+                                         cont, _
+                                         1, 0, 0, codUsuario, codEmpresa, _
+                                         cmd)
+            myTrans.Commit()
+            Return True
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+            Try
+                myTrans.Rollback("DesconciliarDepositosAutomatico")
             Catch
                 If Not myTrans.Connection Is Nothing Then
                     Return False

@@ -312,6 +312,78 @@ Public Class SentCreditos
             conexion.Cerrar(cnn)
         End Try
     End Function
+    ''' <summary>
+    ''' Modificar for a deposit that is part of a collection (DEPOSITORECIBIDO): only the CREDITOS
+    ''' row changes; its cheques (CREDITOSCHEQUE) and banknote breakdown (DESGLOSEBILLETE*) stay as
+    ''' the collection left them. One audit row, in the same transaction.
+    ''' </summary>
+    Public Function ModificarDeposito(ByVal CodCredito As Long, ByVal FechaVenta As String, ByVal numcuenta As String, ByVal codmoneda As Long, ByVal codbanco As Long, ByVal codtipocredito As Long, ByVal numdeposito As Long, ByVal fecha As String, ByVal numcedula As String, ByVal importe As String, ByVal efectivo As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codusuario As Long, ByVal codempresa As Long, ByVal detalle As String, ByVal codsucursal As Long) As Boolean
+        cnn = New SqlConnection
+        Dim conexion As New ABD
+        cnn = conexion.Abrir
+        Dim Comando As SqlCommand
+        Comando = cnn.CreateCommand
+
+        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CreditosModificarDeposito")
+        Comando.Connection = cnn
+        Comando.Transaction = myTrans
+
+        Try
+            Comando.Parameters.AddWithValue("@CODCREDITO", CodCredito)
+            Comando.Parameters.AddWithValue("@CODEMPRESA", codempresa)
+            Comando.Parameters.AddWithValue("@CODUSUARIO", codusuario)
+            Comando.Parameters.AddWithValue("@NUMCUENTA", If(numcuenta, ""))
+            Comando.Parameters.AddWithValue("@CODMONEDA", codmoneda)
+            Comando.Parameters.AddWithValue("@CODBANCO", codbanco)
+            Comando.Parameters.AddWithValue("@CODTIPOCREDITO", codtipocredito)
+            Comando.Parameters.AddWithValue("@NUMDEPOSITO", numdeposito)
+            Comando.Parameters.AddWithValue("@FECHA", If(fecha, ""))
+            Comando.Parameters.AddWithValue("@NUMCEDULA", If(numcedula, ""))
+            Comando.Parameters.AddWithValue("@IMPORTE", importe)
+            Comando.Parameters.AddWithValue("@EFECTIVO", efectivo)
+            Comando.Parameters.AddWithValue("@COTIZACION1", cotizacion1)
+            Comando.Parameters.AddWithValue("@COTIZACION2", cotizacion2)
+            Comando.Parameters.AddWithValue("@DETALLE", If(detalle, ""))
+
+            sql = ""
+            sql = "UPDATE CREDITOS SET CODUSUARIO = @CODUSUARIO, NUMCUENTA = @NUMCUENTA, CODMONEDA = @CODMONEDA, " & _
+                "CODBANCO = @CODBANCO, CODTIPOCREDITO = @CODTIPOCREDITO, NUMDEPOSITO = @NUMDEPOSITO, " & _
+                "FECHA = @FECHA, NUMCEDULA = @NUMCEDULA, IMPORTE = @IMPORTE, EFECTIVO = @EFECTIVO, " & _
+                "COTIZACION1 = @COTIZACION1, COTIZACION2 = @COTIZACION2, FECGRA = GETDATE (), DETALLE = @DETALLE, "
+
+            If FechaVenta <> "" Then
+                Comando.Parameters.AddWithValue("@FECHAVENTA", FechaVenta)
+                sql = sql & "FECHAVENTA = @FECHAVENTA "
+            Else
+                sql = sql & "FECHAVENTA = NULL "
+            End If
+            sql = sql & "WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA"
+
+            Comando.CommandText = sql
+            Comando.ExecuteNonQuery()
+
+            Comando.Parameters.Clear()
+
+            'pasamos a auditar el movimiento.
+            auditoria.InsertarMovimiento("Depósitos", sentfuncion.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codsucursal, codempresa), "Tipo Crédito = " & sentfuncion.Descripcion_Tabla("DESTIPOCREDITO", "TIPOCREDITO", "CODTIPOCREDITO", codtipocredito, codempresa) & " Detalle = " & detalle, numdeposito & " Cuenta = " & numcuenta & " Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codbanco, codempresa), sentfuncion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codmoneda, codempresa), cotizacion1, cotizacion2, fecha, fecha, "", "Importe Cheque = " & importe & " Importe efectivo = " & efectivo, 0, 0, 1, 0, codusuario, codempresa, Comando)
+
+            myTrans.Commit()
+            Return True
+
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Try
+                myTrans.Rollback("CreditosModificarDeposito")
+            Catch ex2 As SqlException
+                If Not myTrans.Connection Is Nothing Then
+                    Return False
+                End If
+            End Try
+            Return False
+        Finally
+            conexion.Cerrar(cnn)
+        End Try
+    End Function
     Public Function DsRecorrerCodigo(ByVal cod_empresa As Long) As DataSet
 
         cnn = New SqlConnection
@@ -328,6 +400,35 @@ Public Class SentCreditos
         ds = New DataSet
         da.Fill(ds)
         conexion.Cerrar(cnn)
+
+        Return ds
+
+    End Function
+    ''' <summary>
+    ''' DsRecorrerCodigo limited to the deposits that generated a cash egreso (CODEGRESO set), the
+    ''' ones the deposit-with-egreso screen browses and searches.
+    ''' </summary>
+    Public Function DsRecorrerCodigoGeneraEgreso(ByVal cod_empresa As Long) As DataSet
+
+        cnn = New SqlConnection
+        Dim conexion As New ABD
+        cnn = conexion.Abrir
+        da = New SqlDataAdapter
+
+        sql = ""
+        sql = "SELECT RTRIM(C.CODCREDITO) AS CODCREDITO, C.CODBANCO, RTRIM(B.NUMBANCO) AS NUMBANCO " & _
+        " FROM CREDITOS C, BANCO B  WHERE C.CODEMPRESA = @CODEMPRESA " & _
+        " AND C.CODBANCO = B.CODBANCO  AND RTRIM(C.NUMCUENTA) <> '99' AND C.CODEGRESO IS NOT NULL "
+        ds = New DataSet
+        Try
+            da = New SqlDataAdapter(sql, cnn)
+            da.SelectCommand.Parameters.AddWithValue("@CODEMPRESA", cod_empresa)
+            da.Fill(ds)
+        Catch excepcion As Exception
+            MsgBox(excepcion.ToString)
+        Finally
+            conexion.Cerrar(cnn)
+        End Try
 
         Return ds
 
