@@ -1,11 +1,14 @@
 #!/bin/bash
 # Builds every part and runs all tests (under Mono, es-PY culture, on Xvfb) against a new
-# database bancos_pruebas, served by the SQL Server stand-in on port 14330.
+# database bancos_pruebas, served by the SQL Server stand-in on port 14330 (or $PUERTO_PRUEBAS
+# and $BASE_PRUEBAS, so that two checkouts can test at once).
 set -uo pipefail
 cd "$(dirname "$0")"
 export LANG=es_PY.UTF-8 MONO_IOMAP=all
 dotnet build Bancos.sln -nologo -v q -clp:ErrorsOnly || exit 1
-servidor=$(bash stubs/SqlServer/iniciar.sh 14330 bancos_pruebas nueva) || exit 1
+puerto=${PUERTO_PRUEBAS:-14330}; base=${BASE_PRUEBAS:-bancos_pruebas}
+sed -i "s/127.0.0.1,[0-9]*;Initial Catalog=[A-Za-z0-9_]*/127.0.0.1,$puerto;Initial Catalog=$base/" tests/bin/Debug/Bancos.Tests.dll.config
+servidor=$(bash stubs/SqlServer/iniciar.sh "$puerto" "$base" nueva) || exit 1
 trap '[ -n "$servidor" ] && kill $servidor' EXIT
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 salida=$(mktemp)
