@@ -152,7 +152,6 @@ Public Class Funcion
                 maxi = maxi_1
             Finally
                 dr.Close()
-                ser.Cerrar(cnn)
             End Try
 
         Finally
