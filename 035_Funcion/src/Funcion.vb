@@ -1434,7 +1434,7 @@ Public Class Funcion
         cnn = ser.Abrir
 
         sql = ""
-        sql = "declare @CodUsuario as numeric(18), @CodEmpresa as numeric(18), @CodModulo as CHAR(40) set @CodUsuario = " & CodUsuario & " set @codempresa = " & CodEmpresa & " set @codmodulo  = @pCodModulo select isnull(MU.codmodulo,0) as modulo, (MU.[SELECT]) AS S, (MU.[INSERT]) AS I ," & " (MU.[UPDATE]) AS U, (MU.[DELETE]) AS D, (MU.[PRINT]) AS P, (MU.VENCIDAS) AS V, (MU.LIMITECREDITO) AS L," & " (MU.[DESC]) AS D,(MU.ANULAR) AS A from MODULOUSUARIO MU, MODULOS M, SISTEMAS S WHERE MU.CODUSUARIO = @CODUSUARIO" & " AND MU.CODMODULO = M.CODMODULO AND S.NUMSISTEMAS = @pNumSistema AND M.CODSISTEMAS = S.CODSISTEMAS AND MU.CODEMPRESA = @CODEMPRESA AND M.DESMODULO = @CODMODULO "
+        sql = "declare @CodUsuario as numeric(18), @CodEmpresa as numeric(18), @CodModulo as CHAR(40) set @CodUsuario = " & CodUsuario & " set @codempresa = " & CodEmpresa & " set @codmodulo  = @pCodModulo select isnull(MU.codmodulo,0) as modulo, (MU.[SELECT]) AS S, (MU.[INSERT]) AS I ," & " (MU.[UPDATE]) AS U, (MU.[DELETE]) AS D, (MU.[PRINT]) AS P, (MU.VENCIDAS) AS V, (MU.LIMITECREDITO) AS L," & " (MU.[DESC]) AS DE,(MU.ANULAR) AS A from MODULOUSUARIO MU, MODULOS M, SISTEMAS S WHERE MU.CODUSUARIO = @CODUSUARIO" & " AND MU.CODMODULO = M.CODMODULO AND S.NUMSISTEMAS = @pNumSistema AND M.CODSISTEMAS = S.CODSISTEMAS AND MU.CODEMPRESA = @CODEMPRESA AND M.DESMODULO = @CODMODULO "
         Try
             cmd = New SqlClient.SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@pCodModulo", If(CodModulo, ""))
@@ -1444,7 +1444,7 @@ Public Class Funcion
                 dr.Read()
 
                 If (dr("S") = 0 And dr("I") = 0 And dr("U") = 0 And dr("D") = 0 And dr("P") = 0 And dr("V") = 0 _
-                     And dr("L") = 0 And dr("D") = 0 And dr("A") = 0) Then
+                     And dr("L") = 0 And dr("DE") = 0 And dr("A") = 0) Then
                     Return 0
                 Else
                     Return dr("modulo")
