@@ -310,9 +310,9 @@ Public Class DetPc
 
     End Function
     ''' <summary>
-    ''' The reader is returned still open, over ULTIMO and IMPRESORA, and the caller must close it.
-    ''' This method never closes the connection it opens. If the key is absent, the reader has no
-    ''' rows. The isnull calls only cover NULL columns in a row that exists.
+    ''' The reader is returned still open, over ULTIMO and IMPRESORA, and the caller must close it;
+    ''' closing it closes the connection too. If the key is absent, the reader has no rows. The
+    ''' isnull calls only cover NULL columns in a row that exists.
     ''' </summary>
     Public Function Ultimo(ByVal Codigo_comprobante As Long, _
     ByVal Codigo_Ip As String, _
@@ -339,7 +339,7 @@ Public Class DetPc
 
             cmd = New SqlClient.SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@IP", If(Codigo_Ip, ""))
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
             Return dr
 
