@@ -60,7 +60,7 @@ Public Class Sistemas
             ' If the rollback itself throws a SqlException, it is swallowed. The function returns
             ' False in every failure path.
             Try
-                myTrans.Rollback("InsertarSISTEMAS")
+                myTrans.Rollback("InsertarSistemas")
             Catch ex2 As SqlException
                 If myTrans.Connection IsNot Nothing Then
                     Return False
