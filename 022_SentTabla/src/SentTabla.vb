@@ -32,7 +32,7 @@ Public Class SentTabla
 
         Try
             sql = ""
-            sql = "INSERT INTO TIPOCOBRO (CODCOBRO, CODlinea, CodUsuario, CodEmpresa, NumCOBRO, DesCOBRO, FecGra) " & _
+            sql = "INSERT INTO COBRO (CODCOBRO, CODlinea, CodUsuario, CodEmpresa, NumCOBRO, DesCOBRO, FecGra) " & _
             "VALUES ( " & vMaximo & ", @CodLinea, " & CodUSU & ", " & CodEmpresa & ", " & _
             "@NumCobro, @DesCobro, GETDATE())"
             cmdNuevo.CommandText = sql
@@ -156,7 +156,7 @@ Public Class SentTabla
         sql = ""
         ' The comma join drops a payment type whose CODLINEA has no LINEA row, which gives an
         ' empty result. RTRIM strips trailing blanks from the text columns.
-        sql = "SELECT RTRIM(L.NUMCOBRO) AS NUMCOBRO, RTRIM(L.DESCOBRO) AS DESCOBRO, L.CODLINEA, RTRIM(F.NUMLINEA) AS NUMLINEA, RTRIM(F.DESLINEA) AS DESLINEA  FROM TIPOCOBRO L, LINEA F WHERE  L.CODCOBRO = " & Codigo_De_Cobro & " AND L.CODLINEA = F.CODLINEA "
+        sql = "SELECT RTRIM(L.NUMCOBRO) AS NUMCOBRO, RTRIM(L.DESCOBRO) AS DESCOBRO, L.CODLINEA, RTRIM(F.NUMLINEA) AS NUMLINEA, RTRIM(F.DESLINEA) AS DESLINEA  FROM COBRO L, LINEA F WHERE  L.CODCOBRO = " & Codigo_De_Cobro & " AND L.CODLINEA = F.CODLINEA "
 
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
