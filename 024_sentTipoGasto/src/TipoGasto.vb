@@ -320,8 +320,9 @@ Public Class TipoGasto
                 If Codigo_Maximo = 0 Then
                     Dim CodigoMaximoDet As Long
                     ' Taken per row, only after the lookup found no line with this number in the
-                    ' company.
-                    CodigoMaximoDet = sentFuncion.Maximo("CODTIPOGASTODET", "TIPOGASTODET") + 1
+                    ' company, inside this transaction so that it counts the lines it has added.
+                    cmd.CommandText = "SELECT ISNULL(MAX(CODTIPOGASTODET), 0) + 1 FROM TIPOGASTODET"
+                    CodigoMaximoDet = cmd.ExecuteScalar()
                     sql = ""
                     sql = "INSERT INTO TIPOGASTODET(CODTIPOGASTODET, CODTIPOGASTO, NUMTIPOGASTODET, DESTIPOGASTODET, CODUSUARIO, CODEMPRESA, FECGRA) VALUES       " & _
                     "(@CODTIPOGASTODET, @CODTIPOGASTO, @NUMTIPOGASTODET, @DESTIPOGASTODET, @CODUSUARIO, @CODEMPRESA, GETDATE())"
@@ -431,8 +432,8 @@ Public Class TipoGasto
     End Function
 
     ''' <summary>
-    ''' The connection stays open for the returned reader and no CloseConnection behaviour is
-    ''' requested, so closing the reader does not close the connection; the caller must close both.
+    ''' The connection stays open for the returned reader; the caller's closing of the reader closes
+    ''' it too.
     ''' </summary>
     Function DescripcionDet(ByVal Codigo_De_TipoGasto As Integer) As SqlDataReader
         cnn = New SqlConnection
@@ -442,7 +443,7 @@ Public Class TipoGasto
         sql = "SELECT CODTIPOGASTODET, RTRIM(NUMTIPOGASTODET) AS NUMTIPOGASTODET, RTRIM(DESTIPOGASTODET) AS DESTIPOGASTODET, CODUSUARIO, CODEMPRESA, FECGRA FROM TIPOGASTODET WHERE CODTIPOGASTO = " & Codigo_De_TipoGasto & ""
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
 
