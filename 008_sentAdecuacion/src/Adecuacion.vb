@@ -259,7 +259,7 @@ Public Class Adecuacion
         sql = "SELECT ISNULL(RTRIM(DESCOLUMNA),'') AS DESCRIPCION FROM Adecuacion WHERE CodAdecuacion  = " & Codigo_De_Adecuacion & ""
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
@@ -486,7 +486,7 @@ Public Class Adecuacion
 
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
@@ -641,7 +641,7 @@ Public Class Adecuacion
         "FROM Det2Adecuacion WHERE CodAdecuacion  = " & Codigo_De_Adecuacion & " AND Linea = " & Linea & " AND ColAdecuacion = " & Columna_a_devolver & ""
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
@@ -657,7 +657,7 @@ Public Class Adecuacion
          "FROM Det2Adecuacion WHERE CodAdecuacion  = " & Codigo_De_Adecuacion & ""
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
