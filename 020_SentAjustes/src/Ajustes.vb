@@ -84,8 +84,8 @@ Public Class Ajustes
 
             Command.CommandText = sql
             Command.Parameters.AddWithValue("@numajuste", If(numero_AJUSTE, ""))
-            Command.Parameters.AddWithValue("@cotizacion1", If(cotizacion1, ""))
-            Command.Parameters.AddWithValue("@cotizacion2", If(cotizacion2, ""))
+            Command.Parameters.AddWithValue("@cotizacion1", If(Cadenas.Reemplazar(cotizacion1, ",", "."), ""))
+            Command.Parameters.AddWithValue("@cotizacion2", If(Cadenas.Reemplazar(cotizacion2, ",", "."), ""))
             ' SQL Server reads numeric text only with a dot as the decimal separator, so each
             ' amount goes through Cadenas.Reemplazar with "," and "." first.
             Command.Parameters.AddWithValue("@totalcosto", If(Cadenas.Reemplazar(totalcosto, ",", "."), ""))
@@ -181,7 +181,7 @@ Public Class Ajustes
                 ' @codproducto from the existence check is still on the command, so only @cantidad
                 ' is added here. Clear then drops both before the next line.
                 Command.CommandText = sql
-                Command.Parameters.AddWithValue("@cantidad", If(Cadenas.Reemplazar(detalles.Rows(i).Item("Cantidad"), ",", "."), ""))
+                Command.Parameters.AddWithValue("@cantidad", If(Cadenas.Reemplazar(CDec(detalles.Rows(i).Item("Cantidad")), ",", "."), ""))
                 Command.ExecuteNonQuery()
                 Command.Parameters.Clear()
 
@@ -247,7 +247,7 @@ Public Class Ajustes
                 End If
 
                 Command.CommandText = sql
-                Command.Parameters.AddWithValue("@cantidad", If(Cadenas.Reemplazar(detalles.Rows(i).Item("Cantidad"), ",", "."), ""))
+                Command.Parameters.AddWithValue("@cantidad", If(Cadenas.Reemplazar(CDec(detalles.Rows(i).Item("Cantidad")), ",", "."), ""))
                 Command.Parameters.AddWithValue("@codproducto", detalles.Rows(i).Item("Codproducto"))
                 Command.ExecuteNonQuery()
                 Command.Parameters.Clear()
@@ -483,7 +483,7 @@ Public Class Ajustes
                     End If
                 End If
                 Command.CommandText = sql
-                Command.Parameters.AddWithValue("@cantidad", If(Cadenas.Reemplazar(detalles.Rows(i).Item("Cantidad"), ",", "."), ""))
+                Command.Parameters.AddWithValue("@cantidad", If(Cadenas.Reemplazar(CDec(detalles.Rows(i).Item("Cantidad")), ",", "."), ""))
                 Command.ExecuteNonQuery()
                 Command.Parameters.Clear()
 
@@ -545,8 +545,7 @@ Public Class Ajustes
 
     ''' <summary>
     ''' Returns an open reader over the lines of one adjustment. The caller owns it. Closing the
-    ''' reader does not close cnn, because no CommandBehavior.CloseConnection is passed. This method
-    ''' also replaces the ser instance.
+    ''' reader closes cnn too. This method also replaces the ser instance.
     ''' </summary>
     Public Function drDetalle(ByVal codigo_AJUSTE As Long) As SqlDataReader
         ser = New BD.ABD
@@ -556,7 +555,7 @@ Public Class Ajustes
         sql = "select v.codAJUSTE, v.codproducto, v.cantidadAJUSTE, isnull(v.costopromedio,0) as costopromedio, v.costoultimo, rtrim(p.codigobarra) as codigobarra, isnull(rtrim(p.desproducto),'') as desproducto, p.codmoneda, p.codiva from Ajustedetalle v, productos p where v.codAJUSTE = " & codigo_AJUSTE & " and v.codproducto = p.codproducto"
         Try
             cmd = New SqlClient.SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
