@@ -37,12 +37,12 @@ Public Class SentAjustesTests
             "INSERT INTO CONCEPTO (CODCONCEPTO, CODEMPRESA, NUMCONCEPTO, DESCONCEPTO) VALUES (1201, 92, 'INV', 'INVENTARIO') " & _
             "INSERT INTO PRODUCTOS (CODPRODUCTO, CODEMPRESA, CODIGOBARRA, DESPRODUCTO, CODMONEDA) VALUES (1201, 92, 'P1201', 'TORNILLO', 1) " & _
             "INSERT INTO PRODUCTOS (CODPRODUCTO, CODEMPRESA, CODIGOBARRA, DESPRODUCTO, CODMONEDA) VALUES (1202, 92, 'P1202', 'TUERCA', 1) " & _
-            "INSERT INTO PRODUCTOSUCURSAL (CODPRODUCTO, CODSUCURSAL, CANTIDAD) VALUES (1201, 1201, 10)"))
+            "INSERT INTO PRODUCTOSUCURSAL (CODPRODUCTO, CODSUCURSAL, CANTIDAD) VALUES (1201, 1201, 2000)"))
         Assert.Equal("TORNILLO", ajustes.Productos_Datos(1201, 92, 1201, 1, 1).Tables(0).Rows(0)("DESPRODUCTO"))
-        ' Type 1 adds: 1.500 to the 10 of the first product, 2 to the second, which had no row.
+        ' Type 1 adds: 1.500 to the 2.000 of the first product, 2 to the second, which had no row.
         Dim codigo = ajustes.insertar(1, 1, 1, 92, 1201, 1203, "A1201", "15/12/2026", "7300,50", "1", 1201, "1", "18762500", Lineas(1201, "1.500,00", 1202, "2,00"))
         Assert.NotEqual(0L, codigo)
-        Assert.Equal("1510", Stock(1201))
+        Assert.Equal("3500", Stock(1201))
         Assert.Equal("2", Stock(1202))
         Assert.Equal(codigo, CLng(ajustes.DsRecorrerCodigo(92).Tables(0).Rows(0)("codAJUSTE")))
         Dim fila = ajustes.DsRecorrerDescripcion(codigo, 92).Tables(0).Rows(0)
@@ -58,12 +58,12 @@ Public Class SentAjustesTests
         Assert.Equal(ConnectionState.Closed, CType(GetType(SentAjustes.Ajustes).GetField("cnn", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ajustes), SqlClient.SqlConnection).State)
         leidas.Sort()
         Assert.Equal(New String() {"TORNILLO 1500", "TUERCA 2"}, leidas.ToArray())
-        ' Modified to type 2, taking 5 away: the stored lines are undone first.
-        Assert.True(ajustes.Modificar(codigo, 1, 1, 92, 1201, 1203, "A1201", "16/12/2026", "7300,50", "1", 1201, "2", "62500", Lineas(1201, "5,00")))
-        Assert.Equal("5", Stock(1201))
+        ' Modified to type 2, taking 1.200 away: the stored lines are undone first.
+        Assert.True(ajustes.Modificar(codigo, 1, 1, 92, 1201, 1203, "A1201", "16/12/2026", "7300,50", "1", 1201, "2", "15000000", Lineas(1201, "1.200,00")))
+        Assert.Equal("800", Stock(1201))
         Assert.Equal("0", Stock(1202))
-        Assert.True(ajustes.eliminar(codigo, 1201, Lineas(1201, "5,00"), "2"))
-        Assert.Equal("10", Stock(1201))
+        Assert.True(ajustes.eliminar(codigo, 1201, Lineas(1201, "1.200,00"), "2"))
+        Assert.Equal("2000", Stock(1201))
         Assert.Equal("0", f.CONTADOR("*", "AJUSTE", "CODEMPRESA = 92"))
         Assert.Equal("0", f.CONTADOR("*", "AJUSTEDETALLE", "CODAJUSTE = " & codigo))
         ' A line that is not a quantity rolls back the header and the lines before it.
