@@ -1123,6 +1123,13 @@ Public Class SentDebitos
         cmd.Connection = cnn
         cmd.Transaction = myTrans
         Try
+            ' An annulled cheque pays no payment order: its lines go, as in SentTransferencia.Anular.
+            cmd.CommandText = "DELETE FROM ORDENPAGOCHEQUE WHERE CODDEBITO = @CODDEBITO"
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODDEBITO", codigo)
+            cmd.ExecuteNonQuery()
+            cmd.Parameters.Clear()
+
             sql = ""
             sql = "UPDATE DEBITOS " & _
                     " SET ANULADO = 1 " & _
