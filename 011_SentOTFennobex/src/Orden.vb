@@ -405,14 +405,6 @@ Public Class Orden
 
     Public Function Importar(ByVal Libro As String, ByVal Hoja As String, ByVal Rango As String) As DataTable
 
-        Dim cadenaconexion As String
-        ' HDR=YES makes the first sheet row the column names, so the headers must match the names
-        ' the detail loop reads.
-        cadenaconexion = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + Libro + ";Extended Properties=" + """" + "Excel 12.0 Xml;HDR=YES;" + """"
-        Dim cn As OleDb.OleDbConnection
-
-        cn = New OleDb.OleDbConnection(cadenaconexion)
-
         Try
             ' When the file does not exist, a message is shown and the function returns Nothing
             ' instead of a table.
@@ -426,17 +418,35 @@ Public Class Orden
 
 
 
-        ' A closing bracket in the sheet name is doubled to keep the bracketed name intact, and
-        ' "$" selects the whole worksheet.
-        Dim da As New OleDb.OleDbDataAdapter("Select *  From [" & Replace(Hoja, "]", "]]") & "$]", cn)
+        ' The sheet is read through Excel, as PlanillaServicioFennobex lists its sheets (no OleDb
+        ' provider for Excel here). The first row names the columns, so the headers must match the
+        ' names the detail loop reads; the rows below it, up to the first empty one, are the data,
+        ' each cell with its own type and an empty one as DBNull.
         Dim Tabla As New DataTable
+        Dim Excel As Object = Nothing
 
         Try
-            da.Fill(Tabla)
+            Excel = CreateObject("Excel.Application")
+            Excel.DisplayAlerts = False
+            Excel.Workbooks.Open(Libro)
+            Dim Mihoja As Object = Excel.Sheets(Hoja)
+            Do While Not Mihoja.Cells(1, Tabla.Columns.Count + 1).Value Is Nothing
+                Tabla.Columns.Add(CStr(Mihoja.Cells(1, Tabla.Columns.Count + 1).Value), GetType(Object))
+            Loop
+            Dim fila(Tabla.Columns.Count - 1) As Object
+            Do
+                For c As Integer = 0 To fila.Length - 1
+                    fila(c) = If(Mihoja.Cells(Tabla.Rows.Count + 2, c + 1).Value, DBNull.Value)
+                Next
+                If Array.TrueForAll(fila, Function(v) IsDBNull(v)) Then Exit Do
+                Tabla.Rows.Add(fila)
+            Loop
         Catch ex As Exception
             ' On a read failure, the function still returns a table, which may be empty or partly
             ' filled.
             MsgBox("Error.... Verifique el Ubicación del Archivo y el Nombre de la Hoja... " + vbCrLf + "De lo Contrario comuniquese con el Administrador del Sistema..", MsgBoxStyle.Critical, "Ingreso Producto por Planilla")
+        Finally
+            If Not Excel Is Nothing Then Excel.Quit()
         End Try
 
         Return Tabla
