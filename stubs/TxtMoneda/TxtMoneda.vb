@@ -5,9 +5,9 @@
 '    separator ("1.500,"): TalnoTec's cheque reports (Informes.17/18) drop that last character
 '    before printing the figure. The value may come from SQL ("1500.0000"), from the current
 '    culture ("1500,5", a bound column) or be a number or the box's own formatted text.
-'  - TxtMonedaBase: the same amount in the form the data classes take for SQL: no thousands
-'    separator, the culture's decimal separator ("1500" or "1500,50"; "0" for an empty box). It
-'    follows every change of Text (Ajustes.3 reads it right after setting Text).
+'  - TxtMonedaBase: the same amount in the form the data classes put into SQL: no thousands
+'    separator, "." for decimals ("1500" or "1500.50"; "0" for an empty box). It follows every
+'    change of Text (Ajustes.3 reads it right after setting Text).
 '  - TxtMonedaDecimales: the number of decimals, as text (Nothing or "" mean none).
 Imports System.Globalization
 
@@ -66,7 +66,7 @@ Public Class TxtMoneda
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
         Dim importe As Decimal
         If LeerImporte(Text, importe) Then
-            baseSql = Math.Round(importe, CantidadDecimales(), MidpointRounding.AwayFromZero).ToString("F" & CantidadDecimales(), CultureInfo.CurrentCulture)
+            baseSql = Math.Round(importe, CantidadDecimales(), MidpointRounding.AwayFromZero).ToString("F" & CantidadDecimales(), CultureInfo.InvariantCulture)
         Else
             baseSql = "0"
         End If
