@@ -101,6 +101,8 @@ CREATE TABLE AUDITORIAMOVIMIENTOS (
 GO
 
 -- Audit trail: USUARIO holds the user name and NIVEL the level name; FECHA is never written.
+-- NUMCODIGO holds the audited row's key as text, up to 97 characters (SentPC writes
+-- "Ip/Nro.Máquina = <IP> Nombre = <name>").
 CREATE TABLE AUDITORIATABLAS (
     CODIGO      NUMERIC(18,0) NOT NULL,
     DESCRIPCION VARCHAR(1000) NULL,
@@ -110,7 +112,7 @@ CREATE TABLE AUDITORIATABLAS (
     INSERTAR    INT           NULL,
     MODIFICAR   INT           NULL,
     NIVEL       VARCHAR(20)   NULL,
-    NUMCODIGO   VARCHAR(50)   NULL,
+    NUMCODIGO   VARCHAR(100)  NULL,
     TABLA       VARCHAR(100)  NULL,
     USUARIO     VARCHAR(50)   NULL,
     CONSTRAINT PK_AUDITORIATABLAS PRIMARY KEY (CODIGO)
