@@ -80,7 +80,7 @@ Public Class Moneda
             cmd.Parameters.AddWithValue("@CODMONEDA", valor_de_la_clave_primaria.Trim)
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
-            auditoria.InsertarTabla("Moneda", nummoneda, desmoneda, 1, 0, 0, codusuario, codempresa, cmd)
+            auditoria.InsertarTabla("Moneda", nummoneda, desmoneda, 0, 0, 1, codusuario, codempresa, cmd)
         Catch ex As Exception
             Return False
         Finally
