@@ -128,11 +128,11 @@ Public Class SentDesglose
             sql = ""
             ' Rows are matched by NUMBILLETE and company, not by CODBILLETE. The affected-row
             ' count is not checked, so True is returned even when no row matched.
-            sql = "UPDATE BILLETES SET DESBILLETE = @desbillete" & _
+            sql = "UPDATE BILLETES SET DESBILLETE = @desbillete, DESCRIPCION = @desbillete" & _
                   ", CODUSUARIO= " & usugra & _
                   ", CODEMPRESA=" & codempresa & _
                   ", CODMONEDA = @moneda" & _
-                  ", IMPORTE = @monto" & _
+                  ", IMPORTE = @monto, MONTO = @monto" & _
                   ", FECGRA = GETDATE () " & _
                   "WHERE NUMBILLETE = @numbillete AND CODEMPRESA = " & codempresa & ""
             cmd.CommandText = sql
@@ -191,9 +191,9 @@ Public Class SentDesglose
         cmd.Transaction = myTrans
         Try
             sql = ""
-            sql = "INSERT INTO BILLETES (CODBILLETE, NUMBILLETE, DESBILLETE, IMPORTE, CODMONEDA, " & _
+            sql = "INSERT INTO BILLETES (CODBILLETE, NUMBILLETE, DESBILLETE, IMPORTE, DESCRIPCION, MONTO, CODMONEDA, " & _
                   "CODUSUARIO, CODEMPRESA, FECGRA) " & _
-                  " VALUES (" & x & ", @numbillete, @desbillete, @monto" & _
+                  " VALUES (" & x & ", @numbillete, @desbillete, @monto, @desbillete, @monto" & _
                   ",  @moneda," & usugra & "," & codempresa & _
                   ", getdate ())"
 
