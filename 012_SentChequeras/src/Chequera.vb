@@ -280,7 +280,7 @@ Public Class Chequera
               "RTRIM(C.RANGO1) AS RANGO1, RTRIM(C.RANGO2) AS RANGO2, RTRIM(C.NOMREPORT) AS NOMREPORT, RTRIM(C.ULTIMONUMERO) AS ULTIMONUMERO FROM CHEQUERA" & _
               " C, TIPOCHEQUE TC , CUENTABANCARIA CB, BANCO B WHERE C.NUMCUENTA = @NumCuenta AND " & _
               " C.CODTIPOCHEQUE = TC.CODTIPOCHEQUE And C.CODBANCO = B.CODBANCO And CB." & _
-              "NUMCUENTA = C.NUMCUENTA And C.CODEMPRESA = " & codigo_empresa & " "
+              "NUMCUENTA = C.NUMCUENTA And CB.CODBANCO = C.CODBANCO And C.CODEMPRESA = " & codigo_empresa & " "
         da = New SqlDataAdapter(sql, cnn)
         da.SelectCommand.Parameters.AddWithValue("@NumCuenta", If(codigo_de_busqueda, ""))
         ds = New DataSet
@@ -302,16 +302,16 @@ Public Class Chequera
         ser = New BD.ABD
         cnn = ser.Abrir
         sql = ""
-        ' Rows of every bank that share this account number are returned.
         sql = "SELECT  C.CODBANCO, C.CODTIPOCHEQUE, RTRIM(C.NUMCUENTA) as NUMCUENTA, RTRIM (TC.NUMTIPOCHEQUE) AS NUMTIPOCHEQUE, " & _
               "RTRIM(TC.DESTIPOCHEQUE) AS DESTIPOCHEQUE,RTRIM(C.RANGO1) AS RANGO1," & _
               " RTRIM(C.RANGO2) AS RANGO2, ISNULL(RTRIM(C.NOMREPORT),'') AS NOMREPORT," & _
               " RTRIM(C.ULTIMONUMERO) AS ULTIMONUMERO, C.CODEMPRESA" & _
               " FROM CHEQUERA C, TIPOCHEQUE TC" & _
-              " WHERE C.CODTIPOCHEQUE = TC.CODTIPOCHEQUE AND C.NUMCUENTA = @NumCuenta"
+              " WHERE C.CODTIPOCHEQUE = TC.CODTIPOCHEQUE AND C.NUMCUENTA = @NumCuenta AND C.CODBANCO = @CodBanco"
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@NumCuenta", If(Codigo_Busqueda, ""))
+            cmd.Parameters.AddWithValue("@CodBanco", Codigo_Banco)
             ' The reader is returned open on an open connection. The caller must close it, because
             ' this method never closes the connection. A later call on the same instance replaces
             ' cnn, cmd and dr.
