@@ -103,8 +103,8 @@ Public Class AuditoriaTests
         Dim cnn = New BD.ABD().Abrir()
         Dim cmd = cnn.CreateCommand()
         cmd.Transaction = cnn.BeginTransaction()
-        ' NUMCODIGO holds 50 characters.
-        Assert.Throws(Of SqlClient.SqlException)(Sub() auditoria.InsertarTabla("PruebaH", New String("9"c, 51), "", 1, 0, 0, 1, 1, cmd))
+        ' NUMCODIGO holds 100 characters.
+        Assert.Throws(Of SqlClient.SqlException)(Sub() auditoria.InsertarTabla("PruebaH", New String("9"c, 101), "", 1, 0, 0, 1, 1, cmd))
         Assert.Equal(0, cmd.Parameters.Count)
         cmd.Transaction.Rollback()
         cnn.Close()

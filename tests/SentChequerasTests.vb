@@ -3,6 +3,7 @@ Imports Xunit
 ' SentChequeras.Chequera, the chequebooks of an account (no form calls it yet): the lines are a
 ' grid with the columns of drDetalle, the ranges as the text the grid shows.
 Public Class SentChequerasTests
+    Inherits CierraMensajes
     Private ReadOnly f As New Funcion.Funcion
     Private ReadOnly chequeras As New SentChequeras.Chequera
 
@@ -43,16 +44,15 @@ Public Class SentChequerasTests
         detalle.Rows.Add(detalle.Rows(0)("CODBANCO"), "1101", "1102-01", "1101", "CHEQUE AL DIA", "1051", "1100", "", "1050")
         ' A change that fails on a line leaves the chequebooks as they were.
         detalle.Rows(1)("RANGO1") = "X"
-        Dim cerrados As Integer
-        Assert.False(SinEsperar(Function() chequeras.Modificar("1102-01", "1102", 1, 1, detalle, 2, "BANCO CHEQUES", "CHEQUE EMITIDO", "1101"), cerrados))
-        Assert.Equal(1, cerrados)
+        Assert.False(chequeras.Modificar("1102-01", "1102", 1, 1, detalle, 2, "BANCO CHEQUES", "CHEQUE EMITIDO", "1101"))
+        Assert.Single(Mensajes)
         Assert.Equal("1", f.CONTADOR("NUMCUENTA", "CHEQUERA", "NUMCUENTA = '1102-01' AND NOMREPORT = ''"))
         detalle.Rows(1)("RANGO1") = "1051"
-        Assert.True(SinEsperar(Function() chequeras.Modificar("1102-01", "1102", 1, 1, detalle, 2, "BANCO CHEQUES", "CHEQUE EMITIDO", "1101")))
+        Assert.True(chequeras.Modificar("1102-01", "1102", 1, 1, detalle, 2, "BANCO CHEQUES", "CHEQUE EMITIDO", "1101"))
         Assert.Equal("1", f.CONTADOR("NUMCUENTA", "CHEQUERA", "NUMCUENTA = '1102-01' AND NOMREPORT = 'Generico'"))
         Assert.Equal("2", f.CONTADOR("NUMCUENTA", "CHEQUERA", "NUMCUENTA = '1102-01' AND CODCOMPROBANTE = 1101"))
         ' ModificarRPT only adds ranges.
-        Assert.True(SinEsperar(Function() chequeras.ModificarRPT("1102-01", "1102", 1, 1, Lineas({"1101", "1150", "1100"}))))
+        Assert.True(chequeras.ModificarRPT("1102-01", "1102", 1, 1, Lineas({"1101", "1150", "1100"})))
         Assert.Equal("3", f.CONTADOR("NUMCUENTA", "CHEQUERA", "NUMCUENTA = '1102-01'"))
         Assert.True(chequeras.Eliminar("1102-01", "1102", detalle, "BANCO CHEQUES", "CHEQUE EMITIDO", "1102-01", 1, 1))
         Assert.Equal("0", f.CONTADOR("NUMCUENTA", "CHEQUERA", "NUMCUENTA = '1102-01'"))

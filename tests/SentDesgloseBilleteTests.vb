@@ -3,6 +3,7 @@ Imports Xunit
 ' SentDesgloseBillete.SentDesgloseBillete, the banknote breakdown slips (its DesgloseBilletes form
 ' is not in the tree): the lines are the grid that drDetalle fills, with the quantities typed in.
 Public Class SentDesgloseBilleteTests
+    Inherits CierraMensajes
     Private ReadOnly f As New Funcion.Funcion
     Private ReadOnly desgloses As New SentDesgloseBillete.SentDesgloseBillete
     Private ReadOnly billetes As New SentDesglose.SentDesglose
@@ -21,7 +22,7 @@ Public Class SentDesgloseBilleteTests
         Assert.Equal("CIEN MIL", linea("Desbillete"))
         Assert.Equal(0, CInt(linea("Cantidad")))
         linea("Cantidad") = 3
-        Assert.True(SinEsperar(Function() desgloses.Insertar("1103-01", "1103", 1, 1, lineas, "1", "1101", "BANCO DESGLOSE", "GUARANIES", "300.000")))
+        Assert.True(desgloses.Insertar("1103-01", "1103", 1, 1, lineas, "1", "1101", "BANCO DESGLOSE", "GUARANIES", "300.000"))
         Dim codigo = f.ExecuteScalar("SELECT CODDESGLOSE FROM DESGLOSEBILLETE WHERE NUMDESGLOSE = '1101'")
         Assert.Single(desgloses.DsRecorrerCodigo(1).Tables(0).Select("coddesglose = " & codigo))
         Dim fila = desgloses.DsRecorrerDescripcion(codigo, 1).Tables(0).Rows(0)
@@ -30,13 +31,12 @@ Public Class SentDesgloseBilleteTests
         Assert.Equal("BANCO DESGLOSE", fila("DESBANCO"))
         ' A line left with no quantity fails the change, which leaves the slip as it was.
         linea("Cantidad") = DBNull.Value
-        Dim cerrados As Integer
-        Assert.False(SinEsperar(Function() desgloses.Modificar("1103-01", "1103", 1, 1, lineas, "1", "1101", codigo, "BANCO DESGLOSE", "GUARANIES", "0"), cerrados))
-        Assert.Equal(1, cerrados)
+        Assert.False(desgloses.Modificar("1103-01", "1103", 1, 1, lineas, "1", "1101", codigo, "BANCO DESGLOSE", "GUARANIES", "0"))
+        Assert.Single(Mensajes)
         Assert.Equal("3", f.ExecuteScalar("SELECT CANTIDAD FROM DESGLOSEBILLETEDET WHERE CODDESGLOSE = " & codigo))
         linea("Cantidad") = 1
         lineas.Select("CODBILLETE = " & cincuenta)(0)("Cantidad") = 2
-        Assert.True(SinEsperar(Function() desgloses.Modificar("1103-01", "1103", 1, 1, lineas, "1", "1101", codigo, "BANCO DESGLOSE", "GUARANIES", "200.000")))
+        Assert.True(desgloses.Modificar("1103-01", "1103", 1, 1, lineas, "1", "1101", codigo, "BANCO DESGLOSE", "GUARANIES", "200.000"))
         Dim guardadas As New DataTable
         guardadas.Load(desgloses.drDesgloseBillete(codigo))
         Dim total = 0D

@@ -3,6 +3,7 @@ Imports Xunit
 ' SentTipoCheque.SentTipoCheque as the TipoCheque form calls it: code, description and the
 ' default flag as the text boxes hold them ("1" or "0"); the key as TextBox1's text.
 Public Class SentTipoChequeTests
+    Inherits CierraMensajes
     Private ReadOnly f As New Funcion.Funcion
     Private ReadOnly tipos As New SentTipoCheque.SentTipoCheque
 
@@ -15,9 +16,8 @@ Public Class SentTipoChequeTests
         Assert.NotEqual(0, codigo)
         Assert.Single(tipos.DsRecorrerCodigo(1).Tables(0).Select("codtipocheque = " & codigo))
         ' So does a change that it refuses, once its message is closed.
-        Dim cerrados As Integer
-        Assert.False(SinEsperar(Function() tipos.Modificar("1101", New String("X"c, 61), "0", 1, 1), cerrados))
-        Assert.Equal(1, cerrados)
+        Assert.False(tipos.Modificar("1101", New String("X"c, 61), "0", 1, 1))
+        Assert.Single(Mensajes)
         Assert.True(tipos.Modificar("1101", "CHEQUE DIFERIDO", "0", 1, 1))
         Dim fila = tipos.DsRecorrerDescripcion(Val(CStr(codigo)), 1).Tables(0).Rows(0)
         Assert.Equal("1101", fila("numtipocheque"))
