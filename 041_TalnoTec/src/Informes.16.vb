@@ -421,8 +421,8 @@ Partial Public Class Informes
 
         sql = " SELECT RTRIM(CB.NUMCUENTA) AS NUMCUENTA, " & _
                         "rtrim(TC.DESTIPOCUENTA) AS DESTIPOCUENTA, " & _
-                        "isnull(rtrim(cast((SELECT RTRIM(PLA.NUMPLANCUENTA) AS NumPlanCuenta FROM PLANCUENTAS PLA WHERE cb.Codplancuenta = PLA.CODPLANCUENTA AND PLA.CODEMPRESA = 3) as varchar(40))),'') AS NUMPLANCUENTA, " & _
-                        "isnull(rtrim(cast((SELECT RTRIM(PLA.DESPLANCUENTA) AS DesPlanCuenta FROM PLANCUENTAS PLA WHERE cb.Codplancuenta = PLA.CODPLANCUENTA AND PLA.CODEMPRESA = 3) as varchar(40))),'') AS DESPLANCUENTA, " & _
+                        "isnull(rtrim(cast((SELECT RTRIM(PLA.NUMPLANCUENTA) AS NumPlanCuenta FROM PLANCUENTAS PLA WHERE cb.Codplancuenta = PLA.CODPLANCUENTA AND PLA.CODEMPRESA = " & EmpCodigo & ") as varchar(40))),'') AS NUMPLANCUENTA, " & _
+                        "isnull(rtrim(cast((SELECT RTRIM(PLA.DESPLANCUENTA) AS DesPlanCuenta FROM PLANCUENTAS PLA WHERE cb.Codplancuenta = PLA.CODPLANCUENTA AND PLA.CODEMPRESA = " & EmpCodigo & ") as varchar(40))),'') AS DESPLANCUENTA, " & _
                         "rtrim(M.DESMONEDA) AS DESMONEDA, " & _
                         "rtrim(B.DESBANCO) AS DESBANCO, " & _
                         "rtrim(U.DESUSUARIO) AS DESUSUARIO, " & _
