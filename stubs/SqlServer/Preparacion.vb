@@ -135,6 +135,21 @@ BEGIN
   END IF;
 END $$;
 
+-- A date compared with a string expression (FECHA BETWEEN @f1 AND ' ' + @f2): the string is
+-- converted to a date, as SQL Server does.
+DO $$
+DECLARE p text[];
+BEGIN
+  FOREACH p SLICE 1 IN ARRAY ARRAY[['=', 'eq'], ['<>', 'ne'], ['<', 'lt'], ['<=', 'le'], ['>', 'gt'], ['>=', 'ge']] LOOP
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a timestamp, b text) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT a %s b::timestamp $f$', p[2], p[1]);
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a text, b timestamp) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT a::timestamp %s b $f$', p[2], p[1]);
+    IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = p[1] AND oprleft = 'timestamp'::regtype AND oprright = 'text'::regtype) THEN
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = timestamp, RIGHTARG = text, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = text, RIGHTARG = timestamp, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
+    END IF;
+  END LOOP;
+END $$;
+
 -- Strings are stored into number, date and BIT columns, as SQL Server converts them on assignment.
 DO $$
 DECLARE o text; d text;
