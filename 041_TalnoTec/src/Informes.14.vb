@@ -310,4 +310,58 @@ Partial Public Class Informes
         Return DS
     End Function
 
+
+    ''' <summary>
+    ''' The lines of the imported bank statements that the automatic reconciliation left unmatched
+    ''' (IMPORTARDATOSDETALLE.REALIZADO null), moved up to FechaHasta (dd/mm/yyyy), for
+    ''' ExportarDatosPlanilla's sheet. condicion is the form's filter on the statement (alias I).
+    ''' Detalle: Campo1 voucher number, Campo2 bank and account, Campo3 the sort key (date and
+    ''' line), Campo5 movement type, Campo6 why it is unmatched, Campo7 date, Numero1 credit, Numero2
+    ''' debit. The schema is the program's DsBalance.xsd, as no path is given.
+    ''' </summary>
+    Public Function infRangoNOCONCILIADOSEXPORTAR(ByVal condicion As String, ByVal FechaHasta As String) As DataSet
+        Dim ds As New DataSet
+        ds.ReadXml(New Funcion.Sistema().AppPath() & "\DsBalance.xsd")
+        ' A line with a debit is matched by a cheque with its number, one with a credit by a
+        ' deposit: when such a movement exists, the amounts or its state differ.
+        sql = " SELECT RTRIM(ID.COMPROBANTENRO) AS COMPROBANTENRO, ID.FECHA_MOV, ID.LINEANUMERO, " & _
+              " RTRIM(B.DESBANCO) + ' - ' + RTRIM(I.NUMCUENTA) AS CUENTA, RTRIM(ID.TIPO_MOV) AS TIPO_MOV, " & _
+              " ISNULL(ID.IMPORTEC, 0) AS IMPORTEC, ISNULL(ID.IMPORTED, 0) AS IMPORTED, " & _
+              " CASE WHEN EXISTS (SELECT D.CODDEBITO FROM DEBITOS D WHERE ISNULL(ID.IMPORTED, 0) > 0 AND D.CODBANCO = I.CODBANCO " & _
+              "                   AND D.NUMCUENTA = I.NUMCUENTA AND CAST(D.NUMBOLETA AS VARCHAR(18)) = RTRIM(ID.COMPROBANTENRO)) " & _
+              "        OR EXISTS (SELECT C.CODCREDITO FROM CREDITOS C WHERE ISNULL(ID.IMPORTEC, 0) > 0 AND C.CODBANCO = I.CODBANCO " & _
+              "                   AND C.NUMCUENTA = I.NUMCUENTA AND CAST(C.NUMDEPOSITO AS VARCHAR(18)) = RTRIM(ID.COMPROBANTENRO)) " & _
+              "      THEN 'NO COINCIDE CON EL MOVIMIENTO REGISTRADO' ELSE 'SIN MOVIMIENTO REGISTRADO' END AS MOTIVO " & _
+              " FROM IMPORTARDATOS I, IMPORTARDATOSDETALLE ID, BANCO B " & _
+              " WHERE ID.CODOPERACION = I.CODOPERACION AND B.CODBANCO = I.CODBANCO AND ID.REALIZADO IS NULL " & _
+              " AND ID.FECHA_MOV < DATEADD(DAY, 1, CONVERT(DATETIME, @FechaHasta, 103)) " & condicion & _
+              " ORDER BY ID.FECHA_MOV, ID.LINEANUMERO "
+        cnn = ser.Abrir()
+        Try
+            cmd = New SqlCommand(sql, cnn)
+            cmd.Parameters.AddWithValue("@FechaHasta", If(FechaHasta, ""))
+            dar = cmd.ExecuteReader
+            Dim dr As DataRow
+            While dar.Read
+                dr = ds.Tables("Detalle").NewRow
+                dr("Campo1") = dar("COMPROBANTENRO")
+                dr("Campo2") = dar("CUENTA")
+                dr("Campo3") = CDate(dar("FECHA_MOV")).ToString("yyyyMMdd") & CLng(dar("LINEANUMERO")).ToString("00000")
+                dr("Campo5") = dar("TIPO_MOV")
+                dr("Campo6") = dar("MOTIVO")
+                dr("Campo7") = CDate(dar("FECHA_MOV")).ToString("dd/MM/yyyy")
+                dr("Numero1") = dar("IMPORTEC")
+                dr("Numero2") = dar("IMPORTED")
+                ds.Tables("Detalle").Rows.Add(dr)
+            End While
+            dr = ds.Tables("Cabecera").NewRow
+            dr("Numero1") = ds.Tables("Detalle").Rows.Count
+            dr("Campo15") = FechaHasta
+            ds.Tables("Cabecera").Rows.Add(dr)
+        Finally
+            If dar IsNot Nothing Then dar.Close()
+            ser.Cerrar(cnn)
+        End Try
+        Return ds
+    End Function
 End Class

@@ -171,6 +171,43 @@ Partial Public Class Informes
 
         Return Ins
     End Function
+    ''' <summary>
+    ''' The bank book of RangoIngEgreso: InfLibroBancosMoneda over the account Cuenta of bank Banco
+    ''' and, when the form gives a second bank (Banco2, its CODBANCO) and account, over that one too.
+    ''' The second account's rows follow the first's, each account with its own opening row (Campo11
+    ''' "0", which here carries its account and bank) and its own running balance. The header adds
+    ''' the second bank, account and account name in Campo9 to Campo11.
+    ''' </summary>
+    Public Function InfRangoIngEgreso(ByVal Direccion As String, ByVal EmpCodigo As Long, ByVal EmpDescripcion As String, ByVal SucCodigo As Long, ByVal SucDescripcion As String, ByVal Banco As String, ByVal NumBanco As String, ByVal DesBanco As String, ByVal Cuenta As String, ByVal RangoFecha1 As String, ByVal RangoFecha2 As String, ByVal candecimales As Integer, ByVal CodMoneda As Long, ByVal cotizacion As String, ByVal desMoneda As String, ByVal desCuenta As String, _
+                                      ByVal Banco2 As Long, ByVal Cuenta2 As String, ByVal DesBanco2 As String, ByVal desCuenta2 As String) As DataSet
+        Dim Ins As DataSet = InfLibroBancosMoneda(Direccion, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, Banco, NumBanco, DesBanco, Cuenta, RangoFecha1, RangoFecha2, candecimales, CodMoneda, cotizacion, desMoneda, desCuenta)
+        MarcarApertura(Ins.Tables("Detalle"), Banco, Cuenta, DesBanco)
+        If Banco2 = 0 OrElse Trim(Cuenta2) = "" Then
+            Return Ins
+        End If
+        Dim Ins2 As DataSet = InfLibroBancosMoneda(Direccion, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, CStr(Banco2), "", DesBanco2, Cuenta2, RangoFecha1, RangoFecha2, candecimales, CodMoneda, cotizacion, desMoneda, desCuenta2)
+        MarcarApertura(Ins2.Tables("Detalle"), CStr(Banco2), Cuenta2, DesBanco2)
+        For Each fila As DataRow In Ins2.Tables("Detalle").Rows
+            Ins.Tables("Detalle").ImportRow(fila)
+        Next
+        For Each cab As DataRow In Ins.Tables("Cabecera").Rows
+            cab("Numero1") = Ins.Tables("Detalle").Rows.Count
+            cab("Campo9") = DesBanco2
+            cab("Campo10") = Cuenta2
+            cab("Campo11") = desCuenta2
+        Next
+        Return Ins
+    End Function
+
+    ' InfLibroBancosMoneda's opening row has no account of its own; with two accounts in one book
+    ' it gets the one it opens.
+    Private Sub MarcarApertura(ByVal detalle As DataTable, ByVal Banco As String, ByVal Cuenta As String, ByVal DesBanco As String)
+        For Each fila As DataRow In detalle.Select("Campo11 = '0'")
+            fila("Campo7") = Cuenta
+            fila("Campo8") = Banco
+            fila("Campo10") = DesBanco
+        Next
+    End Sub
     Public Function InfDesglose(ByVal Direccion As String, ByVal EmpCodigo As Long, ByVal EmpDescripcion As String, ByVal SucCodigo As Long, ByVal SucDescripcion As String, ByVal CodDesglose As String) As DataSet
         Dim Ins As New System.Data.DataSet
         Ins.ReadXml(Direccion)
