@@ -101,6 +101,143 @@ Partial Public Class Informes
 
     End Function
 
+    ''' <summary>
+    ''' Deposits by collector (ResumenDepositosRealizadosRecaudador): like
+    ''' InfResumenDepositosRealizados, one row per bank, currency, account, date and collector, where
+    ''' the collector (TC, USUARIOCAUDALES) is the user who recorded the deposit and CC is the cash
+    ''' closing that user made on the deposit's day, if any. condiciones is the form's filter on
+    ''' these aliases (C.CODBANCO, C.NUMCUENTA, TC.NUMUSUARIOCAUDALES, CR.FECHA, CC.NUMCIERRE).
+    ''' Detalle: Campo1 bank, Campo2 account, Campo3 currency, Campo4 date, Campo5 and Campo6 the
+    ''' collector, Numero1 cheques, Numero2 cash, Numero3 their sum in the report's currency (codMoneda;
+    ''' another currency is divided by cotizacion), Numero4 their sum, Numero5 the closing number.
+    ''' </summary>
+    Public Function InfResumenDepositosRealizadosRecaudador(ByVal Direccion As String, ByVal EmpCodigo As Long, ByVal UsuCodigo As Long, ByVal EmpDescripcion As String, ByVal SucCodigo As Long, ByVal SucDescripcion As String, _
+                                                            ByVal Banco As String, ByVal DesdeRecaudador As String, ByVal HastaRecaudador As String, ByVal RangoFecha1 As String, ByVal RangoFecha2 As String, ByVal cotizacion As String, ByVal codMoneda As Long, ByVal nummoneda As String, ByVal desmoneda As String, ByVal candecimales As Integer, ByVal condiciones As String, ByVal desRecaudador1 As String, ByVal desRecaudador2 As String) As DataSet
+        Dim ds As New DataSet
+        ds.ReadXml(Direccion)
+        sql = " SELECT MAX(RTRIM(B.DESBANCO)) AS DESBANCO, MAX(C.CODMONEDA) AS CODMONEDA, MAX(RTRIM(M.NUMMONEDA)) AS NUMMONEDA, " & _
+              " RTRIM(C.NUMCUENTA) AS NUMCUENTA, CONVERT(VARCHAR(10), CR.FECHA, 103) AS FECHA, " & _
+              " RTRIM(TC.NUMUSUARIOCAUDALES) AS NUMUSUARIOCAUDALES, MAX(RTRIM(TC.DESUSUARIOCAUDALES)) AS DESUSUARIOCAUDALES, " & _
+              " SUM(ISNULL(CR.IMPORTE, 0)) AS IMPORTE, SUM(ISNULL(CR.EFECTIVO, 0)) AS EFECTIVO, " & _
+              " SUM(ISNULL(CR.IMPORTE * CR.COTIZACION1, 0)) AS IMPORTEINFORME, SUM(ISNULL(CR.EFECTIVO * CR.COTIZACION1, 0)) AS EFECTIVOINFORME, " & _
+              " MAX(CC.NUMCIERRE) AS NUMCIERRE " & _
+              DepositosPorRecaudador(condiciones) & _
+              " GROUP BY C.CODBANCO, C.CODMONEDA, C.NUMCUENTA, CR.FECHA, TC.NUMUSUARIOCAUDALES " & _
+              " ORDER BY C.CODBANCO, C.CODMONEDA, C.NUMCUENTA, CR.FECHA, TC.NUMUSUARIOCAUDALES "
+        cnn = ser.Abrir()
+        Try
+            cmd = New SqlCommand(sql, cnn)
+            cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
+            dar = cmd.ExecuteReader
+            Dim row As DataRow
+            While dar.Read
+                row = ds.Tables("Detalle").NewRow
+                row.Item("Campo1") = dar.Item("DESBANCO")
+                row.Item("Campo2") = dar.Item("NUMCUENTA")
+                row.Item("Campo3") = dar.Item("NUMMONEDA")
+                row.Item("Campo4") = dar.Item("FECHA")
+                row.Item("Campo5") = dar.Item("NUMUSUARIOCAUDALES")
+                row.Item("Campo6") = dar.Item("DESUSUARIOCAUDALES")
+                LlenarImportesDeposito(row, codMoneda, cotizacion, candecimales)
+                ds.Tables("Detalle").Rows.Add(row)
+            End While
+            row = ds.Tables("Cabecera").NewRow
+            CabeceraDepositosRecaudador(row, EmpDescripcion, ds.Tables("Detalle").Rows.Count, Banco, DesdeRecaudador, HastaRecaudador, RangoFecha1, RangoFecha2, nummoneda, desmoneda, desRecaudador1, desRecaudador2)
+            ds.Tables("Cabecera").Rows.Add(row)
+        Finally
+            If dar IsNot Nothing Then dar.Close()
+            ser.Cerrar(cnn)
+        End Try
+        Return ds
+    End Function
+
+    ''' <summary>
+    ''' The sheet of the same deposits ("Mostrar Planilla"): one row per deposit, by collector, bank,
+    ''' account, date and number. Detalle: Campo1 and Campo2 the collector, Campo3 bank, Campo4
+    ''' account, Campo5 date, Campo6 deposit number, Campo7 its detail, Campo8 currency, and the
+    ''' amounts as in InfResumenDepositosRealizadosRecaudador.
+    ''' </summary>
+    Public Function InfResumenDepositosRealizadosRecaudadorPlanilla(ByVal Direccion As String, ByVal EmpCodigo As Long, ByVal UsuCodigo As Long, ByVal EmpDescripcion As String, ByVal SucCodigo As Long, ByVal SucDescripcion As String, _
+                                                                    ByVal Banco As String, ByVal DesdeRecaudador As String, ByVal HastaRecaudador As String, ByVal RangoFecha1 As String, ByVal RangoFecha2 As String, ByVal cotizacion As String, ByVal codMoneda As Long, ByVal nummoneda As String, ByVal desmoneda As String, ByVal candecimales As Integer, ByVal condiciones As String, ByVal desRecaudador1 As String, ByVal desRecaudador2 As String) As DataSet
+        Dim ds As New DataSet
+        ds.ReadXml(Direccion)
+        sql = " SELECT RTRIM(TC.NUMUSUARIOCAUDALES) AS NUMUSUARIOCAUDALES, RTRIM(TC.DESUSUARIOCAUDALES) AS DESUSUARIOCAUDALES, " & _
+              " RTRIM(B.DESBANCO) AS DESBANCO, RTRIM(C.NUMCUENTA) AS NUMCUENTA, CONVERT(VARCHAR(10), CR.FECHA, 103) AS FECHA, " & _
+              " CR.NUMDEPOSITO, RTRIM(CR.DETALLE) AS DETALLE, C.CODMONEDA, RTRIM(M.NUMMONEDA) AS NUMMONEDA, " & _
+              " ISNULL(CR.IMPORTE, 0) AS IMPORTE, ISNULL(CR.EFECTIVO, 0) AS EFECTIVO, " & _
+              " ISNULL(CR.IMPORTE * CR.COTIZACION1, 0) AS IMPORTEINFORME, ISNULL(CR.EFECTIVO * CR.COTIZACION1, 0) AS EFECTIVOINFORME, " & _
+              " CC.NUMCIERRE " & _
+              DepositosPorRecaudador(condiciones) & _
+              " ORDER BY TC.NUMUSUARIOCAUDALES, C.CODBANCO, C.NUMCUENTA, CR.FECHA, CR.NUMDEPOSITO "
+        cnn = ser.Abrir()
+        Try
+            cmd = New SqlCommand(sql, cnn)
+            cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
+            dar = cmd.ExecuteReader
+            Dim row As DataRow
+            While dar.Read
+                row = ds.Tables("Detalle").NewRow
+                row.Item("Campo1") = dar.Item("NUMUSUARIOCAUDALES")
+                row.Item("Campo2") = dar.Item("DESUSUARIOCAUDALES")
+                row.Item("Campo3") = dar.Item("DESBANCO")
+                row.Item("Campo4") = dar.Item("NUMCUENTA")
+                row.Item("Campo5") = dar.Item("FECHA")
+                row.Item("Campo6") = dar.Item("NUMDEPOSITO")
+                row.Item("Campo7") = dar.Item("DETALLE")
+                row.Item("Campo8") = dar.Item("NUMMONEDA")
+                LlenarImportesDeposito(row, codMoneda, cotizacion, candecimales)
+                ds.Tables("Detalle").Rows.Add(row)
+            End While
+            row = ds.Tables("Cabecera").NewRow
+            CabeceraDepositosRecaudador(row, EmpDescripcion, ds.Tables("Detalle").Rows.Count, Banco, DesdeRecaudador, HastaRecaudador, RangoFecha1, RangoFecha2, nummoneda, desmoneda, desRecaudador1, desRecaudador2)
+            ds.Tables("Cabecera").Rows.Add(row)
+        Finally
+            If dar IsNot Nothing Then dar.Close()
+            ser.Cerrar(cnn)
+        End Try
+        Return ds
+    End Function
+
+    ' The deposits of the company (@EmpCodigo) into its accounts, with their collector and the
+    ' collector's closing of that day (one per user and day, the last), filtered by condiciones.
+    Private Function DepositosPorRecaudador(ByVal condiciones As String) As String
+        Return " FROM CUENTABANCARIA C, BANCO B, MONEDA M, USUARIOCAUDALES TC, CREDITOS CR " & _
+               " LEFT JOIN (SELECT CODEMPRESA, CODUSUARIO, FECCIERRE, MAX(NUMCIERRE) AS NUMCIERRE FROM CAJACIERRE " & _
+               "            GROUP BY CODEMPRESA, CODUSUARIO, FECCIERRE) CC " & _
+               "   ON CC.CODEMPRESA = CR.CODEMPRESA AND CC.CODUSUARIO = CR.CODUSUARIO AND CC.FECCIERRE = CR.FECHA " & _
+               " WHERE CR.CODEMPRESA = @EmpCodigo AND C.CODEMPRESA = CR.CODEMPRESA AND C.NUMCUENTA = CR.NUMCUENTA " & _
+               " AND C.CODBANCO = CR.CODBANCO AND B.CODBANCO = C.CODBANCO AND M.CODMONEDA = C.CODMONEDA " & _
+               " AND TC.CODEMPRESA = CR.CODEMPRESA AND TC.CODUSUARIOCAUDALES = CR.CODUSUARIO " & condiciones & " "
+    End Function
+
+    ' Numero1 cheques, Numero2 cash, Numero3 both in the report's currency, Numero4 both, Numero5
+    ' the closing, from the current row of dar.
+    Private Sub LlenarImportesDeposito(ByVal row As DataRow, ByVal codMoneda As Long, ByVal cotizacion As String, ByVal candecimales As Integer)
+        row.Item("Numero1") = dar.Item("IMPORTE")
+        row.Item("Numero2") = dar.Item("EFECTIVO")
+        row.Item("Numero4") = dar.Item("EFECTIVO") + dar.Item("IMPORTE")
+        If codMoneda = dar.Item("CODMONEDA") Then
+            row.Item("Numero3") = Math.Round(dar.Item("EFECTIVO") + dar.Item("IMPORTE"), candecimales)
+        Else
+            row.Item("Numero3") = Math.Round((dar.Item("EFECTIVOINFORME") / cotizacion) + (dar.Item("IMPORTEINFORME") / cotizacion), candecimales)
+        End If
+        row.Item("Numero5") = dar.Item("NUMCIERRE")
+    End Sub
+
+    ' As InfResumenDepositosRealizados's header, with the collector range in place of the types.
+    Private Sub CabeceraDepositosRecaudador(ByVal row As DataRow, ByVal EmpDescripcion As String, ByVal filas As Integer, ByVal Banco As String, ByVal DesdeRecaudador As String, ByVal HastaRecaudador As String, ByVal RangoFecha1 As String, ByVal RangoFecha2 As String, ByVal nummoneda As String, ByVal desmoneda As String, ByVal desRecaudador1 As String, ByVal desRecaudador2 As String)
+        row.Item("Campo1") = EmpDescripcion
+        row.Item("Numero1") = filas
+        row.Item("Campo14") = RangoFecha1
+        row.Item("Campo15") = RangoFecha2
+        row.Item("Campo6") = DesdeRecaudador
+        row.Item("Campo7") = desRecaudador1
+        row.Item("Campo8") = HastaRecaudador
+        row.Item("Campo9") = desRecaudador2
+        row.Item("Campo5") = desmoneda
+        row.Item("Campo11") = nummoneda
+        row.Item("Campo13") = Banco
+    End Sub
     Public Function InfDepositosFechaVenta(ByVal Direccion As String, ByVal EmpCodigo As Long, ByVal EmpDescripcion As String, ByVal SucCodigo As Long, ByVal SucDescripcion As String, _
                                             ByVal DesdeTipo As String, ByVal RangoFecha1 As String, ByVal RangoFecha2 As String, ByVal cotizacion As String, ByVal codMoneda As Long, ByVal nummoneda As String, ByVal desmoneda As String, ByVal candecimales As Integer, ByVal condiciones As String, ByVal descuenta1 As String) As DataSet
         Dim numBanco As String
