@@ -481,6 +481,7 @@ Partial Public Class Informes
                     End If
                 End While
 
+                If SaltoPie = 1 Then
                 row = ds.Tables("Detalle").NewRow
                 Salto = 0
 
@@ -512,6 +513,7 @@ Partial Public Class Informes
 
                 ds.Tables("Detalle").Rows.Add(row)
                 i = i + 1
+                End If
 
                 row = ds.Tables("Cabecera").NewRow
 
