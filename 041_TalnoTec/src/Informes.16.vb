@@ -512,7 +512,7 @@ Partial Public Class Informes
                 "VD.CANTIDADVENTA*VD.PRECIOVENTANETO AS TOTALNETO, " & _
                 "V.TOTALDESCUENTO AS MONTODESCUENTO " & _
                 "FROM PRODUCTOS P, SUCURSAL S, TIPOCOMPROBANTE T, CLIENTES CL, VENTAS V, VENTASDETALLE VD " & _
-                "WHERE P.CODEMPRESA = 1 AND " & _
+                "WHERE P.CODEMPRESA = " & EmpCodigo & " AND " & _
                 "V.CODSUCURSAL = S.CODSUCURSAL AND " & _
                 "V.CODCOMPROBANTE = T.CODCOMPROBANTE AND " & _
                 "V.CODCLIENTE = CL.CODCLIENTE AND " & _
