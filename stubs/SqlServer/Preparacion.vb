@@ -147,6 +147,14 @@ BEGIN
       EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = timestamp, RIGHTARG = text, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
       EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = text, RIGHTARG = timestamp, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
     END IF;
+    -- Likewise a string column compared with a number (NUMCOMPRA BETWEEN 10 AND 20): the string is
+    -- converted to the number.
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.numero_%s(a text, b numeric) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT a::numeric %s b $f$', p[2], p[1]);
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.numero_%s(a numeric, b text) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT a %s b::numeric $f$', p[2], p[1]);
+    IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = p[1] AND oprleft = 'text'::regtype AND oprright = 'numeric'::regtype) THEN
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = text, RIGHTARG = numeric, FUNCTION = tsql.numero_%s)', p[1], p[2]);
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = numeric, RIGHTARG = text, FUNCTION = tsql.numero_%s)', p[1], p[2]);
+    END IF;
   END LOOP;
 END $$;
 
