@@ -47,6 +47,8 @@ CREATE OR REPLACE FUNCTION tsql.isnull(a integer, b integer) RETURNS integer LAN
 CREATE OR REPLACE FUNCTION tsql.isnull(a smallint, b smallint) RETURNS smallint LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a double precision, b double precision) RETURNS double precision LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a timestamp, b timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
+-- ISNULL(date, '') : an empty string is SQL Server's first date, 1900-01-01.
+CREATE OR REPLACE FUNCTION tsql.isnull(a timestamp, b text) RETURNS timestamp LANGUAGE sql STABLE AS $$ SELECT coalesce(a, CASE WHEN trim(b) = '' THEN '1900-01-01'::timestamp ELSE b::timestamp END) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a boolean, b boolean) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a boolean, b integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b <> 0) $$;
 
