@@ -311,9 +311,9 @@ Partial Public Class Informes
                     FilaS("Numero6") = fecha.Year
 
                     ' Numero7 and Numero8 carry the years of the current and prior period ends.
-                    fecha = Date.Parse(Hasta1)
+                    fecha = Date.Parse(Hasta1.Trim("'"c))
                     FilaS("Numero7") = fecha.Year
-                    fecha = Date.Parse(Hasta2)
+                    fecha = Date.Parse(Hasta2.Trim("'"c))
                     FilaS("Numero8") = fecha.Year
 
                     ds.Tables("Cabecera").Rows.Add(FilaS)
@@ -365,6 +365,7 @@ Partial Public Class Informes
 
             comparacuenta = ""
 
+            dar2 = sentAdecuacion.DetAdecuacion2(CodAdecuacion, linea2, ColAdecuacion)
             While dar2.Read
 
                 Linea = ""
