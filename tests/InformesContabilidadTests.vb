@@ -431,9 +431,11 @@ Public Class InformesContabilidadTests
         Ejecutar("INSERT INTO PRESUPUESTO (CODPRESUPUESTO, CODANHO, MES1, MES2, MES3, MES4, MES5, MES6, MES7, MES8, MES9, MES10, MES11, MES12) " &
                  "VALUES (1511, 2026, 400000, 400000, 400000, 400000, 400000, 400000, 400000, 400000, 400000, 400000, 400000, 400000) " &
                  "INSERT INTO PRESUPUESTO (CODPRESUPUESTO, CODANHO, MES1, MES2, MES3, MES4, MES5, MES6, MES7, MES8, MES9, MES10, MES11, MES12) " &
-                 "VALUES (1514, 2026, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000)")
+                 "VALUES (1514, 2026, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000, 150000) " &
+                 "INSERT INTO ASIENTOS (CODASIENTO, NUMASIENTO, FECHAASIENTO, ELIMINADO, MARCACIERRE, CODEMPRESA) VALUES (1503, '4', '05/05/2026', 0, 0, 95) " &
+                 "INSERT INTO DETASIENTO (CODASIENTO, CODDETASIENTO, CODPLANCUENTA, COMENTARIO, IMPORTED, IMPORTEH) VALUES (1503, 1, 1511, 'VENTA DE MAYO', 0, 300000)")
         Try
-            ' March against its budget and the year's.
+            ' March against its budget and the year's; a sale of May is not yet executed.
             Dim ds = informes.InfEjecucion(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL", "01/01/2026", "31/12/2026", 3, 3, "4", "5", "Marzo", "Marzo")
             Dim filas = Detalle(ds)
             Assert.Equal(2, filas.Length)
@@ -449,7 +451,7 @@ Public Class InformesContabilidadTests
             Assert.Equal("01/01/2026", cab("Campo4"))
             Assert.Equal(2D, CDec(cab("Numero1")))
         Finally
-            Ejecutar("DELETE FROM PRESUPUESTO WHERE CODPRESUPUESTO IN (1511, 1514)")
+            Ejecutar("DELETE FROM PRESUPUESTO WHERE CODPRESUPUESTO IN (1511, 1514) DELETE FROM DETASIENTO WHERE CODASIENTO = 1503")
             Borrar()
         End Try
     End Sub

@@ -266,7 +266,7 @@ Partial Public Class Informes
                         fhaber += dar("haber")
                     End If
 
-                    If dar("mesmovi") <= ames Then
+                    If dar("mesmovi") > 0 And dar("mesmovi") <= ames Then
                         idebe += dar("debe")
                         ihaber += dar("haber")
                     End If
