@@ -47,6 +47,8 @@ CREATE OR REPLACE FUNCTION tsql.isnull(a integer, b integer) RETURNS integer LAN
 CREATE OR REPLACE FUNCTION tsql.isnull(a smallint, b smallint) RETURNS smallint LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a double precision, b double precision) RETURNS double precision LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a timestamp, b timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
+-- ISNULL(date, '') : an empty string is SQL Server's first date, 1900-01-01.
+CREATE OR REPLACE FUNCTION tsql.isnull(a timestamp, b text) RETURNS timestamp LANGUAGE sql STABLE AS $$ SELECT coalesce(a, CASE WHEN trim(b) = '' THEN '1900-01-01'::timestamp ELSE b::timestamp END) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a boolean, b boolean) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b) $$;
 CREATE OR REPLACE FUNCTION tsql.isnull(a boolean, b integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b <> 0) $$;
 
@@ -133,6 +135,29 @@ BEGIN
     CREATE OPERATOR tsql.= (LEFTARG = integer, RIGHTARG = boolean, FUNCTION = tsql.bit_eq);
     CREATE OPERATOR tsql.<> (LEFTARG = integer, RIGHTARG = boolean, FUNCTION = tsql.bit_ne);
   END IF;
+END $$;
+
+-- A date compared with a string expression (FECHA BETWEEN @f1 AND ' ' + @f2): the string is
+-- converted to a date, as SQL Server does.
+DO $$
+DECLARE p text[];
+BEGIN
+  FOREACH p SLICE 1 IN ARRAY ARRAY[['=', 'eq'], ['<>', 'ne'], ['<', 'lt'], ['<=', 'le'], ['>', 'gt'], ['>=', 'ge']] LOOP
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a timestamp, b text) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT a %s b::timestamp $f$', p[2], p[1]);
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a text, b timestamp) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT a::timestamp %s b $f$', p[2], p[1]);
+    IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = p[1] AND oprleft = 'timestamp'::regtype AND oprright = 'text'::regtype) THEN
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = timestamp, RIGHTARG = text, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = text, RIGHTARG = timestamp, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
+    END IF;
+    -- Likewise a string column compared with a number (NUMCOMPRA BETWEEN 10 AND 20): the string is
+    -- converted to the number.
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.numero_%s(a text, b numeric) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT a::numeric %s b $f$', p[2], p[1]);
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.numero_%s(a numeric, b text) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT a %s b::numeric $f$', p[2], p[1]);
+    IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = p[1] AND oprleft = 'text'::regtype AND oprright = 'numeric'::regtype) THEN
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = text, RIGHTARG = numeric, FUNCTION = tsql.numero_%s)', p[1], p[2]);
+      EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = numeric, RIGHTARG = text, FUNCTION = tsql.numero_%s)', p[1], p[2]);
+    END IF;
+  END LOOP;
 END $$;
 
 -- Strings are stored into number, date and BIT columns, as SQL Server converts them on assignment.
