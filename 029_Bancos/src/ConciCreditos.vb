@@ -713,7 +713,7 @@ Public Class ConciCreditos
         Label14.DataBindings.Add(New Binding("Text", DsMover, "Table.DESBANCO"))
         ' Keeps only the first 10 characters of the bound FECHA text, so anything after a
         ' 10-character date string, such as a time part, is dropped.
-        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Funcion.Cadenas.Truncar(TextBox4.Text, 10)
+        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Global.Funcion.Cadenas.Truncar(TextBox4.Text, 10)
 
         TextBox7.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMCEDULA"))
         TextBox9.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODBANCO"))
@@ -796,7 +796,7 @@ Public Class ConciCreditos
         TextBox3.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMDEPOSITO"))
         TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHA"))
         Label14.DataBindings.Add(New Binding("Text", DsMover, "Table.DESBANCO"))
-        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Funcion.Cadenas.Truncar(TextBox4.Text, 10)
+        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Global.Funcion.Cadenas.Truncar(TextBox4.Text, 10)
 
         TextBox7.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMCEDULA"))
         TextBox9.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODBANCO"))

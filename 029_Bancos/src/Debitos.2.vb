@@ -185,7 +185,7 @@ Partial Public Class debitos
             If oControl.GetType.Name = "TxtConta" Then
                 ' The account mask comes from FORMATOCUENTA, and the control is refreshed to
                 ' redraw with it.
-                CType(oControl, TxtConta.TxtConta).Mask = FORMATOCUENTA
+                CType(oControl, TextConta.TxtConta).Mask = FORMATOCUENTA
                 oControl.Refresh()
             End If
         Next

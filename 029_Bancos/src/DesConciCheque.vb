@@ -753,7 +753,7 @@ Public Class DesConciCheque
         TextBox3.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMBOLETA"))
         TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHA"))
         'Despliegue por medio de binding, los datos de un archivo de la tabla que es usado para ver la información
-        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Funcion.Cadenas.Truncar(TextBox4.Text, 10)
+        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Global.Funcion.Cadenas.Truncar(TextBox4.Text, 10)
         TxtMoneda1.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPORTE"))
         TextBox2.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODTIPODEBITO"))
         TextBox2.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMTIPODEBITO"))
@@ -849,7 +849,7 @@ Public Class DesConciCheque
 
         TextBox3.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMBOLETA"))
         TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHA"))
-        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Funcion.Cadenas.Truncar(TextBox4.Text, 10)
+        If TextBox4.Text.Trim.Length > 0 Then TextBox4.Text = Global.Funcion.Cadenas.Truncar(TextBox4.Text, 10)
         TxtMoneda1.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPORTE"))
         TextBox2.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODTIPODEBITO"))
         TextBox2.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMTIPODEBITO"))

@@ -683,7 +683,7 @@ Public Class DesconciliacionCreditos
             For item = 1 To dtDetalle.Rows.Count
                 ' After Exit For, item keeps the 1-based position of the match: a match on the
                 ' third row leaves item = 3 and selects row index 2.
-                cheque = Funcion.Cadenas.AllTrim(CStr(dtDetalle.Rows(item - 1).Item("numdeposito")))
+                cheque = Global.Funcion.Cadenas.AllTrim(CStr(dtDetalle.Rows(item - 1).Item("numdeposito")))
                 If cheque = TextBox4.Text Then
                     Encontro = 1
                     Exit For

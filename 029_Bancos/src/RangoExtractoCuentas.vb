@@ -197,7 +197,7 @@ Public Class RangoExtractoCuentas
     ''' attach Salir twice. Font sizes are the configured size plus a quarter point. For example,
     ''' TAMANO1 = "8" gives 8.25.
     ''' </summary>
-    Private Sub AsignarEventos(ByVal elControl As Windows.Forms.Control)
+    Private Sub AsignarEventos(ByVal elControl As System.Windows.Forms.Control)
 
         Dim funcion As New Funcion.Funcion
         Dim tamanoTextBox1 As Single = CDbl(TAMANO1) + 0.25
@@ -306,7 +306,7 @@ Public Class RangoExtractoCuentas
         BusquedaProducto.sentencia_where = " CODBANCO = " & TextBox1.Tag & " and CODEMPRESA = "
         BusquedaProducto.Text = "CUENTABANCARIA"
         BusquedaProducto.ShowDialog()
-        If BusquedaProducto.DialogResult = Windows.Forms.DialogResult.OK Then
+        If BusquedaProducto.DialogResult = System.Windows.Forms.DialogResult.OK Then
             Dim VarResultadoBusqueda As New Parametros
             VarResultadoBusqueda = BusquedaProducto.ResultadoBusqueda
 
@@ -328,7 +328,7 @@ Public Class RangoExtractoCuentas
         DescripcionBus = "Desbanco"
         NombretablaBus = "Banco"
         BusquedaProducto.ShowDialog()
-        If BusquedaProducto.DialogResult = Windows.Forms.DialogResult.OK Then
+        If BusquedaProducto.DialogResult = System.Windows.Forms.DialogResult.OK Then
             Dim VarResultadoBusqueda As New Parametros
             VarResultadoBusqueda = BusquedaProducto.ResultadoBusqueda
 

@@ -14,16 +14,16 @@ Partial Public Class debitos
         ' kept, and a zero TxtMoneda4 is filled from TxtMoneda8.
         If Me.cmdGrabar.Enabled Then
 
-            MonedaCotizaEn = Funcion.sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", Val(TextBox13.Text), Bancos.Principal.EmpCodigo)
+            MonedaCotizaEn = sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", Val(TextBox13.Text), Bancos.Principal.EmpCodigo)
             Dim MonInt As Long
-            MonInt = Funcion.sentFuncion.Validar_Tabla("CODMONEDA", "ORDENPAGO", "NROORDEN", Val(TextBox19.Text), Bancos.Principal.EmpCodigo)
+            MonInt = sentFuncion.Validar_Tabla("CODMONEDA", "ORDENPAGO", "NROORDEN", Val(TextBox19.Text), Bancos.Principal.EmpCodigo)
 
             Dim LMonedaPacto As String
 
-            LMonedaPacto = Funcion.sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", MonInt, Bancos.Principal.EmpCodigo)
+            LMonedaPacto = sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", MonInt, Bancos.Principal.EmpCodigo)
             ' Style 103 gives the order date as dd/mm/yyyy. Grabar later compares it with the
             ' debit date to set GrabaFecha.
-            TextBox16.Text = Funcion.sentFuncion.ExecuteScalar("SELECT CONVERT(VARCHAR,FECORDEN ,(103)) AS FECHA  FROM ORDENPAGO WHERE NROORDEN = " & Val(TextBox19.Text) & " ")
+            TextBox16.Text = sentFuncion.ExecuteScalar("SELECT CONVERT(VARCHAR,FECORDEN ,(103)) AS FECHA  FROM ORDENPAGO WHERE NROORDEN = " & Val(TextBox19.Text) & " ")
 
             ' TextBox13 holds the debit's currency and MonInt holds the currency of payment order
             ' TextBox19. Conversion is needed only when they differ.
@@ -34,14 +34,14 @@ Partial Public Class debitos
                     ' The debit is in "GS" and the order is in another currency, so the line
                     ' amount is multiplied by Cotización2. For example, 100 × 7000 = 700000,
                     ' rounded to candecimales places.
-                    Cotiza = System.Math.Round(CDec(Cotizacion) * CDec(Me.TxtMoneda3.Text), Bancos.debitos.candecimales)
+                    Cotiza = System.Math.Round(CDec(Cotizacion) * CDec(Me.TxtMoneda3.Text), Me.candecimales)
                     Me.TxtMoneda8.TextoSQL(Cotiza)
                 Else
                     Cotizacion = Me.TxtMoneda4.Text
                     ' Every other currency mismatch divides by Cotización1. For example, 700000 /
                     ' 7000 = 100. A zero Cotización1 makes the Decimal division throw, and empty
                     ' text fails in CDec.
-                    Cotiza = System.Math.Round(CDec(Cotizacion) / CDec(Me.TxtMoneda2.Text), Bancos.debitos.candecimales)
+                    Cotiza = System.Math.Round(CDec(Cotizacion) / CDec(Me.TxtMoneda2.Text), Me.candecimales)
                     Me.TxtMoneda8.TextoSQL(Cotiza)
 
                 End If
@@ -65,7 +65,7 @@ Partial Public Class debitos
             Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("NUMMONEDA") = Me.TextBox22.Text.Trim
             Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("IMPORTEPAGO") = Me.TxtMoneda4.Text
             Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("IMPORTE") = Me.TxtMoneda8.Text
-            Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("CODPROVEEDOR") = Funcion.sentFuncion.Validar_Tabla("CODPROVEEDOR", "PROVEEDOR", "NUMPROVEEDOR", Me.TextBox17.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo)
+            Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("CODPROVEEDOR") = sentFuncion.Validar_Tabla("CODPROVEEDOR", "PROVEEDOR", "NUMPROVEEDOR", Me.TextBox17.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo)
             Linea = 0
             EstadoDetalle = 0
         Else
@@ -83,7 +83,7 @@ Partial Public Class debitos
             Me.detordenpago.Rows(i - 1)("NUMMONEDA") = Me.TextBox22.Text.Trim
             Me.detordenpago.Rows(i - 1)("IMPORTEPAGO") = Me.TxtMoneda4.Text
             Me.detordenpago.Rows(i - 1)("IMPORTE") = Me.TxtMoneda8.Text
-            Me.detordenpago.Rows(i - 1)("CODPROVEEDOR") = Funcion.sentFuncion.Validar_Tabla("CODPROVEEDOR", "PROVEEDOR", "NUMPROVEEDOR", Me.TextBox17.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo)
+            Me.detordenpago.Rows(i - 1)("CODPROVEEDOR") = sentFuncion.Validar_Tabla("CODPROVEEDOR", "PROVEEDOR", "NUMPROVEEDOR", Me.TextBox17.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo)
 
 
         End If
@@ -329,7 +329,7 @@ Partial Public Class debitos
                 Mensaje("Movimiento ya fue Conciliado")
                 Exit Sub
             End If
-            If Funcion.sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", Me.TextBox1.Text.Replace("'", "''") + "'---", Bancos.Principal.EmpCodigo) <> 0 Then Mensaje("Nro. de Boleta ya paso a Contabilidad!!")
+            If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", Me.TextBox1.Text.Replace("'", "''") + "'---", Bancos.Principal.EmpCodigo) <> 0 Then Mensaje("Nro. de Boleta ya paso a Contabilidad!!")
 
             ' Bank, account, slip number, date and amounts are locked while modifying. Cancelar
             ' unlocks them again.
@@ -378,7 +378,7 @@ Partial Public Class debitos
 
         ' The caption decides between insert and update.
         If Me.cmdGrabar.Text = "&Grabar" Then
-            If sentDebitos.Insertar(Me.TextBox14.Tag, Me.TextBox5.Text, Me.TextBox3.Text, Me.TextBox2.Tag, Me.TextBox4.Text, TxtMoneda1.TxtMonedaBase, Me.TextBox7.Text, Me.TextBox8.Text, Me.TextBox9.Text, Me.TextBox10.Text, Me.TextBox11.Text, Me.TextBox12.Text, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo, Me.TextBox15.Tag, Me.TextBox16.Text, GrabaFecha, Me.detordenpago, Me.TextBox13.Text, Principal.SucCodigo, Val(Funcion.sentFuncion.Descripcion_Tabla("IMPRIMECHEQUE", "TIPODEBITO", "CODTIPODEBITO", Me.TextBox2.Tag, Bancos.Principal.EmpCodigo))) Then
+            If sentDebitos.Insertar(Me.TextBox14.Tag, Me.TextBox5.Text, Me.TextBox3.Text, Me.TextBox2.Tag, Me.TextBox4.Text, TxtMoneda1.TxtMonedaBase, Me.TextBox7.Text, Me.TextBox8.Text, Me.TextBox9.Text, Me.TextBox10.Text, Me.TextBox11.Text, Me.TextBox12.Text, TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo, Me.TextBox15.Tag, Me.TextBox16.Text, GrabaFecha, Me.detordenpago, Me.TextBox13.Text, Principal.SucCodigo, Val(sentFuncion.Descripcion_Tabla("IMPRIMECHEQUE", "TIPODEBITO", "CODTIPODEBITO", Me.TextBox2.Tag, Bancos.Principal.EmpCodigo))) Then
                 Mensaje("Registro guardado correctamente")
             Else
                 Mensaje("El registro no se ha guardado")
@@ -449,7 +449,7 @@ Partial Public Class debitos
         End If
         ' A cheque number already recorded in CHEQUEEMITIDO for this bank was used to pay a
         ' supplier, so the debit cannot be deleted.
-        If Funcion.sentFuncion.Validar_Tabla("NUMEROCHEQUE", "CHEQUEEMITIDO", "NUMEROCHEQUE", Me.TextBox3.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo & "  and CODBANCO = " & Val(Me.TextBox14.Tag) & "") <> 0 Then
+        If sentFuncion.Validar_Tabla("NUMEROCHEQUE", "CHEQUEEMITIDO", "NUMEROCHEQUE", Me.TextBox3.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo & "  and CODBANCO = " & Val(Me.TextBox14.Tag) & "") <> 0 Then
             Mensaje("Este Cheque fue utilizado para pagar a Proveedor, No se puede Eliminar")
             Exit Sub
         End If
@@ -461,7 +461,7 @@ Partial Public Class debitos
         ' Deletion runs only on an explicit Yes. Closing the dialog any other way leaves the
         ' record.
         If frm.DialogResult = Windows.Forms.DialogResult.Yes Then
-            If Bancos.sentDebitos.Eliminar(Val(Me.TextBox1.Text), Val(Me.TextBox15.Tag), TxtMoneda2.Text, TxtMoneda3.Text, TxtMoneda1.Text, Bancos.Principal.SucCodigo, Me.TextBox3.Text, Val(Me.TextBox2.Tag), RTrim(Me.TextBox12.Text), Val(Me.Label17.Tag), RTrim(Me.TextBox4.Text), RTrim(Me.TextBox16.Text), detordenpago, RTrim(Me.TextBox5.Text), Val(Me.TextBox14.Tag), Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo) Then
+            If sentDebitos.Eliminar(Val(Me.TextBox1.Text), Val(Me.TextBox15.Tag), TxtMoneda2.Text, TxtMoneda3.Text, TxtMoneda1.Text, Bancos.Principal.SucCodigo, Me.TextBox3.Text, Val(Me.TextBox2.Tag), RTrim(Me.TextBox12.Text), Val(Me.Label17.Tag), RTrim(Me.TextBox4.Text), RTrim(Me.TextBox16.Text), detordenpago, RTrim(Me.TextBox5.Text), Val(Me.TextBox14.Tag), Bancos.Principal.UsuCodigo, Bancos.Principal.EmpCodigo) Then
                 Limpiar()
                 CargarDatos = True
                 VerificarDatos()
@@ -585,7 +585,7 @@ Partial Public Class debitos
 
         ' The duplicate test covers the slip number within the same company, bank and account. It
         ' is skipped in modify mode so a record does not clash with itself.
-        If Funcion.sentFuncion.Validar_Tabla("CODDEBITO", "DEBITOS", "NUMBOLETA", Me.TextBox3.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo & "  and CODBANCO = " & Val(Me.TextBox14.Tag) & "" & "  and NUMCUENTA = '" & Me.TextBox5.Text.Replace("'", "''") & "'") <> 0 And cmdGrabar.Text <> "&Grabar Mod." Then
+        If sentFuncion.Validar_Tabla("CODDEBITO", "DEBITOS", "NUMBOLETA", Me.TextBox3.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo & "  and CODBANCO = " & Val(Me.TextBox14.Tag) & "" & "  and NUMCUENTA = '" & Me.TextBox5.Text.Replace("'", "''") & "'") <> 0 And cmdGrabar.Text <> "&Grabar Mod." Then
             Mensaje("Ya Comprobante ya Existe..")
             TextBox5.Focus()
             Return False

@@ -93,7 +93,7 @@ Partial Public Class debitos
         TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHA"))
 
 
-        If Me.TextBox4.Text.Trim.Length > 0 Then Me.TextBox4.Text = Funcion.Cadenas.Truncar(Me.TextBox4.Text, 10)
+        If Me.TextBox4.Text.Trim.Length > 0 Then Me.TextBox4.Text = Global.Funcion.Cadenas.Truncar(Me.TextBox4.Text, 10)
 
 
         TextBox2.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODTIPODEBITO"))
@@ -208,7 +208,7 @@ Partial Public Class debitos
         TextBox3.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMBOLETA"))
         TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHA"))
 
-        If Me.TextBox4.Text.Trim.Length > 0 Then Me.TextBox4.Text = Funcion.Cadenas.Truncar(Me.TextBox4.Text, 10)
+        If Me.TextBox4.Text.Trim.Length > 0 Then Me.TextBox4.Text = Global.Funcion.Cadenas.Truncar(Me.TextBox4.Text, 10)
 
         TxtMoneda1.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPORTE"))
 
