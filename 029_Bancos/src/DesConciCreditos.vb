@@ -186,18 +186,18 @@ Public Class DesConciCreditos
         Dim myXmlNode As System.Xml.XmlNode
         For Each myXmlNode In xmlDoc("configuration")("Usuario")
             If myXmlNode.Name = "add" Then
-                If myXmlNode.Attributes.GetNamedItem("key").Value = "Creditos" Then
+                If myXmlNode.Attributes.GetNamedItem("key").Value = "DesConciCreditos" Then
                     If Me.WindowState = FormWindowState.Maximized Then
                         myXmlNode.Attributes.GetNamedItem("value").Value = "1"
                     Else : myXmlNode.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                If myXmlNode.Attributes.GetNamedItem("key").Value = "CreditosColor1" Then
+                If myXmlNode.Attributes.GetNamedItem("key").Value = "DesConciCreditosColor1" Then
                     ' color1 and color2 are set only by ColorChanged, so they hold a value only if
                     ' a colour was changed while the form was open.
                     myXmlNode.Attributes.GetNamedItem("value").Value = color1
                 End If
-                If myXmlNode.Attributes.GetNamedItem("key").Value = "CreditosColor2" Then
+                If myXmlNode.Attributes.GetNamedItem("key").Value = "DesConciCreditosColor2" Then
                     myXmlNode.Attributes.GetNamedItem("value").Value = color2
                 End If
             End If

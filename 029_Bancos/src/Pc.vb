@@ -297,7 +297,7 @@ Public Class Pc
         Xml.Load(Archivo.FullName)
         For Each child In Xml("configuration")("Usuario")
             If child.Name = "add" Then
-                If child.Attributes.GetNamedItem("key").Value = "PcEstado" Then
+                If child.Attributes.GetNamedItem("key").Value = "Pc" Then
                     If Me.WindowState = FormWindowState.Maximized Then
                         child.Attributes.GetNamedItem("value").Value = "1"
                     Else
