@@ -56,7 +56,7 @@ Partial Class PlanillaOrdenTrabajoExcel2
     ' No lo modifique con el editor de código.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(PlanillaOrdenTrabajoExcel))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(PlanillaOrdenTrabajoExcel2))
         Me.WinPopup1 = New WinPopup.WinPopup()
         Me.dgdetalle = New System.Windows.Forms.DataGrid()
         Me.LinkLabel1 = New System.Windows.Forms.LinkLabel()
