@@ -497,6 +497,96 @@ Public Class Orden
         Return dtCarga
     End Function
 
+    ''' <summary>
+    ''' The statement lines that the automatic reconciliation matched (REALIZADO = 1) with a deposit
+    ''' still reconciled: the deposit of the statement's bank and account whose number is the line's
+    ''' voucher and whose cheque plus cash amount is the line's credit. condicion is
+    ''' DesconciliacionExtracto's filter (aliases B, CB, IDD). CONCILIADO is 0, nothing marked.
+    ''' </summary>
+    Public Function DsDesconciliar(ByVal condicion As String, ByVal codEmpresa As Long) As DataTable
+        Dim dtDesconciliar As New DataTable
+        ser.Abrir(sqlc)
+        sql = " SELECT C.CODCREDITO AS CODCREDITO, RTRIM(IDD.COMPROBANTENRO) AS COMPROBANTENRO, CONVERT(VARCHAR(10),IDD.FECHA_MOV,103) AS FECHA, " & _
+            " RTRIM(TC.DESTIPOCREDITO) AS TIPOCREDITO, ISNULL(IDD.IMPORTEC,0) AS CREDITO, ISNULL(IDD.IMPORTED,0) AS DEBITO, RTRIM(M.DESMONEDA) AS MONEDA, " & _
+            " ISNULL(RTRIM(C.DETALLE),'') AS DETALLE, IDD.LINEANUMERO AS LINEANUMERO, 0 AS CONCILIADO, CONVERT(VARCHAR(10),C.FECHACONCILIACION,103) AS FECHACONCILIACION " & _
+            " FROM IMPORTARDATOSDETALLE IDD " & _
+            " INNER JOIN IMPORTARDATOS I ON I.CODOPERACION = IDD.CODOPERACION " & _
+            " INNER JOIN BANCO B ON B.CODBANCO = I.CODBANCO " & _
+            " INNER JOIN CUENTABANCARIA CB ON CB.CODBANCO = I.CODBANCO AND CB.NUMCUENTA = I.NUMCUENTA " & _
+            " INNER JOIN MONEDA M ON CB.CODMONEDA = M.CODMONEDA " & _
+            " INNER JOIN CREDITOS C ON C.CODBANCO = I.CODBANCO AND C.NUMCUENTA = I.NUMCUENTA AND CAST(C.NUMDEPOSITO AS VARCHAR(18)) = RTRIM(IDD.COMPROBANTENRO) " & _
+            "   AND ISNULL(C.IMPORTE,0) + ISNULL(C.EFECTIVO,0) = IDD.IMPORTEC " & _
+            " INNER JOIN TIPOCREDITO TC ON C.CODTIPOCREDITO = TC.CODTIPOCREDITO " & _
+            " WHERE C.CODEMPRESA = @codempresa AND IDD.REALIZADO = 1 AND IDD.IMPORTEC > 0 AND C.FECHACONCILIACION IS NOT NULL " & _
+            condicion & " ORDER BY IDD.FECHA_MOV, IDD.LINEANUMERO "
+        Try
+            cmd.Connection = sqlc
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@codempresa", codEmpresa)
+            da = New SqlDataAdapter(cmd)
+            da.Fill(dtDesconciliar)
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        Finally
+            cmd.Parameters.Clear()
+            ser.Cerrar(sqlc)
+        End Try
+        Return dtDesconciliar
+    End Function
+
+    ''' <summary>
+    ''' Undoes, for each row of detalle marked CONCILIAR, what the automatic reconciliation did: the
+    ''' deposit CODCREDITO loses its FECHACONCILIACION and its statement line (LINEA, in a statement
+    ''' of the deposit's bank and account, with its number as voucher) goes back to REALIZADO null;
+    ''' one audit row, all in one transaction.
+    ''' </summary>
+    Public Function Desconciliar(ByVal detalle As DataTable, ByVal banco As String, ByVal cuenta As String, ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
+        Dim registrosModificados As Integer
+        ser.Abrir(sqlc)
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "DesconciliarExtracto")
+        cmd.Connection = sqlc
+        cmd.Transaction = myTrans
+        Try
+            For i = 0 To detalle.Rows.Count - 1
+                If detalle.Rows(i).Item("CONCILIAR") = True Then
+                    cmd.Parameters.Clear()
+                    cmd.Parameters.AddWithValue("@CODCREDITO", detalle.Rows(i).Item("CODCREDITO"))
+                    cmd.Parameters.AddWithValue("@LINEANUMERO", detalle.Rows(i).Item("LINEA"))
+                    cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+                    cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = NULL WHERE LINEANUMERO = @LINEANUMERO AND REALIZADO = 1 " & _
+                        " AND EXISTS (SELECT C.CODCREDITO FROM IMPORTARDATOS I, CREDITOS C WHERE I.CODOPERACION = IMPORTARDATOSDETALLE.CODOPERACION " & _
+                        " AND C.CODCREDITO = @CODCREDITO AND C.CODBANCO = I.CODBANCO AND C.NUMCUENTA = I.NUMCUENTA " & _
+                        " AND CAST(C.NUMDEPOSITO AS VARCHAR(18)) = RTRIM(IMPORTARDATOSDETALLE.COMPROBANTENRO)) "
+                    cmd.ExecuteNonQuery()
+                    cmd.CommandText = "UPDATE CREDITOS SET FECHACONCILIACION = NULL WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA "
+                    cmd.ExecuteNonQuery()
+                    registrosModificados = registrosModificados + 1
+                End If
+            Next
+            cmd.Parameters.Clear()
+
+            auditoria.InsertarMovimiento("Desconciliación de Extracto", "", "Banco = " & banco & " Cuenta = " & cuenta, "", "", "", "", "Hasta Fecha = " & hastafecha, "", "", "", registrosModificados, 1, 0, 0, codUsuario, codEmpresa, cmd)
+
+            myTrans.Commit()
+            Return True
+        Catch ex1 As Exception
+            Try
+                myTrans.Rollback("DesconciliarExtracto")
+                MsgBox(ex1.ToString)
+            Catch ex2 As Exception
+                If Not myTrans.Connection Is Nothing Then
+                    MsgBox(ex2.ToString)
+                    Return False
+                End If
+            End Try
+            Return False
+        Finally
+            cmd.Parameters.Clear()
+            ser.Cerrar(sqlc)
+        End Try
+    End Function
+
 #End Region
 
 End Class
