@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 Public Class DesconciliacionExtracto
     Dim sentFuncion As New Funcion.Funcion
     Dim sentcadena As New Funcion.Cadenas
-    Dim sentCredito As New SentCreditos.SentCreditos
+    Dim sentCredito As New SentOTFennobex.Orden
     Dim color1, color2 As String
     Dim dtDetalle As New DataTable               'tabla para el formulario
     Dim i, cantidad As Integer
