@@ -587,7 +587,10 @@ System.Reflection.Assembly.GetExecutingAssembly
 
     Private Sub AsignarDataBindsGrilla()
         ' If DsDesconciliar throws, dtDetalle is still this emptied table, so the Finally sees
-        ' zero rows and clears the grid.
+        ' zero rows and clears the grid. The grid lets go of detConci while it is refilled and
+        ' takes it again in Finally: Mono's read-only DataGrid does not follow rows added to the
+        ' table it shows, and a reload after a cell was made current then fails.
+        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
         Try
             dtDetalle = sentCredito.DsDesconciliar(condicion, EmpCodigo)
