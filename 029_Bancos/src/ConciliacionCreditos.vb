@@ -503,7 +503,9 @@ Public Class ConciliacionCreditos
         AsignarDataBindsGrilla()
     End Sub
     Private Sub AsignarDataBindsGrilla()
-
+        ' The grid lets go of detConci while it is refilled: Mono's read-only DataGrid does not
+        ' follow rows added to the table it shows, and a reload after a cell was made current fails.
+        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
         Try
             ' This replaces dtDetalle with the query result. That result must have the columns

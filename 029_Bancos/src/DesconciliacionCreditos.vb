@@ -519,6 +519,9 @@ Public Class DesconciliacionCreditos
     ''' binds the rows copied so far; with none, the grid is unbound and its styles cleared.
     ''' </summary>
     Private Sub AsignarDataBindsGrilla()
+        ' The grid lets go of detConci while it is refilled: Mono's read-only DataGrid does not
+        ' follow rows added to the table it shows, and a reload after a cell was made current fails.
+        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
         Try
             dtDetalle = sentCredito.DsDesconciliar(condicion, EmpCodigo)
