@@ -10,6 +10,11 @@ Partial Public Class debitos
    
 #Region " Codigo generado por el Diseñador de Windows Forms "
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     ''' <summary>
     ''' This also runs on Resize. color1 and color2 are the values Closing writes back to the
     ''' settings file.

@@ -12,6 +12,27 @@ Partial Public Class debitos
     Dim sentFuncion As Funcion.Funcion
     Dim dr As SqlClient.SqlDataReader
     Dim Nombre_Reporte As String
+    ''' <summary>
+    ''' The codes of the company's debits, that Primero, Anterior, Siguiente and Ultimo move through
+    ''' (BindingContext(ds, "Table")). VerificarDatos reloads it while CargarDatos is True: on
+    ''' opening, and after a save, cancel or delete.
+    ''' </summary>
+    Dim ds As New DataSet
+    Dim CargarDatos As Boolean = True
+    ''' <summary>
+    ''' The current debit with its descriptions (SentDebitos.DsRecorrerDescripcion), bound as
+    ''' "Table.X" by AsignarDataBinds and AsignarDataBindsBuscar.
+    ''' </summary>
+    Dim DsMover As New DataSet
+    ''' <summary>
+    ''' NUMMONEDA of the account's currency, shown in the header of the grid's converted amount.
+    ''' </summary>
+    Dim numMoneda As String = ""
+    ''' <summary>
+    ''' The gradient colours' names as ColorChanged last saw them, written back by Closing.
+    ''' </summary>
+    Dim color1 As String
+    Dim color2 As String
 #End Region
 
 #End Region
@@ -23,6 +44,11 @@ Partial Public Class debitos
     ''' </summary>
     Dim Linea As Decimal
     Dim EstadoDetalle As Integer
+    ''' <summary>
+    ''' The row MakeDataset appends to detordenpago and its 1-based position.
+    ''' </summary>
+    Dim i As Integer
+    Dim newRow1 As DataRow
     Dim univo As Long
     Dim decmal As Long
     Dim Dire As String
@@ -137,6 +163,37 @@ Partial Public Class debitos
                 Return sentInforme.ImpCheque(PathX, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, TextBox3.Text, TextBox14.Text, TextBox5.Text, candoDecimales)
         End Select
     End Function
+
+    ''' <summary>
+    ''' The listing of the company's debits and cheques (TalnoTec.Informes.InfDebitos) in a
+    ''' VerInformes window. The data's layout, DsBalance.xsd, is read beside the program, or in the
+    ''' folder above it when the program runs from "bin".
+    ''' </summary>
+    Public Sub InformeDebitos()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+
+        Dim carpeta As String
+        Try
+            carpeta = path.Substring(path.Length - 3, 3)
+            If carpeta = "bin" Then
+                path = path.Substring(0, path.Length - 4)
+            End If
+        Finally
+        End Try
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfDebitos
+        reporte.SetDataSource(sentInf.InfDebitos(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
 
     Private Sub Buscar_TipoCheque()
         Dim TipoCheque As New BuscarProducto
