@@ -7,9 +7,9 @@ Partial Public Class debitos
 #Region " Definición de Variables "
 
 #Region " DataSet"
-    Dim sentdetpc As SentDetallePc.DetPc
-    Dim sentDebitos As SentDebitos.SentDebitos
-    Dim sentFuncion As Funcion.Funcion
+    Dim sentdetpc As New SentDetallePc.DetPc
+    Dim sentDebitos As New SentDebitos.SentDebitos
+    Dim sentFuncion As New Funcion.Funcion
     Dim dr As SqlClient.SqlDataReader
     Dim Nombre_Reporte As String
     ''' <summary>
