@@ -415,8 +415,9 @@ Partial Public Class debitos
         dr_detalle = sentDebitos.DsDetalle(Val(TextBox1.Text))
 
         Me.agregarNuevoDetalle()
-        ' Clearing first keeps a reload from doubling the lines. Each row is pushed through the
-        ' editor fields and rebuilt by MakeTable and MakeDataset.
+        ' A new table keeps a reload from doubling the lines. Each row is pushed through the
+        ' editor fields and appended by MakeDataset.
+        Me.MakeTable()
         detordenpago.Rows.Clear()
         Try
             Dim punt As Integer
@@ -439,7 +440,6 @@ Partial Public Class debitos
 
                 TxtMoneda4.TextoSQL(TxtMoneda4.Text)
                 TxtMoneda8.TextoSQL(TxtMoneda8.Text)
-                Me.MakeTable()
                 Me.MakeDataset()
                 Me.agregarNuevoDetalle()
             Next
