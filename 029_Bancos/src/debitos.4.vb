@@ -107,7 +107,7 @@ Partial Public Class debitos
         TextBox12.DataBindings.Add(New Binding("Text", DsMover, "Table.NOMBREBENE"))
         TextBox14.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODBANCO"))
         TextBox14.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMBANCO"))
-        TextBox15.DataBindings.Add(New Binding("Tag", DsMover, "Table.TIPOCHEQUE"))
+        TextBox15.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODTIPOCHEQUE"))
         TextBox15.Text = sentFuncion.Descripcion_Tabla("NUMTIPOCHEQUE", "TIPOCHEQUE", "CODTIPOCHEQUE", TextBox15.Tag, EmpCodigo)
         TextBox16.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHAVENCIMIENTO"))
         TextBox20.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPRIMECHEQUE"))
@@ -226,7 +226,7 @@ Partial Public Class debitos
         TextBox20.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPRIMECHEQUE"))
         TextBox21.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHACONCILIACION"))
 
-        TextBox15.DataBindings.Add(New Binding("Tag", DsMover, "Table.TIPOCHEQUE"))
+        TextBox15.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODTIPOCHEQUE"))
         TextBox15.Text = sentFuncion.Descripcion_Tabla("NUMTIPOCHEQUE", "TIPOCHEQUE", "CODTIPOCHEQUE", TextBox15.Tag, EmpCodigo)
         TextBox16.DataBindings.Add(New Binding("Text", DsMover, "Table.FECHAVENCIMIENTO"))
 
