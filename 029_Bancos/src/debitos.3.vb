@@ -329,7 +329,7 @@ Partial Public Class debitos
                 Mensaje("Movimiento ya fue Conciliado")
                 Exit Sub
             End If
-            If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", Me.TextBox1.Text.Replace("'", "''") + "'---", Bancos.Principal.EmpCodigo) <> 0 Then Mensaje("Nro. de Boleta ya paso a Contabilidad!!")
+            If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", Me.TextBox1.Text.Replace("'", "''"), Bancos.Principal.EmpCodigo) <> 0 Then Mensaje("Nro. de Boleta ya paso a Contabilidad!!")
 
             ' Bank, account, slip number, date and amounts are locked while modifying. Cancelar
             ' unlocks them again.
