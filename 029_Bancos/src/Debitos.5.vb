@@ -617,7 +617,7 @@ Partial Public Class debitos
     End Sub
 
     Private Sub CmdImprimir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles debi.Click
-        If TextBox20.Text = 1 Then
+        If Val(TextBox20.Text) = 1 Then
             ImprimirCheque()
         Else
 
