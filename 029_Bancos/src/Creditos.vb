@@ -295,12 +295,12 @@ Partial Public Class Creditos
             If TextBox15.Text.Trim <> "" Then
 
                 Dim b As Long = funcion.Validar_Tabla("C.CODBANCO", "CHEQUERECIBIDO C INNER JOIN ESTADOCHEQUE E ON C.CODESTADO = E.CODESTADO ", " ((E.NUMESTADO = '0' AND C.NUMCHEQUE NOT IN (SELECT CH.NUMCHEQUE FROM CREDITOSCHEQUE CH  WHERE C.CODBANCO = CH.CODBANCO AND C.NUMCHEQUE = CH.NUMCHEQUE)) OR E.NUMESTADO = '2') AND RTRIM(C.NUMCHEQUE) = '" & TextBox15.Text.Trim.Replace("'", "''") & "'" & _
-                                    " AND C.CODMONEDA = " & Val(TextBox5.Tag) & "  AND C.FECHAVCTO <= CAST('" & TextBox4.Text.Trim.Replace("'", "''") & "' AS DATETIME) AND CODBANCO", Val(TextBox13.Tag) & "' AND C.CODEMPRESA = " & EmpCodigo & " ---- ", EmpCodigo)
+                                    " AND C.CODMONEDA = " & Val(TextBox5.Tag) & "  AND C.FECHAVCTO <= CAST('" & TextBox4.Text.Trim.Replace("'", "''") & "' AS DATETIME) AND CODBANCO", Val(TextBox13.Tag), EmpCodigo)
 
                 Dim C As Long = funcion.Validar_Tabla("C.CODBANCO", "CAJACHEQUESRECIBIDOS C INNER JOIN ESTADOCHEQUE E ON C.CODESTADO = E.CODESTADO ",
                                                       " (((E.NUMESTADO = '0' or e.numestado = '1') AND C.NUMCHEQUE NOT IN (SELECT CH.NUMCHEQUE FROM CREDITOSCHEQUE CH  WHERE C.CODBANCO = CH.CODBANCO AND C.NUMCHEQUE = CH.NUMCHEQUE)) " &
                                                       "/*OR E.NUMESTADO = '1'*/) AND RTRIM(C.NUMCHEQUE) = '" & TextBox15.Text.Trim.Replace("'", "''") & "'" &
-                                                      " AND C.CODMONEDA = " & Val(TextBox5.Tag) & "  AND C.FECHAVCTO <= CAST('" & TextBox4.Text.Trim.Replace("'", "''") & "' AS DATETIME) AND CODBANCO", Val(TextBox13.Tag) & "' AND C.CODEMPRESA = " & EmpCodigo & "  ---- ", EmpCodigo)
+                                                      " AND C.CODMONEDA = " & Val(TextBox5.Tag) & "  AND C.FECHAVCTO <= CAST('" & TextBox4.Text.Trim.Replace("'", "''") & "' AS DATETIME) AND CODBANCO", Val(TextBox13.Tag), EmpCodigo)
 
 
 

@@ -105,7 +105,7 @@ Partial Public Class CreditosEgresos
             End If
         End If
 
-        Buscar = sentFuncion.Validar_Tabla("CODCREDITO", "DEPOSITORECIBIDO", "CODCREDITO", CStr(CLng(Val(TextBox1.Text))) & "'---", EmpCodigo)
+        Buscar = sentFuncion.Validar_Tabla("CODCREDITO", "DEPOSITORECIBIDO", "CODCREDITO", CStr(CLng(Val(TextBox1.Text))), EmpCodigo)
         If UsuNivel = 1 And Buscar <> "0" Then
 
             If cmdGrabar.Text = "&Grabar Mod." Then
@@ -219,7 +219,7 @@ Partial Public Class CreditosEgresos
     Sub Eliminar()
 
         If UsuNivel <> 1 Then
-            If UsuCodigo <> TextBox7.Tag Then
+            If UsuCodigo <> sentFuncion.Validar_Tabla("USUARIO", "COBRADOR", "CODCOBRADOR", TextBox7.Tag, EmpCodigo) Then
                 MsgBox("Loguearse con el cajero " + Label24.Text + " para poder eliminar este deposito")
                 Exit Sub
             End If
@@ -232,7 +232,7 @@ Partial Public Class CreditosEgresos
 
         If Val(TextBox1.Text) = 0 Then Exit Sub
 
-        If sentFuncion.Validar_Tabla("CODCREDITO", "DEPOSITORECIBIDO", "CODCREDITO", CStr(CLng(Val(TextBox1.Text))) & "'---", EmpCodigo) <> 0 Then
+        If sentFuncion.Validar_Tabla("CODCREDITO", "DEPOSITORECIBIDO", "CODCREDITO", CStr(CLng(Val(TextBox1.Text))), EmpCodigo) <> 0 Then
             Mensaje("Este Movimiento es parte de una cobranza!!", WinPopup1)
             Exit Sub
         End If

@@ -5,10 +5,10 @@ Imports System.ComponentModel
 Partial Public Class CreditosEgresos
     Inherits System.Windows.Forms.Form
 
-    Dim sentCreditos As SentCreditos.SentCreditos
-    Dim sentFuncion As Funcion.Funcion
-    Dim CargarDatos As Boolean
-    Dim ds As System.Data.DataSet
+    Dim sentCreditos As New SentCreditos.SentCreditos
+    Dim sentFuncion As New Funcion.Funcion
+    Dim CargarDatos As Boolean = True
+    Dim ds As New System.Data.DataSet
     Dim color1, color2 As String
     Dim dtCheque, dtBilletes As System.Data.DataTable
     Public numeroCaja, descCobrador As String
@@ -452,12 +452,12 @@ Partial Public Class CreditosEgresos
                 Exit Sub
             End If
 
-            If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", TextBox1.Text & "'" & "---", EmpCodigo) Then
+            If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", TextBox1.Text, EmpCodigo) Then
                 Mensaje("Este Movimiento ya paso a Contabilidad!!", WinPopup1)
                 Exit Sub
             End If
             If UsuNivel <> 1 Then
-                If sentFuncion.Validar_Tabla("CODCREDITO", "DEPOSITORECIBIDO", "CODCREDITO", TextBox1.Text & "'" & "---", EmpCodigo) Then
+                If sentFuncion.Validar_Tabla("CODCREDITO", "DEPOSITORECIBIDO", "CODCREDITO", TextBox1.Text, EmpCodigo) Then
                     Mensaje("Este Movimiento es parte de una cobranza!!", WinPopup1)
                     Exit Sub
                 End If
