@@ -1,38 +1,15 @@
 Imports BD.BD
 
-Partial Public Class Creditos
+Partial Public Class CreditosEgresos
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
-    Friend WithEvents cmdNuevo As System.Windows.Forms.Button
-    Friend WithEvents cmdGrabar As System.Windows.Forms.Button
-    Friend WithEvents WinPopup1 As WinPopup.WinPopup
-    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
-    Friend WithEvents TxtMoneda2 As TxtMoneda.TxtMoneda
-    Friend WithEvents TxtMoneda3 As TxtMoneda.TxtMoneda
-    Friend WithEvents TxtMoneda4 As TxtMoneda.TxtMoneda
-    Friend WithEvents TxtMoneda5 As TxtMoneda.TxtMoneda
-    Friend WithEvents TextBox13 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox14 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox15 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox16 As System.Windows.Forms.TextBox
-    Friend WithEvents TxtMoneda1 As TxtMoneda.TxtMoneda
-    Friend WithEvents TextBox17 As System.Windows.Forms.TextBox
     Friend WithEvents Volcar1 As System.Windows.Forms.PictureBox
     Friend WithEvents Borrar1 As System.Windows.Forms.PictureBox
     Friend WithEvents dgCheque As System.Windows.Forms.DataGrid
     Friend WithEvents Volcar2 As System.Windows.Forms.PictureBox
     Friend WithEvents Borrar2 As System.Windows.Forms.PictureBox
-    Friend WithEvents TxtMoneda6 As TxtMoneda.TxtMoneda
-    Friend WithEvents LinkLabel1 As System.Windows.Forms.LinkLabel
-
-    Dim sentCreditos As SentCreditos.SentCreditos
-    Dim sentFuncion As Funcion.Funcion
 
     '**************************
-    Dim dtCheque As DataTable
-    Dim dtBilletes As DataTable
     Dim i As Integer
     Dim canDecimales As Integer
     '******************
@@ -85,7 +62,7 @@ Partial Public Class Creditos
 
     End Sub
 
-    Private Sub dgCheque_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub dgCheque_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgCheque.MouseUp
         If cmdGrabar.Enabled = False Then
             cmdNuevo.Focus()
         Else
@@ -167,7 +144,7 @@ Partial Public Class Creditos
 
     End Sub
 
-    Private Sub TxtMoneda1_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+    Private Sub TxtMoneda1_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TxtMoneda1.KeyPress
 
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Then
@@ -176,7 +153,7 @@ Partial Public Class Creditos
     End Sub
 
 
-    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox13.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         Dim teclas As Object
 
@@ -218,7 +195,7 @@ Partial Public Class Creditos
         End If
 
     End Sub
-    Private Sub TextBox15_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+    Private Sub TextBox15_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox15.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         Dim teclas As Object
         teclas = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789*" & Chr(8) & Chr(13) & " "
@@ -267,7 +244,7 @@ Partial Public Class Creditos
         End If
     End Sub
 
-    Private Sub TextBox13_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub TextBox13_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBox13.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox15.Focus()
@@ -278,7 +255,7 @@ Partial Public Class Creditos
         End Select
     End Sub
 
-    Private Sub TextBox15_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub TextBox15_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBox15.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox13.Focus()
@@ -290,7 +267,7 @@ Partial Public Class Creditos
         End Select
     End Sub
 
-    Private Sub TextBox15_Validated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub TextBox15_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox15.Validated
         If cmdGrabar.Enabled = True Then
             If TextBox15.Text.Trim <> "" Then
 
@@ -324,39 +301,39 @@ Partial Public Class Creditos
 
     End Sub
 
-    Private Sub TextBox13_Validated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub TextBox13_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox13.Validated
         Dim a2 As New Label
         Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox13, a2, "CODBANCO", "BANCO", "DESBANCO", "NUMBANCO", EmpCodigo), WinPopup1)
         TextBox14.Text = a2.Text
     End Sub
 
-    Private Sub Volcar1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Volcar1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Volcar1.MouseMove
         Volcar1.Visible = False
         Volcar2.Visible = True
     End Sub
 
-    Private Sub Volcar2_MouseLeave1(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Volcar2_MouseLeave1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Volcar2.MouseLeave
         Volcar1.Visible = True
         Volcar2.Visible = False
     End Sub
 
-    Private Sub Borrar1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Borrar1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Borrar1.MouseMove
         Borrar1.Visible = False
         Borrar2.Visible = True
     End Sub
 
-    Private Sub Borrar2_MouseLeave1(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Borrar2_MouseLeave1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Borrar2.MouseLeave
         Borrar1.Visible = True
         Borrar2.Visible = False
     End Sub
 
-    Private Sub Borrar2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Borrar2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Borrar2.Click
         If cmdGrabar.Enabled = True Then
             EliminarLinea()
         End If
     End Sub
 
-    Private Sub Volcar2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Volcar2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Volcar2.Click
         If cmdGrabar.Enabled = True Then
             AgregarDetalle()
         End If
@@ -410,10 +387,113 @@ Partial Public Class Creditos
 
     End Sub
 
-    Private Sub Volcar2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Volcar2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Volcar2.GotFocus
         If cmdGrabar.Enabled = True Then
             AgregarDetalle()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The deposit's cheques (dtCheque), one row a cheque as MakeDatasetCheque adds it; the grid
+    ''' shows the new table.
+    ''' </summary>
+    Private Sub MakeTableCheque()
+        dtCheque = New DataTable("CHEQUES")
+        dtCheque.Clear()
+
+        Dim dc0 As New DataColumn("CODCHEQUE", GetType(System.Int64))
+        Dim dc1 As New DataColumn("CODBANCO", GetType(System.Int64))
+        Dim dc2 As New DataColumn("DESBANCO", GetType(System.String))
+        Dim dc3 As New DataColumn("NUMCHEQUE", GetType(System.String))
+        Dim dc4 As New DataColumn("LIBRADOR", GetType(System.String))
+        Dim dc5 As New DataColumn("VENCIMIENTO", GetType(System.String))
+        Dim dc6 As New DataColumn("IMPORTE", GetType(System.String))
+
+        dtCheque.Columns.Add(dc0)
+        dtCheque.Columns.Add(dc1)
+        dtCheque.Columns.Add(dc2)
+        dtCheque.Columns.Add(dc3)
+        dtCheque.Columns.Add(dc4)
+        dtCheque.Columns.Add(dc5)
+        dtCheque.Columns.Add(dc6)
+        MostrarDataGrid()
+    End Sub
+
+    ''' <summary>
+    ''' Adds one cheque to dtCheque. CODCHEQUE says where it was received (1 CHEQUERECIBIDO, 2
+    ''' CAJACHEQUESRECIBIDOS); the amount is kept as the form shows it.
+    ''' </summary>
+    Private Sub MakeDatasetCheque(ByVal codcheque As Long, ByVal codbanco As Long, ByVal desbanco As String, ByVal numcheque As String, ByVal librador As String, ByVal vencimiento As String, ByVal importe As String)
+        Dim fila As DataRow = dtCheque.NewRow()
+        fila("CODCHEQUE") = codcheque
+        fila("CODBANCO") = codbanco
+        fila("DESBANCO") = desbanco
+        fila("NUMCHEQUE") = numcheque
+        fila("LIBRADOR") = librador
+        fila("VENCIMIENTO") = vencimiento
+        fila("IMPORTE") = importe
+        dtCheque.Rows.Add(fila)
+    End Sub
+
+    ''' <summary>
+    ''' The columns of the cheque grid, their widths shared out across the grid (the form calls it
+    ''' again whenever it is resized).
+    ''' </summary>
+    Private Sub MakeStyleCheque()
+        Dim TextCol As DataGridTextBoxColumn
+        Dim TsCheque As New DataGridTableStyle
+        Dim ancho As Integer = Math.Max(dgCheque.ClientSize.Width - 50, 400)
+
+        TsCheque.MappingName = "CHEQUES"
+        TsCheque.AlternatingBackColor = Color.LightGray
+
+        TextCol = New DataGridTextBoxColumn
+        TextCol.MappingName = "DESBANCO"
+        TextCol.HeaderText = "Banco"
+        TextCol.Width = ancho * 0.25
+        TextCol.ReadOnly = True
+        TsCheque.GridColumnStyles.Add(TextCol)
+
+        TextCol = New DataGridTextBoxColumn
+        TextCol.MappingName = "NUMCHEQUE"
+        TextCol.HeaderText = "Cheque Nº"
+        TextCol.Width = ancho * 0.15
+        TextCol.ReadOnly = True
+        TsCheque.GridColumnStyles.Add(TextCol)
+
+        TextCol = New DataGridTextBoxColumn
+        TextCol.MappingName = "VENCIMIENTO"
+        TextCol.HeaderText = "Vencimiento"
+        TextCol.Width = ancho * 0.15
+        TextCol.ReadOnly = True
+        TsCheque.GridColumnStyles.Add(TextCol)
+
+        TextCol = New DataGridTextBoxColumn
+        TextCol.MappingName = "IMPORTE"
+        TextCol.HeaderText = "Importe"
+        TextCol.Width = ancho * 0.15
+        TextCol.Alignment = HorizontalAlignment.Right
+        TextCol.ReadOnly = True
+        TsCheque.GridColumnStyles.Add(TextCol)
+
+        TextCol = New DataGridTextBoxColumn
+        TextCol.MappingName = "LIBRADOR"
+        TextCol.HeaderText = "Librador"
+        TextCol.Width = ancho * 0.3
+        TextCol.ReadOnly = True
+        TsCheque.GridColumnStyles.Add(TextCol)
+
+        TsCheque.SelectionBackColor = Color.SteelBlue
+        TsCheque.HeaderFont = New System.Drawing.Font("Microsoft Sans Serif", 8, System.Drawing.FontStyle.Bold)
+        TsCheque.AllowSorting = False
+
+        dgCheque.TableStyles.Clear()
+        dgCheque.TableStyles.Add(TsCheque)
+        dgCheque.ReadOnly = True
+    End Sub
+
+    Private Sub MostrarDataGrid()
+        dgCheque.DataSource = dtCheque
     End Sub
 
     Private Sub MakeTableBilletes()
@@ -484,15 +564,15 @@ Partial Public Class Creditos
 
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Billetes()
     End Sub
 
-    Private Sub TextBox14_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox14_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox14.TextChanged
 
     End Sub
 
-    Private Sub TextBox15_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox15_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox15.TextChanged
 
     End Sub
 End Class

@@ -297,6 +297,55 @@ Partial Public Class CreditosEgresos
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows the deposit at the current position of ds (the deposits of DsRecorrerCodigoGeneraEgreso).
+    ''' </summary>
+    Private Sub AsignarDataBinds(ByVal ds As DataSet)
+        If BindingContext(ds, "Table").Count = 0 Then Exit Sub
+        TextBox1.Text = CType(BindingContext(ds, "Table").Current, DataRowView)("CODCREDITO")
+        AsignarDataBindsBuscar(TextBox1.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the deposit whose code is given: its data, the cashier of the cash box it names, its
+    ''' cheques and its banknote breakdown.
+    ''' </summary>
+    Private Sub AsignarDataBindsBuscar(ByVal parametro_busqueda As String)
+        Dim DsMover As DataSet = sentCreditos.DsRecorrerDescripcion(parametro_busqueda, EmpCodigo)
+        If DsMover.Tables(0).Rows.Count = 0 Then Exit Sub
+        Dim fila As DataRow = DsMover.Tables(0).Rows(0)
+
+        TextBox1.Text = parametro_busqueda
+        TextBox9.Tag = fila("CODBANCO")
+        TextBox9.Text = fila("NUMBANCO").ToString
+        Label14.Text = fila("DESBANCO").ToString
+        TextBox6.Text = fila("NUMCUENTA").ToString
+        Label7.Text = fila("DESCRIPCION").ToString
+        TextBox5.Tag = fila("CODMONEDA")
+        TextBox5.Text = fila("NUMMONEDA").ToString
+        Label12.Text = fila("DESMONEDA").ToString
+        TextBox2.Tag = fila("CODTIPOCREDITO")
+        TextBox2.Text = fila("NUMTIPOCREDITO").ToString
+        Label13.Text = fila("DESTIPOCREDITO").ToString
+        TextBox3.Text = fila("NUMDEPOSITO").ToString
+        TextBox4.Text = fila("FECHA").ToString
+        TextBox12.Text = fila("FECHAVENTA").ToString
+        TextBox11.Text = fila("FECHACONCILIACION").ToString
+        TextBox10.Text = fila("DETALLE").ToString
+        TextBox7.Text = fila("NUMCEDULA").ToString
+        TextBox7.Tag = sentFuncion.Validar_Tabla("codcobrador", "caja", "numerocaja", TextBox7.Text, EmpCodigo)
+        Label24.Text = sentFuncion.Descripcion_Tabla("descobrador", "cobrador", "codcobrador", TextBox7.Tag, EmpCodigo)
+
+        DecimalMoneda()
+        TxtMoneda2.TextoSQL(fila("IMPORTE"))
+        TxtMoneda3.TextoSQL(fila("EFECTIVO"))
+        TxtMoneda4.TextoSQL(fila("COTIZACION1"))
+        TxtMoneda5.TextoSQL(fila("COTIZACION2"))
+
+        CargarCheque()
+        CargarBilletes()
+    End Sub
+
     Sub Buscar_Cuenta()
 
         Dim buscarProducto As New BuscarProducto
@@ -390,5 +439,79 @@ Partial Public Class CreditosEgresos
         End If
         buscarProducto.Dispose()
     End Sub
+
+#Region "Cabecera: '*' busca, al salir se valida"
+
+    Private Sub TextBox9_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox9.KeyPress
+        Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
+        If KeyAscii = 42 Then
+            e.Handled = True
+            Buscar_Banco()
+        End If
+    End Sub
+
+    Private Sub TextBox6_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox6.KeyPress
+        Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
+        If KeyAscii = 42 Then
+            e.Handled = True
+            Buscar_Cuenta()
+        End If
+    End Sub
+
+    Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox5.KeyPress
+        Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
+        If KeyAscii = 42 Then
+            e.Handled = True
+            Buscar_Moneda()
+            DecimalMoneda()
+        End If
+    End Sub
+
+    Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox2.KeyPress
+        Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
+        If KeyAscii = 42 Then
+            e.Handled = True
+            Buscar_TipoCredito()
+        End If
+    End Sub
+
+    Private Sub TextBox9_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox9.Validated
+        If cmdGrabar.Enabled = True Then
+            Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox9, Label14, "CODBANCO", "BANCO", "DESBANCO", "NUMBANCO", EmpCodigo), WinPopup1)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The account brings its currency, and with it the decimals of the amounts.
+    ''' </summary>
+    Private Sub TextBox6_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox6.Validated
+        If cmdGrabar.Enabled = True And TextBox6.Text.Trim <> "" Then
+            Label7.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox6.Text.Trim, EmpCodigo)
+            If Label7.Text = "" Then
+                Mensaje("Codigo No Existe!!!", WinPopup1)
+                TextBox6.Text = ""
+            Else
+                TextBox5.Tag = sentFuncion.Descripcion_Tabla("CODMONEDA", "CUENTABANCARIA", "NUMCUENTA", TextBox6.Text.Trim, EmpCodigo)
+                TextBox5.Text = sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", TextBox5.Tag, EmpCodigo)
+                Label12.Text = sentFuncion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", TextBox5.Tag, EmpCodigo)
+                DecimalMoneda()
+            End If
+        End If
+    End Sub
+
+    Private Sub TextBox5_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox5.Validated
+        If cmdGrabar.Enabled = True Then
+            Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox5, Label12, "CODMONEDA", "MONEDA", "DESMONEDA", "NUMMONEDA", EmpCodigo), WinPopup1)
+            DecimalMoneda()
+        End If
+    End Sub
+
+    Private Sub TextBox2_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox2.Validated
+        If cmdGrabar.Enabled = True Then
+            Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox2, Label13, "CODTIPOCREDITO", "TIPOCREDITO", "DESTIPOCREDITO", "NUMTIPOCREDITO", EmpCodigo), WinPopup1)
+        End If
+    End Sub
+
+#End Region
 
 End Class

@@ -80,7 +80,7 @@ Partial Public Class CreditosEgresos
     Friend WithEvents LinkLabel1 As System.Windows.Forms.LinkLabel
 
 #Region "Paltala"
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
         color1 = TopLeftColor.Color.Name.ToString()
         color2 = BottomRightColor.Color.Name.ToString()
@@ -107,7 +107,7 @@ Partial Public Class CreditosEgresos
         End Try
     End Sub
 
-    Private Sub Creditos_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Creditos_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         MakeStyleCheque()
         Me.Refresh()
     End Sub
@@ -146,14 +146,14 @@ Partial Public Class CreditosEgresos
         Next
     End Sub
 
-    Private Sub Creditos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Creditos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         texto()
         HabilitarBotones()
         VerificarDatos()
     End Sub
 
-    Private Sub Creditos_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub Creditos_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim MyAssemblyPath As System.Reflection.Assembly
         Dim miRuta, entrada As String
 
@@ -364,43 +364,43 @@ Partial Public Class CreditosEgresos
 
 #Region "Procedimientos para los botones del Jtoolbar."
 
-    Private Sub cmdNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNuevo.Click
         Nuevo()
     End Sub
 
-    Private Sub cmdModificar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdModificar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdModificar.Click
         Modificar()
     End Sub
 
-    Private Sub cmdGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGrabar.Click
         Grabar()
     End Sub
 
-    Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Cancelar()
     End Sub
 
-    Private Sub cmdEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEliminar.Click
         Eliminar()
     End Sub
 
-    Private Sub cmdPrimero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrimero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrimero.Click
         Primero()
     End Sub
 
-    Private Sub cmdAnterior_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAnterior_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnterior.Click
         Anterior()
     End Sub
 
-    Private Sub cmdSiguiente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSiguiente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSiguiente.Click
         Siguiente()
     End Sub
 
-    Private Sub cmdUltimo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdUltimo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUltimo.Click
         Ultimo()
     End Sub
 
-    Private Sub cmdBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBuscar.Click
         Buscar()
     End Sub
 
