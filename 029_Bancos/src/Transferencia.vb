@@ -19,6 +19,24 @@ Partial Public Class Transferencia
 
 #End Region
 
+    ''' <summary>
+    ''' Builds the screen and the objects it works with. CargarDatos starts True so that Load
+    ''' reads the list of transfers that the navigation buttons move through.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+
+        'El Diseñador de Windows Forms requiere esta llamada.
+        InitializeComponent()
+
+        'Agregar cualquier inicialización después de la llamada a InitializeComponent()
+        sentTransferencia = New SentTransferencia.SentTransferencia
+        sentFuncion = New Funcion.Funcion
+        ds = New DataSet
+        DsMover = New DataSet
+        CargarDatos = True
+    End Sub
+
     Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
@@ -238,6 +256,85 @@ Partial Public Class Transferencia
     End Sub
 
 
+    ''' <summary>
+    ''' Empties the transfer on screen: both sides' codes (Tag 0, as the searches leave a box with
+    ''' nothing chosen), numbers, amounts, date and descriptions.
+    ''' </summary>
+    Private Sub Limpiar()
+        TextBox1.Text = ""
+        'Debito
+        TextBox14.Tag = 0
+        TextBox14.Text = ""
+        TextBox5.Text = ""
+        TextBox2.Tag = 0
+        TextBox2.Text = ""
+        TextBox15.Tag = 0
+        TextBox15.Text = ""
+        TextBox7.Tag = 0
+        TextBox7.Text = ""
+        TextBox3.Text = ""
+        Fecha1.Text = ""
+        TxtMoneda1.Text = ""
+        TxtMoneda2.Text = ""
+        'Credito
+        TextBox9.Tag = 0
+        TextBox9.Text = ""
+        TextBox6.Text = ""
+        TextBox16.Tag = 0
+        TextBox16.Text = ""
+        TextBox4.Tag = 0
+        TextBox4.Text = ""
+        TextBox8.Text = ""
+        TxtMoneda3.Text = ""
+        TxtMoneda4.Text = ""
+        'labels
+        Label7.Text = ""
+        Label15.Text = ""
+        Label16.Text = ""
+        Label17.Text = ""
+        Label21.Text = ""
+        Label14.Text = ""
+        Label23.Text = ""
+        Label12.Text = ""
+        Label11.Text = ""
+    End Sub
+
+    ''' <summary>
+    ''' The decimals of the amount boxes, before they show a transfer: each amount those of its
+    ''' own account's currency (MONEDA.DECIMALES "0" means none, any other CANDECIMALESIMPORTE),
+    ''' the origin in TextBox7's currency and the calculated one in TextBox16's; the two rates
+    ''' CANDECIMALESIMPORTE.
+    ''' </summary>
+    Private Sub DecimalMoneda()
+        If sentFuncion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", Val(TextBox7.Tag), Principal.EmpCodigo) = "0" Then
+            TxtMoneda1.TxtMonedaDecimales = 0
+        Else
+            TxtMoneda1.TxtMonedaDecimales = Principal.CANDECIMALESIMPORTE
+        End If
+        If sentFuncion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", Val(TextBox16.Tag), Principal.EmpCodigo) = "0" Then
+            TxtMoneda3.TxtMonedaDecimales = 0
+        Else
+            TxtMoneda3.TxtMonedaDecimales = Principal.CANDECIMALESIMPORTE
+        End If
+        TxtMoneda2.TxtMonedaDecimales = Principal.CANDECIMALESIMPORTE
+        TxtMoneda4.TxtMonedaDecimales = Principal.CANDECIMALESIMPORTE
+    End Sub
+
+    ''' <summary>
+    ''' Shows in dgCotizacion the latest rate of each currency of the company (description,
+    ''' buying and selling factor, date), as SentTransferencia.RecorrerCotizacion reads them.
+    ''' </summary>
+    Private Sub CargarCotizacion()
+        Dim dtCotizacion As New DataTable("COTIZACION")
+        Dim dr As SqlClient.SqlDataReader = sentTransferencia.RecorrerCotizacion(Principal.EmpCodigo)
+        Try
+            dtCotizacion.Load(dr)
+        Finally
+            dr.Close()
+        End Try
+        dgCotizacion.DataSource = dtCotizacion
+    End Sub
+
     Private Sub LimpiarDataBindings()
         TextBox1.DataBindings.Clear()
         'deito
@@ -275,7 +372,7 @@ Partial Public Class Transferencia
 
 #End Region
 
-    Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox14.Focus()
@@ -284,7 +381,7 @@ Partial Public Class Transferencia
         End Select
     End Sub
 
-    Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox5.Focus()
@@ -293,7 +390,7 @@ Partial Public Class Transferencia
         End Select
     End Sub
 
-    Private Sub TextBox15_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox15_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox15.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox2.Focus()
@@ -302,7 +399,7 @@ Partial Public Class Transferencia
         End Select
     End Sub
 
-    Private Sub TxtMoneda2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtMoneda2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda2.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox7.Focus()
@@ -312,7 +409,7 @@ Partial Public Class Transferencia
     End Sub
 
 
-    Private Sub TextBox14_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox14_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox14.KeyPress
         Dim asci As Int16 = Asc(e.KeyChar)
         Dim key As Object = Principal.StringCadena
 
@@ -340,7 +437,7 @@ Partial Public Class Transferencia
         End If
     End Sub
 
-    Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox5.KeyPress
         Dim asci As Int16 = Asc(e.KeyChar)
         Dim key As Object = Principal.StringCadena
         If InStr(key, Chr(asci)) = 0 Then
@@ -370,7 +467,7 @@ Partial Public Class Transferencia
         End If
     End Sub
 
-    Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
         Dim asci As Int16 = Asc(e.KeyChar)
         Dim key As Object = Principal.StringCadena
         If InStr(key, Chr(asci)) = 0 Then
@@ -398,7 +495,7 @@ Partial Public Class Transferencia
         End If
     End Sub
 
-    Private Sub TextBox15_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox15_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox15.KeyPress
         Dim asci As Int16 = Asc(e.KeyChar)
         Dim key As Object = Principal.StringCadena
         If InStr(key, Chr(asci)) = 0 Then
@@ -425,7 +522,7 @@ Partial Public Class Transferencia
         End If
     End Sub
 
-    Private Sub TxtMoneda2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtMoneda2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda2.KeyPress
         Dim asci As Int16 = Asc(e.KeyChar)
         Dim key As Object = Principal.StringCadena
         If InStr(key, Chr(asci)) = 0 Then
@@ -439,7 +536,7 @@ Partial Public Class Transferencia
         End If
     End Sub
 
-    Private Sub TxtMoneda1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtMoneda1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 Fecha1.Focus()
@@ -448,7 +545,7 @@ Partial Public Class Transferencia
         End Select
     End Sub
 
-    Private Sub TxtMoneda1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtMoneda1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda1.KeyPress
         Dim asci As Int16 = Asc(e.KeyChar)
         Dim key As Object = Principal.StringCadena
         If InStr(key, Chr(asci)) = 0 Then

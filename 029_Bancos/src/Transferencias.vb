@@ -25,7 +25,7 @@ Partial Public Class Transferencia
 
 #Region "   Sub ColorChanged"
 
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Volvemos a dibujar el formulario
         Me.Refresh()
 
@@ -59,7 +59,7 @@ Partial Public Class Transferencia
 
 #Region "   Resize"
 
-    Private Sub _Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub _Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Me.Refresh()
     End Sub
 
@@ -110,7 +110,7 @@ Partial Public Class Transferencia
 
 #Region "   _Closing"
 
-    Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Grabamos las configuraciones del Formulario
         ' 1- Colores
         '       1.1 - Color1
@@ -285,7 +285,7 @@ Partial Public Class Transferencia
 
 #Region "   Load"
 
-    Private Sub _Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub _Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         texto()
         Limpiar()
         CargarCotizacion()
@@ -295,45 +295,45 @@ Partial Public Class Transferencia
 #End Region
 
 #Region "    Cuerpo"
-    Private Sub cmdNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNuevo.Click
         Nuevo()
     End Sub
 
-    Private Sub cmdModificar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdModificar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdModificar.Click
         Modificar()
     End Sub
 
-    Private Sub cmdGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGrabar.Click
         Grabar()
     End Sub
 
-    Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Cancelar()
     End Sub
 
-    Private Sub cmdEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEliminar.Click
 
         Eliminar()
 
     End Sub
 
-    Private Sub cmdPrimero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrimero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrimero.Click
         Primero()
     End Sub
 
-    Private Sub cmdAnterior_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAnterior_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnterior.Click
         Anterior()
     End Sub
 
-    Private Sub cmdSiguiente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSiguiente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSiguiente.Click
         Siguiente()
     End Sub
 
-    Private Sub cmdUltimo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdUltimo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUltimo.Click
         Ultimo()
     End Sub
 
-    Private Sub cmdBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBuscar.Click
 
         Buscar()
     End Sub
