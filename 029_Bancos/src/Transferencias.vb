@@ -383,11 +383,11 @@ Partial Public Class Transferencia
             cmdModificar.Tag = Val(codpagos)
 
             Dim CodResult As String = funcion.ExecuteScalar("SELECT CODDEBITO FROM DEBITOS WHERE CODCREDITO = " & Val(TextBox1.Text) & "")
-            If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", CodResult & "'---", EmpCodigo) <> 0 Then
+            If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", CodResult, EmpCodigo) <> 0 Then
                 Mensaje("Este movimiento ya fue integrado a la Contabilidad!")
                 Exit Sub
             End If
-            If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text) & "'---", EmpCodigo) <> 0 Then
+            If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text), EmpCodigo) <> 0 Then
                 Mensaje("Este Movimiento ya paso a Contabilidad!!")
                 Exit Sub
             End If
@@ -502,11 +502,11 @@ Partial Public Class Transferencia
         Dim codigodebito As Long
         Dim resultados As String
         resultados = funcion.ExecuteScalar("SELECT CODDEBITO FROM DEBITOS WHERE CODCREDITO = " & Val(TextBox1.Text) & "")
-        If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", resultados & "'---", EmpCodigo) <> 0 Then
+        If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", resultados, EmpCodigo) <> 0 Then
             Mensaje("Este movimiento ya fue integrado a la Contabilidad!")
             Exit Sub
         End If
-        If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text) & "'---", EmpCodigo) <> 0 Then
+        If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text), EmpCodigo) <> 0 Then
             Mensaje("Este Movimiento ya paso a Contabilidad!!")
             Exit Sub
         End If
