@@ -374,7 +374,7 @@ Partial Public Class Transferencia
             End If
             Dim codplanilla As Long
             Dim numplanilla As String
-            codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODDEBITO", Val(TextBox1.Text), EmpCodigo)
+            codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODCREDITO", Val(TextBox1.Text), EmpCodigo)
             If codplanilla > 0 Then
                 numplanilla = sentFuncion.Validar_Tabla("numplanilla", "planilla", "codplanilla = " & codplanilla & "--", Val(TextBox1.Text), EmpCodigo)
                 Mensaje("No puede modificar este cheque porque esta asociado a la Planilla de Pagos Nº " & numplanilla & ".")
@@ -511,8 +511,8 @@ Partial Public Class Transferencia
             Exit Sub
         End If
 
-        codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODDEBITO", Val(TextBox1.Text), EmpCodigo)
-        codproveedor = sentFuncion.Validar_Tabla("codproveedor", "debitos", "CODDEBITO", Val(TextBox1.Text), EmpCodigo)
+        codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODCREDITO", Val(TextBox1.Text), EmpCodigo)
+        codproveedor = sentFuncion.Validar_Tabla("codproveedor", "debitos", "CODCREDITO", Val(TextBox1.Text), EmpCodigo)
         codigodebito = sentFuncion.Validar_Tabla("codplanilla", "planilladetalle", "codplanilla = " & codplanilla & " and codproveedor = " & codproveedor & " --", Val(TextBox1.Text), EmpCodigo)
         If codigodebito > 0 Then
             numplanilla = sentFuncion.Validar_Tabla("numplanilla", "planilla", "codplanilla = " & codigodebito & "--", Val(TextBox1.Text), EmpCodigo)
