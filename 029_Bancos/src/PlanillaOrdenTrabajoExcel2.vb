@@ -212,6 +212,49 @@ Public Class PlanillaOrdenTrabajoExcel2
         documentoXML.Save(f.FullName)
     End Sub
 
+    ''' <summary>
+    ''' Gives the controls the display settings of Principal (size and colour by kind of control,
+    ''' the size a quarter point over the setting) and lets Escape close the form from any of them.
+    ''' </summary>
+    Private Sub AsignarEventos(ByVal elControl As Control)
+        Dim tamanoSub1 As Single = TAMANO1 + 0.25
+        Dim tamanoSub2 As Single = TAMANO2 + 0.25
+        Dim tamanoSub3 As Single = TAMANO3 + 0.25
+
+        Dim Control As Control
+        For Each Control In elControl.Controls
+
+            If Control.GetType.Name = "TextBox" Or _
+               Control.GetType.Name = "RadioButton" Or _
+               Control.GetType.Name = "TxtConta" Or _
+               Control.GetType.Name = "ComboBox" Or _
+               Control.GetType.Name = "TxtMoneda" Or _
+               Control.GetType.Name = "DataGrid" Then
+
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub1, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(sentFuncion.ColorRed(CONCOLOR1)), CByte(sentFuncion.ColorGreen(CONCOLOR1)), CByte(sentFuncion.ColorBlue(CONCOLOR1)))
+            End If
+
+            If Control.GetType.Name = "Label" Or Control.GetType.Name = "GroupBox" Then
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub2, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(sentFuncion.ColorRed(CONCOLOR2)), CByte(sentFuncion.ColorGreen(CONCOLOR2)), CByte(sentFuncion.ColorBlue(CONCOLOR2)))
+            End If
+
+            If Control.GetType.Name = "CheckBox" Then
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub1, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(sentFuncion.ColorRed(CONCOLOR4)), CByte(sentFuncion.ColorGreen(CONCOLOR4)), CByte(sentFuncion.ColorBlue(CONCOLOR4)))
+            End If
+
+            If Control.GetType.Name = "Button" Then
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub3, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(sentFuncion.ColorRed(CONCOLOR3)), CByte(sentFuncion.ColorGreen(CONCOLOR3)), CByte(sentFuncion.ColorBlue(CONCOLOR3)))
+            End If
+
+            AddHandler Control.KeyPress, AddressOf Salir
+
+        Next
+    End Sub
+
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim Keyascii As Short = CShort(Asc(e.KeyChar))
         ' 27 is Escape.

@@ -46,6 +46,54 @@ Public Class PlanillaServicioFennobex
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Gives the controls the display settings of Principal (size and colour by kind of control,
+    ''' the size a quarter point over the setting) and lets Escape close the form from any of them.
+    ''' </summary>
+    Private Sub AsignarEventos(ByVal elControl As Control)
+        Dim tamanoSub1 As Single = TAMANO1 + 0.25
+        Dim tamanoSub2 As Single = TAMANO2 + 0.25
+        Dim tamanoSub3 As Single = TAMANO3 + 0.25
+
+        Dim Control As Control
+        For Each Control In elControl.Controls
+
+            If Control.GetType.Name = "TextBox" Or _
+               Control.GetType.Name = "RadioButton" Or _
+               Control.GetType.Name = "TxtConta" Or _
+               Control.GetType.Name = "ComboBox" Or _
+               Control.GetType.Name = "TxtMoneda" Or _
+               Control.GetType.Name = "DataGrid" Then
+
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub1, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(funcion.ColorRed(CONCOLOR1)), CByte(funcion.ColorGreen(CONCOLOR1)), CByte(funcion.ColorBlue(CONCOLOR1)))
+            End If
+
+            If Control.GetType.Name = "Label" Or Control.GetType.Name = "GroupBox" Then
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub2, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(funcion.ColorRed(CONCOLOR2)), CByte(funcion.ColorGreen(CONCOLOR2)), CByte(funcion.ColorBlue(CONCOLOR2)))
+            End If
+
+            If Control.GetType.Name = "CheckBox" Then
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub1, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(funcion.ColorRed(CONCOLOR4)), CByte(funcion.ColorGreen(CONCOLOR4)), CByte(funcion.ColorBlue(CONCOLOR4)))
+            End If
+
+            If Control.GetType.Name = "Button" Then
+                Control.Font = New Font("Microsoft Sans Serif", tamanoSub3, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                Control.ForeColor = System.Drawing.Color.FromArgb(CByte(funcion.ColorRed(CONCOLOR3)), CByte(funcion.ColorGreen(CONCOLOR3)), CByte(funcion.ColorBlue(CONCOLOR3)))
+            End If
+
+            AddHandler Control.KeyPress, AddressOf Salir
+
+        Next
+    End Sub
+
+    Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        ' 27 is Escape.
+        If Asc(e.KeyChar) = 27 Then Me.Close()
+    End Sub
+
     Private Sub Limpiar()
         TextBox1.Text = ""
         FlatComboBox1.Text = ""
