@@ -412,7 +412,7 @@ Public Class PlanillaOrdenTrabajoExcel2
             ' The dialog's table must contain Codoperacion, comprobante, Fecha_mov, tipo_mov,
             ' importeC and importeD. A missing column raises when it is read.
             NumComprobante = ImportarExtractoCuenta.DsVerifica(Val(TextBox1.Tag), TextBox2.Text, Planilla.Rows(fila)("comprobante"))
-            If (NumComprobante.Rows.Count >= 0) Then
+            If (NumComprobante.Rows.Count = 0) Then
                 dtDetalle.Rows(lin - 1)("Codoperacion") = Planilla.Rows(fila)("Codoperacion")
                 dtDetalle.Rows(lin - 1)("comprobante") = Planilla.Rows(fila)("comprobante")
                 dtDetalle.Rows(lin - 1)("Fecha_mov") = Planilla.Rows(fila)("Fecha_mov")
