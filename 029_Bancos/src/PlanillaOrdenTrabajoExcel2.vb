@@ -680,7 +680,7 @@ Public Class PlanillaOrdenTrabajoExcel2
         ' An empty text gives Val = 0.
         TextBox4.DataBindings.Add(New Binding("text", dtCodigo, "CODOPERACION"))
         dtDescripcion.Rows.Clear()
-        dtDescripcion = ImportarExtractoCuenta.DsRecorrerDescripcion(Val(TextBox4.Text)) 'Codoperacion
+        dtDescripcion = ImportarExtractoCuenta.DsRecorrerDescripcion(Val(TextBox4.Text)).Copy() 'Codoperacion
         TextBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODBANCO"))
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMBANCO"))
         Label13.DataBindings.Add(New Binding("Text", dtDescripcion, "DESBANCO"))
@@ -706,7 +706,7 @@ Public Class PlanillaOrdenTrabajoExcel2
         LimpiarDatabinds()
 
         dtDescripcion.Rows.Clear()
-        dtDescripcion = ImportarExtractoCuenta.DsRecorrerDescripcion(Val(TextBox4.Text)) 'Codoperacion
+        dtDescripcion = ImportarExtractoCuenta.DsRecorrerDescripcion(Val(TextBox4.Text)).Copy() 'Codoperacion
         TextBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODBANCO"))
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMBANCO"))
         Label13.DataBindings.Add(New Binding("Text", dtDescripcion, "DESBANCO"))
