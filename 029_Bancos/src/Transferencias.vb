@@ -25,7 +25,7 @@ Partial Public Class Transferencia
 
 #Region "   Sub ColorChanged"
 
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Volvemos a dibujar el formulario
         Me.Refresh()
 
@@ -59,7 +59,7 @@ Partial Public Class Transferencia
 
 #Region "   Resize"
 
-    Private Sub _Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub _Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Me.Refresh()
     End Sub
 
@@ -110,7 +110,7 @@ Partial Public Class Transferencia
 
 #Region "   _Closing"
 
-    Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Grabamos las configuraciones del Formulario
         ' 1- Colores
         '       1.1 - Color1
@@ -285,7 +285,7 @@ Partial Public Class Transferencia
 
 #Region "   Load"
 
-    Private Sub _Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub _Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         texto()
         Limpiar()
         CargarCotizacion()
@@ -295,45 +295,45 @@ Partial Public Class Transferencia
 #End Region
 
 #Region "    Cuerpo"
-    Private Sub cmdNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdNuevo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNuevo.Click
         Nuevo()
     End Sub
 
-    Private Sub cmdModificar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdModificar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdModificar.Click
         Modificar()
     End Sub
 
-    Private Sub cmdGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdGrabar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGrabar.Click
         Grabar()
     End Sub
 
-    Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Cancelar()
     End Sub
 
-    Private Sub cmdEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEliminar.Click
 
         Eliminar()
 
     End Sub
 
-    Private Sub cmdPrimero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrimero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrimero.Click
         Primero()
     End Sub
 
-    Private Sub cmdAnterior_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAnterior_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnterior.Click
         Anterior()
     End Sub
 
-    Private Sub cmdSiguiente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSiguiente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSiguiente.Click
         Siguiente()
     End Sub
 
-    Private Sub cmdUltimo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdUltimo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUltimo.Click
         Ultimo()
     End Sub
 
-    Private Sub cmdBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBuscar.Click
 
         Buscar()
     End Sub
@@ -374,7 +374,7 @@ Partial Public Class Transferencia
             End If
             Dim codplanilla As Long
             Dim numplanilla As String
-            codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODDEBITO", Val(TextBox1.Text), EmpCodigo)
+            codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODCREDITO", Val(TextBox1.Text), EmpCodigo)
             If codplanilla > 0 Then
                 numplanilla = sentFuncion.Validar_Tabla("numplanilla", "planilla", "codplanilla = " & codplanilla & "--", Val(TextBox1.Text), EmpCodigo)
                 Mensaje("No puede modificar este cheque porque esta asociado a la Planilla de Pagos Nº " & numplanilla & ".")
@@ -383,11 +383,11 @@ Partial Public Class Transferencia
             cmdModificar.Tag = Val(codpagos)
 
             Dim CodResult As String = funcion.ExecuteScalar("SELECT CODDEBITO FROM DEBITOS WHERE CODCREDITO = " & Val(TextBox1.Text) & "")
-            If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", CodResult & "'---", EmpCodigo) <> 0 Then
+            If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", CodResult, EmpCodigo) <> 0 Then
                 Mensaje("Este movimiento ya fue integrado a la Contabilidad!")
                 Exit Sub
             End If
-            If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text) & "'---", EmpCodigo) <> 0 Then
+            If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text), EmpCodigo) <> 0 Then
                 Mensaje("Este Movimiento ya paso a Contabilidad!!")
                 Exit Sub
             End If
@@ -502,17 +502,17 @@ Partial Public Class Transferencia
         Dim codigodebito As Long
         Dim resultados As String
         resultados = funcion.ExecuteScalar("SELECT CODDEBITO FROM DEBITOS WHERE CODCREDITO = " & Val(TextBox1.Text) & "")
-        If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", resultados & "'---", EmpCodigo) <> 0 Then
+        If sentFuncion.Validar_Tabla("CODDEBITO", "MOVIASIENTOMOVI", "CODDEBITO", resultados, EmpCodigo) <> 0 Then
             Mensaje("Este movimiento ya fue integrado a la Contabilidad!")
             Exit Sub
         End If
-        If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text) & "'---", EmpCodigo) <> 0 Then
+        If sentFuncion.Validar_Tabla("CODCREDITO", "MOVIASIENTOMOVI", "CODCREDITO", Val(TextBox1.Text), EmpCodigo) <> 0 Then
             Mensaje("Este Movimiento ya paso a Contabilidad!!")
             Exit Sub
         End If
 
-        codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODDEBITO", Val(TextBox1.Text), EmpCodigo)
-        codproveedor = sentFuncion.Validar_Tabla("codproveedor", "debitos", "CODDEBITO", Val(TextBox1.Text), EmpCodigo)
+        codplanilla = sentFuncion.Validar_Tabla("codplanilla", "debitos", "CODCREDITO", Val(TextBox1.Text), EmpCodigo)
+        codproveedor = sentFuncion.Validar_Tabla("codproveedor", "debitos", "CODCREDITO", Val(TextBox1.Text), EmpCodigo)
         codigodebito = sentFuncion.Validar_Tabla("codplanilla", "planilladetalle", "codplanilla = " & codplanilla & " and codproveedor = " & codproveedor & " --", Val(TextBox1.Text), EmpCodigo)
         If codigodebito > 0 Then
             numplanilla = sentFuncion.Validar_Tabla("numplanilla", "planilla", "codplanilla = " & codigodebito & "--", Val(TextBox1.Text), EmpCodigo)
