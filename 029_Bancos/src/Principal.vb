@@ -63,12 +63,18 @@ Public Module Principal
     Public MDI As Form
 
     ''' <summary>
-    ''' The program's entry point. The start proper (the user and company chosen and checked
-    ''' through Funcion.usuario, the session values set, MDIBancos opened with its menu) is still
-    ''' to come; until then it only reads the program-wide settings.
+    ''' The program's entry point: reads the program-wide settings, asks the sign-in (Inicio: the
+    ''' company, user and password, checked through Funcion.usuario, which sets the session values)
+    ''' and, once it passes, runs MDIBancos with its menu until it is closed. Cancelling the sign-in
+    ''' ends the program.
     ''' </summary>
     Public Sub Main()
         Configuraciones()
+        Dim ingreso As New Inicio
+        If ingreso.ShowDialog() <> DialogResult.OK Then Exit Sub
+        ingreso.Dispose()
+        MDI = New MDIBancos
+        Application.Run(MDI)
     End Sub
 
     ''' <summary>
