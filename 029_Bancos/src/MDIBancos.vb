@@ -13,9 +13,9 @@ Partial Public Class MDIBancos
     ''' rather than to the imported TalnoTec namespace. Types from that namespace must be
     ''' written with a Global prefix here.
     ''' </summary>
-    Private talnoTec As Informes
+    Private talnoTec As New Informes
     Private Direccion As String
-    Private sentSistema As Sistema
+    Private sentSistema As New Sistema
 
     ''' <summary>
     ''' WithEvents lets handlers bind through Handles clauses. Assigning a new instance to one of
@@ -52,7 +52,7 @@ Partial Public Class MDIBancos
     ''' The type is written as Funcion.Funcion because the imported namespace and the class share a
     ''' name. A bare Funcion here could resolve to the namespace.
     ''' </summary>
-    Private sentFuncion As Funcion.Funcion
+    Private sentFuncion As New Funcion.Funcion
     Private components As System.ComponentModel.IContainer
 
     ''' <summary>
