@@ -1,0 +1,95 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' MDIBancos' menu under Xvfb, as the signed-in user works it: Bancos › Cambiar de Empresa closes
+' the open screens and asks the sign-in again, here for company 88 (branch and user 2801), whose
+' session and labels follow.
+Public Class MDIBancosMenuTests
+    Inherits CierraMensajes
+    Implements IDisposable
+
+    Private ReadOnly f As New Funcion.Funcion
+    Private ReadOnly sesion As Object() = {Principal.UsuCodigo, Principal.UsuDescripcion, Principal.UsuNivel, Principal.EmpCodigo, Principal.EmpDescripcion, Principal.SucCodigo, Principal.SucDescripcion, Principal.IpMaquina}
+
+    Public Sub New()
+        Limpiar()
+        Assert.True(f.Insertar("INSERT INTO EMPRESA (CODEMPRESA, NOMFANTASIA, DESEMPRESA) VALUES (88, 'EMPRESA 88', 'EMPRESA 88') " &
+            "INSERT INTO SUCURSAL (CODSUCURSAL, CODEMPRESA, NUMSUCURSAL, DESSUCURSAL, CODSUCURSALPERTENECE) VALUES (2801, 88, '2801', 'SUCURSAL 2801', NULL) " &
+            "INSERT INTO USUARIO (CODUSUARIO, CODEMPRESA, DESUSUARIO, PASSUSUARIO, NIVELCUENTA) VALUES (2801, 88, 'usuario2801', 'clave2801', 2)"))
+        ' Signed in as admin in company 1.
+        Principal.UsuCodigo = 1 : Principal.UsuDescripcion = "admin" : Principal.UsuNivel = 1
+        Principal.EmpCodigo = 1 : Principal.EmpDescripcion = "EMPRESA PRINCIPAL"
+        Principal.SucCodigo = 1 : Principal.SucDescripcion = "1 CASA CENTRAL"
+    End Sub
+
+    Private Sub Limpiar()
+        f.Insertar("DELETE FROM USUARIO WHERE CODUSUARIO = 2801 DELETE FROM SUCURSAL WHERE CODSUCURSAL = 2801 DELETE FROM EMPRESA WHERE CODEMPRESA = 88")
+    End Sub
+
+    Private Sub Terminar() Implements IDisposable.Dispose
+        Limpiar()
+        Principal.UsuCodigo = sesion(0) : Principal.UsuDescripcion = sesion(1) : Principal.UsuNivel = sesion(2)
+        Principal.EmpCodigo = sesion(3) : Principal.EmpDescripcion = sesion(4)
+        Principal.SucCodigo = sesion(5) : Principal.SucDescripcion = sesion(6) : Principal.IpMaquina = sesion(7)
+        MyBase.Dispose()
+    End Sub
+
+    Private Shared Function Caja(ByVal ventana As Form, ByVal nombre As String) As Control
+        Return ventana.Controls.Find(nombre, True)(0)
+    End Function
+
+    ' Clicks the entry of the main menu with that name.
+    Private Shared Sub Elegir(ByVal ventana As MDIBancos, ByVal entrada As String)
+        Buscar(CType(Caja(ventana, "msMenuPrincipal"), MenuStrip).Items, entrada).PerformClick()
+    End Sub
+
+    Private Shared Function Buscar(ByVal items As ToolStripItemCollection, ByVal nombre As String) As ToolStripItem
+        For Each item As ToolStripItem In items
+            If item.Name = nombre Then Return item
+            If TypeOf item Is ToolStripMenuItem Then
+                Dim hallado As ToolStripItem = Buscar(CType(item, ToolStripMenuItem).DropDownItems, nombre)
+                If hallado IsNot Nothing Then Return hallado
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub Cambiar_de_Empresa_cierra_las_pantallas_y_pasa_la_sesion_a_la_empresa_elegida()
+        Using ventana As New MDIBancos
+            ventana.Show()
+            Assert.Equal("EMPRESA PRINCIPAL", Caja(ventana, "lblEmpresa").Text)
+            Dim pantalla As New Pc With {.MdiParent = ventana}
+            pantalla.Show()
+
+            ' The user's hands on the sign-in that the entry asks.
+            Dim usuario As New Timer With {.Interval = 100}
+            AddHandler usuario.Tick, Sub()
+                                         Dim ingreso As Inicio = Application.OpenForms.OfType(Of Inicio)().FirstOrDefault(Function(x) x.Visible)
+                                         If ingreso Is Nothing Then Return
+                                         usuario.Stop()
+                                         CType(Caja(ingreso, "cboEmpresa"), ComboBox).SelectedValue = 88D
+                                         Caja(ingreso, "txtUsuario").Text = "usuario2801"
+                                         Caja(ingreso, "txtPassword").Text = "clave2801"
+                                         CType(Caja(ingreso, "cmdAceptar"), Button).PerformClick()
+                                         If ingreso.Visible Then ingreso.Close()
+                                     End Sub
+            usuario.Start()
+            Try
+                Elegir(ventana, "CambiarDeEmpresaToolStripMenuItem")
+            Finally
+                usuario.Dispose()
+            End Try
+
+            Assert.Empty(Mensajes)
+            Assert.True(pantalla.IsDisposed)
+            Assert.Empty(ventana.MdiChildren)
+            Assert.Equal(88L, Principal.EmpCodigo)
+            Assert.Equal(2801L, Principal.SucCodigo)
+            Assert.Equal(2801L, Principal.UsuCodigo)
+            Assert.Equal(2, Principal.UsuNivel)
+            Assert.Equal("EMPRESA 88 | 2801 SUCURSAL 2801 | usuario2801", Caja(ventana, "lblEmpresa").Text & " | " & Caja(ventana, "lblDatosSucursal").Text & " | " & Caja(ventana, "lblUsuario").Text)
+            ventana.Close()
+        End Using
+    End Sub
+End Class
