@@ -1,0 +1,515 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Empresa
+    Inherits System.Windows.Forms.Form
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents cmdNuevo As System.Windows.Forms.Button
+    Friend WithEvents cmdModificar As System.Windows.Forms.Button
+    Friend WithEvents cmdGrabar As System.Windows.Forms.Button
+    Friend WithEvents cmdCancelar As System.Windows.Forms.Button
+    Friend WithEvents cmdEliminar As System.Windows.Forms.Button
+    Friend WithEvents cmdPrimero As System.Windows.Forms.Button
+    Friend WithEvents cmdAnterior As System.Windows.Forms.Button
+    Friend WithEvents cmdSiguiente As System.Windows.Forms.Button
+    Friend WithEvents cmdUltimo As System.Windows.Forms.Button
+    Friend WithEvents cmdBuscar As System.Windows.Forms.Button
+    Friend WithEvents TopLeftColor As LaMarvin.Windows.Forms.ColorPicker
+    Friend WithEvents BottomRightColor As LaMarvin.Windows.Forms.ColorPicker
+    Friend WithEvents WinPopup1 As WinPopup.WinPopup
+    Friend WithEvents Tool As System.Windows.Forms.ToolTip
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    'NOTA: el Diseñador de Windows Forms necesita el siguiente procedimiento
+    'Se puede modificar usando el Diseñador de Windows Forms.  
+    'No lo modifique con el editor de código.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.TextBox2 = New System.Windows.Forms.TextBox
+        Me.TextBox3 = New System.Windows.Forms.TextBox
+        Me.TextBox4 = New System.Windows.Forms.TextBox
+        Me.TextBox5 = New System.Windows.Forms.TextBox
+        Me.TextBox6 = New System.Windows.Forms.TextBox
+        Me.TextBox7 = New System.Windows.Forms.TextBox
+        Me.TextBox8 = New System.Windows.Forms.TextBox
+        Me.TextBox9 = New System.Windows.Forms.TextBox
+        Me.TextBox10 = New System.Windows.Forms.TextBox
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.Label4 = New System.Windows.Forms.Label
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.Label6 = New System.Windows.Forms.Label
+        Me.Label7 = New System.Windows.Forms.Label
+        Me.Label8 = New System.Windows.Forms.Label
+        Me.Label9 = New System.Windows.Forms.Label
+        Me.Label10 = New System.Windows.Forms.Label
+        Me.cmdNuevo = New System.Windows.Forms.Button
+        Me.cmdModificar = New System.Windows.Forms.Button
+        Me.cmdGrabar = New System.Windows.Forms.Button
+        Me.cmdCancelar = New System.Windows.Forms.Button
+        Me.cmdEliminar = New System.Windows.Forms.Button
+        Me.cmdPrimero = New System.Windows.Forms.Button
+        Me.cmdAnterior = New System.Windows.Forms.Button
+        Me.cmdSiguiente = New System.Windows.Forms.Button
+        Me.cmdUltimo = New System.Windows.Forms.Button
+        Me.cmdBuscar = New System.Windows.Forms.Button
+        Me.TopLeftColor = New LaMarvin.Windows.Forms.ColorPicker
+        Me.BottomRightColor = New LaMarvin.Windows.Forms.ColorPicker
+        Me.WinPopup1 = New WinPopup.WinPopup
+        Me.Tool = New System.Windows.Forms.ToolTip(Me.components)
+        Me.SuspendLayout()
+        '
+        'TextBox1
+        '
+        Me.TextBox1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox1.Location = New System.Drawing.Point(152, 16)
+        Me.TextBox1.MaxLength = 18
+        Me.TextBox1.Name = "TextBox1"
+        Me.TextBox1.Size = New System.Drawing.Size(64, 20)
+        Me.TextBox1.TabIndex = 20
+        Me.TextBox1.Text = "TextBox1"
+        '
+        'TextBox2
+        '
+        Me.TextBox2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox2.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox2.Location = New System.Drawing.Point(152, 40)
+        Me.TextBox2.MaxLength = 60
+        Me.TextBox2.Name = "TextBox2"
+        Me.TextBox2.Size = New System.Drawing.Size(337, 20)
+        Me.TextBox2.TabIndex = 11
+        Me.TextBox2.Text = "TEXTBOX2"
+        '
+        'TextBox3
+        '
+        Me.TextBox3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox3.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox3.Location = New System.Drawing.Point(152, 64)
+        Me.TextBox3.MaxLength = 60
+        Me.TextBox3.Name = "TextBox3"
+        Me.TextBox3.Size = New System.Drawing.Size(337, 20)
+        Me.TextBox3.TabIndex = 12
+        Me.TextBox3.Text = "TEXTBOX3"
+        '
+        'TextBox4
+        '
+        Me.TextBox4.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox4.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox4.Location = New System.Drawing.Point(152, 88)
+        Me.TextBox4.MaxLength = 60
+        Me.TextBox4.Name = "TextBox4"
+        Me.TextBox4.Size = New System.Drawing.Size(337, 20)
+        Me.TextBox4.TabIndex = 13
+        Me.TextBox4.Text = "TEXTBOX4"
+        '
+        'TextBox5
+        '
+        Me.TextBox5.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox5.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox5.Location = New System.Drawing.Point(152, 112)
+        Me.TextBox5.MaxLength = 20
+        Me.TextBox5.Name = "TextBox5"
+        Me.TextBox5.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox5.TabIndex = 14
+        Me.TextBox5.Text = "TEXTBOX5"
+        '
+        'TextBox6
+        '
+        Me.TextBox6.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox6.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox6.Location = New System.Drawing.Point(152, 136)
+        Me.TextBox6.MaxLength = 60
+        Me.TextBox6.Name = "TextBox6"
+        Me.TextBox6.Size = New System.Drawing.Size(337, 20)
+        Me.TextBox6.TabIndex = 15
+        Me.TextBox6.Text = "TEXTBOX6"
+        '
+        'TextBox7
+        '
+        Me.TextBox7.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox7.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox7.Location = New System.Drawing.Point(152, 160)
+        Me.TextBox7.MaxLength = 20
+        Me.TextBox7.Name = "TextBox7"
+        Me.TextBox7.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox7.TabIndex = 16
+        Me.TextBox7.Text = "TEXTBOX7"
+        '
+        'TextBox8
+        '
+        Me.TextBox8.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox8.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox8.Location = New System.Drawing.Point(152, 184)
+        Me.TextBox8.MaxLength = 80
+        Me.TextBox8.Name = "TextBox8"
+        Me.TextBox8.Size = New System.Drawing.Size(337, 20)
+        Me.TextBox8.TabIndex = 17
+        Me.TextBox8.Text = "TEXTBOX8"
+        '
+        'TextBox9
+        '
+        Me.TextBox9.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox9.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox9.Location = New System.Drawing.Point(152, 208)
+        Me.TextBox9.MaxLength = 25
+        Me.TextBox9.Name = "TextBox9"
+        Me.TextBox9.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox9.TabIndex = 18
+        Me.TextBox9.Text = "TEXTBOX9"
+        '
+        'TextBox10
+        '
+        Me.TextBox10.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.TextBox10.Location = New System.Drawing.Point(152, 232)
+        Me.TextBox10.MaxLength = 50
+        Me.TextBox10.Name = "TextBox10"
+        Me.TextBox10.Size = New System.Drawing.Size(337, 20)
+        Me.TextBox10.TabIndex = 19
+        Me.TextBox10.Text = "TextBox10"
+        '
+        'Label1
+        '
+        Me.Label1.BackColor = System.Drawing.Color.Transparent
+        Me.Label1.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label1.Location = New System.Drawing.Point(24, 16)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(120, 20)
+        Me.Label1.TabIndex = 30
+        Me.Label1.Text = "Label1"
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label2
+        '
+        Me.Label2.BackColor = System.Drawing.Color.Transparent
+        Me.Label2.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label2.Location = New System.Drawing.Point(24, 40)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(120, 20)
+        Me.Label2.TabIndex = 31
+        Me.Label2.Text = "Label2"
+        Me.Label2.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label3
+        '
+        Me.Label3.BackColor = System.Drawing.Color.Transparent
+        Me.Label3.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label3.Location = New System.Drawing.Point(24, 64)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(120, 20)
+        Me.Label3.TabIndex = 32
+        Me.Label3.Text = "Label3"
+        Me.Label3.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label4
+        '
+        Me.Label4.BackColor = System.Drawing.Color.Transparent
+        Me.Label4.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label4.Location = New System.Drawing.Point(24, 88)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(120, 20)
+        Me.Label4.TabIndex = 33
+        Me.Label4.Text = "Label4"
+        Me.Label4.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label5
+        '
+        Me.Label5.BackColor = System.Drawing.Color.Transparent
+        Me.Label5.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label5.Location = New System.Drawing.Point(24, 112)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(120, 20)
+        Me.Label5.TabIndex = 34
+        Me.Label5.Text = "Label5"
+        Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label6
+        '
+        Me.Label6.BackColor = System.Drawing.Color.Transparent
+        Me.Label6.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label6.Location = New System.Drawing.Point(24, 136)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(120, 20)
+        Me.Label6.TabIndex = 35
+        Me.Label6.Text = "Label6"
+        Me.Label6.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label7
+        '
+        Me.Label7.BackColor = System.Drawing.Color.Transparent
+        Me.Label7.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label7.Location = New System.Drawing.Point(24, 160)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(120, 20)
+        Me.Label7.TabIndex = 36
+        Me.Label7.Text = "Label7"
+        Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label8
+        '
+        Me.Label8.BackColor = System.Drawing.Color.Transparent
+        Me.Label8.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label8.Location = New System.Drawing.Point(24, 184)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(120, 20)
+        Me.Label8.TabIndex = 37
+        Me.Label8.Text = "Label8"
+        Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label9
+        '
+        Me.Label9.BackColor = System.Drawing.Color.Transparent
+        Me.Label9.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label9.Location = New System.Drawing.Point(24, 208)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(120, 20)
+        Me.Label9.TabIndex = 38
+        Me.Label9.Text = "Label9"
+        Me.Label9.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'Label10
+        '
+        Me.Label10.BackColor = System.Drawing.Color.Transparent
+        Me.Label10.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Label10.Location = New System.Drawing.Point(24, 232)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(120, 20)
+        Me.Label10.TabIndex = 39
+        Me.Label10.Text = "Label10"
+        Me.Label10.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'cmdNuevo
+        '
+        Me.cmdNuevo.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdNuevo.BackColor = System.Drawing.Color.Transparent
+        Me.cmdNuevo.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdNuevo.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdNuevo.Location = New System.Drawing.Point(535, 16)
+        Me.cmdNuevo.Name = "cmdNuevo"
+        Me.cmdNuevo.Size = New System.Drawing.Size(96, 23)
+        Me.cmdNuevo.TabIndex = 0
+        Me.cmdNuevo.Text = "&Nuevo"
+        '
+        'cmdModificar
+        '
+        Me.cmdModificar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdModificar.BackColor = System.Drawing.Color.Transparent
+        Me.cmdModificar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdModificar.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdModificar.Location = New System.Drawing.Point(535, 40)
+        Me.cmdModificar.Name = "cmdModificar"
+        Me.cmdModificar.Size = New System.Drawing.Size(96, 23)
+        Me.cmdModificar.TabIndex = 1
+        Me.cmdModificar.Text = "Modificar"
+        '
+        'cmdGrabar
+        '
+        Me.cmdGrabar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdGrabar.BackColor = System.Drawing.Color.Transparent
+        Me.cmdGrabar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdGrabar.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdGrabar.Location = New System.Drawing.Point(535, 64)
+        Me.cmdGrabar.Name = "cmdGrabar"
+        Me.cmdGrabar.Size = New System.Drawing.Size(96, 23)
+        Me.cmdGrabar.TabIndex = 2
+        Me.cmdGrabar.Text = " Grabar"
+        '
+        'cmdCancelar
+        '
+        Me.cmdCancelar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdCancelar.BackColor = System.Drawing.Color.Transparent
+        Me.cmdCancelar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdCancelar.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdCancelar.Location = New System.Drawing.Point(535, 88)
+        Me.cmdCancelar.Name = "cmdCancelar"
+        Me.cmdCancelar.Size = New System.Drawing.Size(96, 23)
+        Me.cmdCancelar.TabIndex = 3
+        Me.cmdCancelar.Text = "Cancelar"
+        '
+        'cmdEliminar
+        '
+        Me.cmdEliminar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdEliminar.BackColor = System.Drawing.Color.Transparent
+        Me.cmdEliminar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdEliminar.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdEliminar.Location = New System.Drawing.Point(535, 112)
+        Me.cmdEliminar.Name = "cmdEliminar"
+        Me.cmdEliminar.Size = New System.Drawing.Size(96, 23)
+        Me.cmdEliminar.TabIndex = 4
+        Me.cmdEliminar.Text = "Eliminar"
+        '
+        'cmdPrimero
+        '
+        Me.cmdPrimero.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdPrimero.BackColor = System.Drawing.Color.Transparent
+        Me.cmdPrimero.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdPrimero.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdPrimero.Location = New System.Drawing.Point(630, 16)
+        Me.cmdPrimero.Name = "cmdPrimero"
+        Me.cmdPrimero.Size = New System.Drawing.Size(96, 23)
+        Me.cmdPrimero.TabIndex = 5
+        Me.cmdPrimero.Text = "Primero"
+        '
+        'cmdAnterior
+        '
+        Me.cmdAnterior.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdAnterior.BackColor = System.Drawing.Color.Transparent
+        Me.cmdAnterior.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdAnterior.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdAnterior.Location = New System.Drawing.Point(630, 40)
+        Me.cmdAnterior.Name = "cmdAnterior"
+        Me.cmdAnterior.Size = New System.Drawing.Size(96, 23)
+        Me.cmdAnterior.TabIndex = 6
+        Me.cmdAnterior.Text = "Anterior"
+        '
+        'cmdSiguiente
+        '
+        Me.cmdSiguiente.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdSiguiente.BackColor = System.Drawing.Color.Transparent
+        Me.cmdSiguiente.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdSiguiente.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdSiguiente.Location = New System.Drawing.Point(630, 64)
+        Me.cmdSiguiente.Name = "cmdSiguiente"
+        Me.cmdSiguiente.Size = New System.Drawing.Size(96, 23)
+        Me.cmdSiguiente.TabIndex = 7
+        Me.cmdSiguiente.Text = "Siguiente"
+        '
+        'cmdUltimo
+        '
+        Me.cmdUltimo.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdUltimo.BackColor = System.Drawing.Color.Transparent
+        Me.cmdUltimo.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdUltimo.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdUltimo.Location = New System.Drawing.Point(630, 88)
+        Me.cmdUltimo.Name = "cmdUltimo"
+        Me.cmdUltimo.Size = New System.Drawing.Size(96, 23)
+        Me.cmdUltimo.TabIndex = 8
+        Me.cmdUltimo.Text = "Ultimo"
+        '
+        'cmdBuscar
+        '
+        Me.cmdBuscar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdBuscar.BackColor = System.Drawing.Color.Transparent
+        Me.cmdBuscar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdBuscar.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdBuscar.Location = New System.Drawing.Point(630, 112)
+        Me.cmdBuscar.Name = "cmdBuscar"
+        Me.cmdBuscar.Size = New System.Drawing.Size(96, 23)
+        Me.cmdBuscar.TabIndex = 9
+        Me.cmdBuscar.Text = "Buscar"
+        '
+        'TopLeftColor
+        '
+        Me.TopLeftColor.Color = System.Drawing.Color.SteelBlue
+        Me.TopLeftColor.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.TopLeftColor.ForeColor = System.Drawing.Color.Cyan
+        Me.TopLeftColor.Location = New System.Drawing.Point(0, 0)
+        Me.TopLeftColor.Name = "TopLeftColor"
+        Me.TopLeftColor.Size = New System.Drawing.Size(12, 12)
+        Me.TopLeftColor.TabIndex = 201
+        Me.TopLeftColor.Text = "ColorPicker1"
+        Me.TopLeftColor.TextDisplayed = False
+        '
+        'BottomRightColor
+        '
+        Me.BottomRightColor.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.BottomRightColor.Color = System.Drawing.Color.PapayaWhip
+        Me.BottomRightColor.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.BottomRightColor.Location = New System.Drawing.Point(732, 266)
+        Me.BottomRightColor.Name = "BottomRightColor"
+        Me.BottomRightColor.Size = New System.Drawing.Size(12, 12)
+        Me.BottomRightColor.TabIndex = 202
+        Me.BottomRightColor.Text = "ColorPicker1"
+        Me.BottomRightColor.TextDisplayed = False
+        '
+        'WinPopup1
+        '
+        Me.WinPopup1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.WinPopup1.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.WinPopup1.ImeMode = System.Windows.Forms.ImeMode.NoControl
+        Me.WinPopup1.Location = New System.Drawing.Point(496, 168)
+        Me.WinPopup1.Name = "WinPopup1"
+        Me.WinPopup1.Size = New System.Drawing.Size(230, 100)
+        Me.WinPopup1.TabIndex = 200
+        Me.WinPopup1.Visible = False
+        Me.WinPopup1.WinPopupAutoHide = False
+        Me.WinPopup1.WinPopupAutoShow = False
+        Me.WinPopup1.WinPopupGosth = False
+        Me.WinPopup1.WinPopupGosthSpeed = 25
+        '
+        'Empresa
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(744, 278)
+        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.TextBox3)
+        Me.Controls.Add(Me.TextBox4)
+        Me.Controls.Add(Me.TextBox5)
+        Me.Controls.Add(Me.TextBox6)
+        Me.Controls.Add(Me.TextBox7)
+        Me.Controls.Add(Me.TextBox8)
+        Me.Controls.Add(Me.TextBox9)
+        Me.Controls.Add(Me.TextBox10)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.cmdNuevo)
+        Me.Controls.Add(Me.cmdModificar)
+        Me.Controls.Add(Me.cmdGrabar)
+        Me.Controls.Add(Me.cmdCancelar)
+        Me.Controls.Add(Me.cmdEliminar)
+        Me.Controls.Add(Me.cmdPrimero)
+        Me.Controls.Add(Me.cmdAnterior)
+        Me.Controls.Add(Me.cmdSiguiente)
+        Me.Controls.Add(Me.cmdUltimo)
+        Me.Controls.Add(Me.cmdBuscar)
+        Me.Controls.Add(Me.TopLeftColor)
+        Me.Controls.Add(Me.BottomRightColor)
+        Me.Controls.Add(Me.WinPopup1)
+        Me.Name = "Empresa"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Empresa"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class
