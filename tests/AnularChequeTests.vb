@@ -8,17 +8,6 @@ Public Class AnularChequeTests
 
     Private ReadOnly f As New Funcion.Funcion
 
-    Private Shared Function Control(ByVal ventana As Form, ByVal nombre As String) As Control
-        Return ventana.Controls.Find(nombre, True)(0)
-    End Function
-
-    ' Types into a box and leaves it, as the user does: its Validated runs.
-    Private Shared Sub Escribir(ByVal ventana As Form, ByVal caja As String, ByVal texto As String, ByVal siguiente As String)
-        Control(ventana, caja).Focus()
-        Control(ventana, caja).Text = texto
-        Control(ventana, siguiente).Focus()
-    End Sub
-
     Private Sub Limpiar()
         Assert.True(f.Insertar("DELETE FROM ORDENPAGOCHEQUE WHERE CODEMPRESA = 86 DELETE FROM DEBITOS WHERE CODEMPRESA = 86 " &
                                "DELETE FROM TIPOCHEQUE WHERE CODEMPRESA = 86 DELETE FROM TIPODEBITO WHERE CODEMPRESA = 86 " &

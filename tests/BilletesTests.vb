@@ -6,21 +6,6 @@ Imports Xunit
 Public Class BilletesTests
     Private ReadOnly f As New Funcion.Funcion
 
-    Private Shared Function Control(ByVal ventana As Form, ByVal nombre As String) As Control
-        Return ventana.Controls.Find(nombre, True)(0)
-    End Function
-
-    Private Shared Sub Pulsar(ByVal ventana As Form, ByVal boton As String)
-        CType(Control(ventana, boton), Button).PerformClick()
-    End Sub
-
-    ' Types into a box and leaves it, as the user does: its Validated runs.
-    Private Shared Sub Escribir(ByVal ventana As Form, ByVal caja As String, ByVal texto As String, ByVal siguiente As String)
-        Control(ventana, caja).Focus()
-        Control(ventana, caja).Text = texto
-        Control(ventana, siguiente).Focus()
-    End Sub
-
     Private Sub Limpiar()
         Assert.True(f.Insertar("DELETE FROM BILLETES WHERE CODEMPRESA = 86 DELETE FROM MONEDA WHERE CODEMPRESA = 86"))
     End Sub

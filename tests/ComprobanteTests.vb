@@ -6,21 +6,6 @@ Imports Xunit
 Public Class ComprobanteTests
     Private ReadOnly f As New Funcion.Funcion
 
-    Private Shared Function Control(ByVal ventana As Form, ByVal nombre As String) As Control
-        Return ventana.Controls.Find(nombre, True)(0)
-    End Function
-
-    Private Shared Sub Pulsar(ByVal ventana As Form, ByVal boton As String)
-        CType(Control(ventana, boton), Button).PerformClick()
-    End Sub
-
-    ' Types into a box and leaves it, as the user does: its Validated runs.
-    Private Shared Sub Escribir(ByVal ventana As Form, ByVal caja As String, ByVal texto As String, ByVal siguiente As String)
-        Control(ventana, caja).Focus()
-        Control(ventana, caja).Text = texto
-        Control(ventana, siguiente).Focus()
-    End Sub
-
     Private Shared Sub Marcar(ByVal ventana As Form, ByVal casilla As String, ByVal valor As Boolean)
         CType(Control(ventana, casilla), CheckBox).Checked = valor
     End Sub

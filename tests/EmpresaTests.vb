@@ -5,14 +5,6 @@ Imports Xunit
 Public Class EmpresaTests
     Private ReadOnly f As New Funcion.Funcion
 
-    Private Shared Function Control(ByVal ventana As Form, ByVal nombre As String) As Control
-        Return ventana.Controls.Find(nombre, True)(0)
-    End Function
-
-    Private Shared Sub Pulsar(ByVal ventana As Form, ByVal boton As String)
-        CType(Control(ventana, boton), Button).PerformClick()
-    End Sub
-
     Private Sub Limpiar()
         Assert.True(f.Insertar("DELETE FROM EMPRESA WHERE NOMFANTASIA LIKE 'EMPRESA 2601%'"))
     End Sub

@@ -6,14 +6,6 @@ Imports Xunit
 Public Class MonedaTests
     Private ReadOnly f As New Funcion.Funcion
 
-    Private Shared Function Control(ByVal ventana As Form, ByVal nombre As String) As Control
-        Return ventana.Controls.Find(nombre, True)(0)
-    End Function
-
-    Private Shared Sub Pulsar(ByVal ventana As Form, ByVal boton As String)
-        CType(Control(ventana, boton), Button).PerformClick()
-    End Sub
-
     Private Sub Limpiar()
         Assert.True(f.Insertar("DELETE FROM COTIZACION WHERE CODEMPRESA = 86 DELETE FROM CONFIGURACION WHERE CODEMPRESA = 86 " &
                                "DELETE FROM MONEDA WHERE CODEMPRESA = 86"))
