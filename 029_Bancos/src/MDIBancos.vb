@@ -52,7 +52,7 @@ Partial Public Class MDIBancos
     ''' The type is written as Funcion.Funcion because the imported namespace and the class share a
     ''' name. A bare Funcion here could resolve to the namespace.
     ''' </summary>
-    Private sentFuncion As Funcion.Funcion
+    Private sentFuncion As New Funcion.Funcion
     Private components As System.ComponentModel.IContainer
 
     ''' <summary>
