@@ -163,7 +163,7 @@ Partial Public Class MDIBancos
     ''' Abre Conciliacion de Debitos
     ''' </summary>
     Private Sub ConciliaciónDeChequesToolStripMenuItem_Click_2(sender As Object, e As EventArgs)
-        Dim conciban As New ConciliacionDebitos
+        Dim conciban As New ConciCheque
         ' These buttons are new local instances, not controls of the dialog. They fill the eight
         ' button parameters of Otorgarpermisos_sin_reporte.
         Dim btnAnterior As New Button
@@ -376,7 +376,7 @@ Partial Public Class MDIBancos
     ''' Abre Desconciliacion de cheques
     ''' </summary>
     Private Sub DesconciliacionDeChequesToolStripMenuItem_Click(sender As Object, e As EventArgs)
-        Dim control As New DesconciliacionDebitos
+        Dim control As New DesConciCheque
 
         Dim btnAnterior As New Button
         Dim btnPrimero As New Button

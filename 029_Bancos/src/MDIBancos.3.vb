@@ -41,7 +41,7 @@ Partial Public Class MDIBancos
 
     Private Sub ResumenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        Dim f As New ResumenDepositosRealizados
+        Dim f As New ResumenDepositosRealizadosRecaudador
         ' ToolStripMenuItem13_Click uses this same key. One permission entry therefore controls
         ' both menu entries.
         ModuloCodigo = "ResumenDepositosRealizados"
@@ -170,7 +170,7 @@ Partial Public Class MDIBancos
     End Sub
 
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
-        Dim f As New RangoLIbroBancos
+        Dim f As New RangoIngEgreso
         ModuloCodigo = "RangoLIbroBancos"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
             MsgBox("Acceso Denegado", vbCritical, "Control de Acceso")
@@ -283,7 +283,7 @@ Partial Public Class MDIBancos
     End Sub
 
     Private Sub ToolStripMenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim f As New ResumenDepositosRealizados
+        Dim f As New ResumenDepositosRealizadosRecaudador
         ModuloCodigo = "ResumenDepositosRealizados"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
             MsgBox("Acceso Denegado", vbCritical, "Control de Acceso")
