@@ -11,22 +11,10 @@ Imports System.ComponentModel
 ''' </summary>
 Public Class ChequesEmitidosXProveedor
     Inherits System.Windows.Forms.Form
-    Dim TalnoTec As New TalnoTec.Informes
     Dim sentFuncion As New Funcion.Funcion
     Dim condiciones As String = ""
-    Dim orden As String = ""
-    Dim existencia As Long = 0
-    Dim costo As Long = 0
-    Dim moneda_informe As Long = 0
-    Dim fecha_ingreso As Boolean
-    Dim ann As New Funcion.Sistema
-    Dim CargarDatos As Boolean = True
-    Private ds As New DataSet
-
-    Private Dsdetalle As New DataSet
     Private Color1 As String
     Private Color2 As String
-    Private decimales As Integer
     Private candecimales As Integer
 
     ''' <summary>
@@ -213,7 +201,6 @@ Public Class ChequesEmitidosXProveedor
         Label30.Text = ""
         Fecha2.Text = Today.ToShortDateString
         Campo_clave_tablas = 0
-        fecha_ingreso = False
         MonedaPredeterminada()
         TextBox1.Focus()
     End Sub
@@ -439,21 +426,6 @@ Public Class ChequesEmitidosXProveedor
             ArmarCondicion()
             InformeChequesXProveedor()
         End If
-    End Sub
-    ''' <summary>
-    ''' Builds today's date as dd/MM/yyyy, for example day 7 of month 3 gives "07/03/" followed by
-    ''' the year.
-    ''' </summary>
-    Private Function funFecha() As String
-        Dim dia As String
-        dia = Format(Now, "dd")
-        dia = dia & "/" & Format(Now, "MM")
-        dia = dia & "/" & Format(Now, "yyyy")
-        funFecha = dia
-
-    End Function
-    Private Sub cmdCerrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Me.Close()
     End Sub
     ''' <summary>
     ''' Any failure, such as no default row making Rows(0) throw, is swallowed. The prompt then

@@ -11,22 +11,10 @@ Imports System.ComponentModel
 ''' </summary>
 Public Class RangoDistriCheques
     Inherits System.Windows.Forms.Form
-    Dim TalnoTec As New TalnoTec.Informes
     Dim sentFuncion As New Funcion.Funcion
     Dim condiciones As String = ""
-    Dim orden As String = ""
-    Dim existencia As Long = 0
-    Dim costo As Long = 0
-    Dim moneda_informe As Long = 0
-    Dim fecha_ingreso As Boolean
-    Dim ann As New Funcion.Sistema
-    Dim CargarDatos As Boolean = True
-    Private ds As New DataSet
-
-    Private Dsdetalle As New DataSet
     Private Color1 As String
     Private Color2 As String
-    Private decimales As Integer
     Private candecimales As Integer
 
     ''' <summary>
@@ -217,7 +205,6 @@ Public Class RangoDistriCheques
         Label6.Text = ""
         Fecha2.Text = Today.ToShortDateString
         Campo_clave_tablas = 0
-        fecha_ingreso = False
         MonedaPredeterminada()
         TextBox1.Focus()
     End Sub
@@ -268,29 +255,6 @@ Public Class RangoDistriCheques
         End If
         If tecla = 0 Then e.Handled = True
     End Sub
-    ''' <summary>
-    ''' The search globals are set before the dialog opens. A returned code of 0 means nothing was
-    ''' picked and leaves the fields as they were.
-    ''' </summary>
-    Public Sub Buscar_Banco()
-        Dim f As New BuscarProducto
-        f.Text = "BANCOS"
-        CodigoBus = "Codbanco"
-        NumCodigoBus = "NumBanco"
-        DescripcionBus = "Desbanco"
-        NombretablaBus = "Banco"
-        f.ShowDialog()
-        If f.DialogResult = Windows.Forms.DialogResult.OK Then
-            Dim f2 As New Parametros
-            f2 = f.ResultadoBusqueda
-            TextBox1.Tag = f2.CodBuscar
-            If Not TextBox1.Tag = 0 Then
-                TextBox1.Text = sentFuncion.Descripcion_Tabla("NUMBANCO", "BANCO", "CODBANCO", TextBox1.Tag, EmpCodigo)
-                Label18.Text = sentFuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", TextBox1.Tag, EmpCodigo)
-            End If
-        End If
-        f.Dispose()
-    End Sub
     Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
         Dim tecla As Short = Asc(e.KeyChar)
         Dim str As Object
@@ -320,28 +284,6 @@ Public Class RangoDistriCheques
             tecla = 0
         End If
         If tecla = 0 Then e.Handled = True
-    End Sub
-    Public Sub Buscar_Cuenta()
-        Dim f As New BuscarProducto
-        f.Text = "CUENTABANCARIA"
-        CodigoBus = "Numcuenta"
-        NumCodigoBus = "Numcuenta"
-        DescripcionBus = "Descripcion"
-        NombretablaBus = "CUENTABANCARIA"
-        ' Limits the search to accounts of the bank whose code is in TextBox1.Tag.
-        f.sentencia_where = " CODBANCO = " & TextBox1.Tag & " and CODEMPRESA = "
-        f.ShowDialog()
-        If f.DialogResult = Windows.Forms.DialogResult.OK Then
-            Dim f2 As New Parametros
-            f2 = f.ResultadoBusqueda
-            TextBox2.Tag = f2.CodBuscar
-            ' The account key is a string, so it is compared with "" rather than 0.
-            If Not TextBox2.Tag = "" Then
-                TextBox2.Text = sentFuncion.Descripcion_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Tag, EmpCodigo)
-                Label30.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Tag, EmpCodigo)
-            End If
-        End If
-        f.Dispose()
     End Sub
     Private Sub TextBox19_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox19.KeyPress
         Dim tecla As Short = Asc(e.KeyChar)
@@ -583,21 +525,6 @@ Public Class RangoDistriCheques
             ArmarCondicion()
             InformeDistriCheques()
         End If
-    End Sub
-    ''' <summary>
-    ''' Builds today's date as dd/MM/yyyy, for example day 7 of month 3 gives "07/03/" followed by
-    ''' the year.
-    ''' </summary>
-    Private Function funFecha() As String
-        Dim dia As String
-        dia = Format(Now, "dd")
-        dia = dia & "/" & Format(Now, "MM")
-        dia = dia & "/" & Format(Now, "yyyy")
-        funFecha = dia
-
-    End Function
-    Private Sub cmdCerrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Me.Close()
     End Sub
     ''' <summary>
     ''' Any failure, such as no default row making Rows(0) throw, is swallowed. The prompt then
