@@ -20,7 +20,6 @@ Public Class AnularCheque
     End Sub
 
     Dim sentDebito As New SentDebitos.SentDebitos
-    Dim sentFuncion As New Funcion.Funcion
     Dim DsMover As New DataSet
 
     Private Color1 As String, Color2 As String
