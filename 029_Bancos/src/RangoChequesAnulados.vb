@@ -616,6 +616,25 @@ Public Class RangoChequesAnulados
             InformeRangoCheques()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Shows the voided cheques of the banks, accounts and due dates that ArmarCondicion put into
+    ''' condiciones, in the chosen currency at the rate in TxtMoneda1.
+    ''' </summary>
+    Public Sub InformeRangoCheques()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfRangoChequesAnulados
+        reporte.SetDataSource(TalnoTec.InfRangoChequesAnulados(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, _
+            Me.TextBox1.Text, Me.TextBox4.Text, Me.TextBox2.Text, Me.TextBox3.Text, Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, condiciones, _
+            Val(Me.TextBox19.Tag), Me.Label12.Text, Me.TextBox19.Text, Me.TxtMoneda1.Text, candecimales, Me.Label30.Text, Me.Label4.Text))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
     ''' <summary>
     ''' Always builds day/month/year with "/" separators from the current time, independent of the
     ''' machine's culture.

@@ -483,6 +483,25 @@ Public Class RangoConcBancaria
 
         End If
     End Sub
+
+    ''' <summary>
+    ''' Shows the movements of the account in the date range: the kind of listing chosen in
+    ''' FlatComboBox1 (0 reconciled, 1 not reconciled, 2 all) is InfConcBancaria's Actual.
+    ''' </summary>
+    Public Sub InformeConcBancaria()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        actual = Me.FlatComboBox1.SelectedIndex
+        reporte = New Reportes.InfConcBancaria
+        reporte.SetDataSource(TalnoTec.InfConcBancaria(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, _
+            Me.TextBox1.Text, Me.Label18.Text, Me.TextBox1.Tag, Me.TextBox2.Text, Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, actual, UsuDescripcion))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
  
     Private Function funFecha() As String
         Dim Fecha As String

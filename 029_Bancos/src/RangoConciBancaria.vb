@@ -466,6 +466,23 @@ Public Class RangoConciBancaria
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows the summary of the account's reconciliation between the two dates.
+    ''' </summary>
+    Public Sub InformeConcBancaria()
+        Dim ventana As New VerInformes
+        Dim ruta As String = New Funcion.Sistema().AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfConciBancaria
+        reporte.SetDataSource(TalnoTec.InfConciBancaria(ruta & "\DsBalance.xsd", Principal.EmpCodigo, Principal.EmpDescripcion, _
+            TextBox1.Text, Label18.Text, TextBox1.Tag, TextBox2.Text, Fecha1.FechaCadena, Fecha2.FechaCadena))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
+
     Private Function funFecha() As String
         Dim sFecha As String
         sFecha = Format$(Now, "dd")

@@ -617,6 +617,25 @@ Public Class RangoExtractoCuentas
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows the statement of the account between the two due dates, in the chosen currency at
+    ''' the rate in TxtMoneda1.
+    ''' </summary>
+    Public Sub InformeExtractoCuentas()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfExtractoCuentas
+        reporte.SetDataSource(TalnoTec.InfExtractoCuentas(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, _
+            TextBox1.Text, Label18.Text, TextBox1.Tag, TextBox2.Text, Label30.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, _
+            Val(TextBox19.Tag), TxtMoneda1.Text, candecimales, Label12.Text))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
+
     Private Sub cmdLimpiar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdLimpiar.Click
         Limpiar()
     End Sub

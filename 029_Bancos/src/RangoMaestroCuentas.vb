@@ -475,6 +475,26 @@ Public Class RangoMaestroCuentas
     End Sub
 
     ''' <summary>
+    ''' Shows the balance of every account of the banks in the range (condiciones), in the report
+    ''' currency of TextBox3: an account in the main currency (mon1) is divided by the report
+    ''' currency's rate (TxtMoneda2), one in the second currency multiplied by its rate (TxtMoneda3).
+    ''' </summary>
+    Public Sub InformeExtractoCuentas()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfMaestroCuentas
+        reporte.SetDataSource(TalnoTec.InfMaestroCuentas(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, _
+            TextBox1.Tag, TextBox2.Tag, TextBox1.Text, TextBox2.Text, Label18.Text, Label30.Text, condiciones, TextBox3.Text, _
+            TxtMoneda2.Text, TxtMoneda3.Text, TextBox3.Tag, Label3.Text, mon1, mon2))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
+
+    ''' <summary>
     ''' Builds the bank-range filter as text that starts with "AND ", so it can be appended after an
     ''' existing WHERE. Single quotes are doubled before embedding. For example, from "01" to "05"
     ''' gives "AND B.NUMBANCO &gt;= '01' AND B.NUMBANCO &lt;= '05' ". Either bound may be empty,

@@ -578,6 +578,25 @@ Public Class RangoNoConcBancaria
         If Validaciones() Then InformeConcBancaria()
 
     End Sub
+
+    ''' <summary>
+    ''' Shows the movements of the account in the date range that are not reconciled
+    ''' (InfConcBancaria's Actual 1).
+    ''' </summary>
+    Public Sub InformeConcBancaria()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        actual = 1
+        reporte = New Reportes.InfConcBancaria
+        reporte.SetDataSource(TalnoTec.InfConcBancaria(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, _
+            TextBox1.Text, Label18.Text, TextBox1.Tag, TextBox2.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, actual, UsuDescripcion))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
     Private Function funFecha() As String
         Dim cadena As String
         ' Builds a dd/MM/yyyy string from the current time, e.g. day 5 of month 3 gives "05/03/"

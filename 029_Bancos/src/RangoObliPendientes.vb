@@ -631,6 +631,25 @@ Public Class RangoObliPendientes
 
     End Sub
 
+    ''' <summary>
+    ''' Shows the post-dated debits of the bank, account and due dates that ArmarCondicion put into
+    ''' condiciones, in the chosen currency at the rate in TxtMoneda1.
+    ''' </summary>
+    Public Sub InformeObliPendientes()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfObliPendientes
+        reporte.SetDataSource(TalnoTec.InfObliPendientes(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, _
+            Me.TextBox1.Text, Me.TextBox2.Text, Me.Label30.Text, Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, condiciones, _
+            Val(Me.TextBox19.Tag), Me.TextBox19.Text, Me.Label12.Text, Me.TxtMoneda1.Text, candecimales))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
+
 #End Region
 
 #Region "FUNCIONES"

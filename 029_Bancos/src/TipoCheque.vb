@@ -666,6 +666,22 @@ Public Class TipoCheque
     End Sub
 
     ''' <summary>
+    ''' Shows the list of the company's types, each with whether it is the default.
+    ''' </summary>
+    Public Sub InformeTipoCheque()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfTipoCheque
+        reporte.SetDataSource(New TalnoTec.Informes().InfTipoCheque(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
+
+    ''' <summary>
     ''' Setting TextBox4 here re-enters TextBox4_TextChanged, which sets the same button again
     ''' without a change, so the loop stops after one round.
     ''' </summary>

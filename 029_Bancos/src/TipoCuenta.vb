@@ -594,4 +594,20 @@ Public Class TipoCuenta
         InformeTipoCuenta()
     End Sub
 
+    ''' <summary>
+    ''' Shows the list of the company's types, each with whether it is the default.
+    ''' </summary>
+    Public Sub InformeTipoCuenta()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfTipoCuenta
+        reporte.SetDataSource(New TalnoTec.Informes().InfTipoCuenta(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
+
 End Class

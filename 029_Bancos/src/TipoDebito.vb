@@ -683,6 +683,22 @@ Public Class TipoDebito
     Private Sub cmdReporte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
         InformeTipoDebito()
     End Sub
+
+    ''' <summary>
+    ''' Shows the list of the company's types, each with whether it is the default.
+    ''' </summary>
+    Public Sub InformeTipoDebito()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfTipoDebito
+        reporte.SetDataSource(New TalnoTec.Informes().InfTipoDebito(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
     Private Sub TxtConta1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtConta1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
