@@ -237,6 +237,7 @@ Public Class TipoDebito
         TxtConta1.Reset = True
         TxtConta1.Mask = TxtConta1.Mask
         TxtConta1.DataBindings.Clear()
+        TxtConta1.Tag = 0
         TextBox2.TabIndex = 1
         TextBox3.TabIndex = 2
 
@@ -356,9 +357,9 @@ Public Class TipoDebito
                     TextBox5.Text = 0
                 End If
                 If cmdGrabar.Text = "&Grabar" Then
-                    ' Val(TxtConta1.Tag) is the internal account key set by TxtConta1_Validated or
-                    ' by the last record load, not the account number shown. A non-zero result
-                    ' means the row was inserted.
+                    ' Val(TxtConta1.Tag) is the internal account key set by TxtConta1_Validated (0
+                    ' after Nuevo's Limpiar), not the account number shown. A non-zero result means
+                    ' the row was inserted.
                     If sentTipoDebito.Insertar(TextBox2.Text, TextBox3.Text, Val(TxtConta1.Tag), TextBox4.Text, TextBox5.Text, RTrim(Label13.Text), UsuCodigo, EmpCodigo) <> 0 Then
                         Mensaje("Registro guardado correctamente")
                     Else
