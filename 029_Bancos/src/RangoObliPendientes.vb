@@ -520,7 +520,7 @@ Public Class RangoObliPendientes
 
         If Me.TextBox2.Text.Length <> 0 Then
             ' Single quotes are doubled so an account containing ' stays inside the SQL literal.
-            condiciones = condiciones & " AND D.NUMCUENTA >= '" & Replace(Me.TextBox2.Text, "'", "''") & "'"
+            condiciones = condiciones & " AND D.NUMCUENTA = '" & Replace(Me.TextBox2.Text, "'", "''") & "'"
         End If
 
         If Me.Fecha1.FechaCadena <> "" And Me.Fecha2.FechaCadena <> "" Then
