@@ -8,12 +8,13 @@ Imports Xunit
 ' reconciled (opening balance 700.000); in March a post-dated cheque of 200.000 written on 05/03
 ' and due on 10/03 (not reconciled), a voided cheque of 50.000 and a deposit of 400.000 in cheques
 ' plus 100.000 in cash on 15/03, reconciled on 20/03. Also the helpers that play the user on a
-' screen and read the report it shows.
-Friend Module Empresa85
-    Private ReadOnly f As New Funcion.Funcion
+' screen and read the report it shows: a class, not a module, so that they are named only where a
+' test imports it.
+Friend NotInheritable Class Empresa85
+    Private Shared ReadOnly f As New Funcion.Funcion
 
     ' The session of a user of company 85, as the start sets it.
-    Public Sub Sesion()
+    Public Shared Sub Sesion()
         Principal.EmpCodigo = 85
         Principal.EmpDescripcion = "EMPRESA 85"
         Principal.SucCodigo = 1
@@ -22,11 +23,11 @@ Friend Module Empresa85
         Principal.UsuDescripcion = "admin"
     End Sub
 
-    Public Sub Ejecutar(ByVal sql As String)
+    Public Shared Sub Ejecutar(ByVal sql As String)
         Assert.True(f.Insertar(sql), sql)
     End Sub
 
-    Public Sub Sembrar()
+    Public Shared Sub Sembrar()
         Borrar()
         Ejecutar("INSERT INTO CONFIGURACION (CODEMPRESA, MONEDA1, MONEDA2) VALUES (85, 2500, 2501) " &
                  "INSERT INTO MONEDA (CODMONEDA, CODEMPRESA, CODUSUARIO, NUMMONEDA, DESMONEDA, SIMBOLO, PRIORIDAD, DECIMALES) VALUES (2500, 85, 1, '1', 'GUARANIES', 'Gs', 1, 0) " &
@@ -48,7 +49,7 @@ Friend Module Empresa85
                  "VALUES (2502, 85, 2500, 'CTA2500', 2502, '12/03/2026', '12/03/2026', 50000, 1, 'ANULADO', 2500, 1, 1)")
     End Sub
 
-    Public Sub Borrar()
+    Public Shared Sub Borrar()
         Ejecutar("DELETE FROM DEBITOS WHERE CODEMPRESA = 85 DELETE FROM CREDITOS WHERE CODEMPRESA = 85 " &
                  "DELETE FROM TIPODEBITO WHERE CODEMPRESA = 85 DELETE FROM TIPOCREDITO WHERE CODEMPRESA = 85 " &
                  "DELETE FROM TIPOCHEQUE WHERE CODEMPRESA = 85 DELETE FROM TIPOCUENTA WHERE CODEMPRESA = 85 " &
@@ -60,24 +61,24 @@ Friend Module Empresa85
     End Sub
 
     ' A control of the form by its name.
-    Public Function Control(Of T As Control)(ByVal ventana As Form, ByVal nombre As String) As T
+    Public Shared Function Hijo(Of T As Control)(ByVal ventana As Form, ByVal nombre As String) As T
         Return CType(ventana.Controls.Find(nombre, True)(0), T)
     End Function
 
     ' Types the text into the box and leaves it, as the user does: its Validated handler runs.
-    Public Sub Escribir(ByVal ventana As Form, ByVal caja As String, ByVal texto As String)
-        Dim c As Control = Control(Of Control)(ventana, caja)
+    Public Shared Sub Escribir(ByVal ventana As Form, ByVal caja As String, ByVal texto As String)
+        Dim c As Control = Hijo(Of Control)(ventana, caja)
         c.Text = texto
         GetType(Control).GetMethod("OnValidated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     ' Presses the form's button, as the user does.
-    Public Sub Pulsar(ByVal ventana As Form, ByVal boton As String)
-        Control(Of Button)(ventana, boton).PerformClick()
+    Public Shared Sub Pulsar(ByVal ventana As Form, ByVal boton As String)
+        Hijo(Of Button)(ventana, boton).PerformClick()
     End Sub
 
     ' Runs accion, answering the confirmation it asks (frmMensaje) with Yes (Enter) or No (Escape).
-    Public Sub Confirmar(ByVal si As Boolean, ByVal accion As Action)
+    Public Shared Sub Confirmar(ByVal si As Boolean, ByVal accion As Action)
         Dim reloj As New Timer With {.Interval = 100}
         AddHandler reloj.Tick, Sub()
                                    For Each mensaje As frmMensaje In Application.OpenForms.OfType(Of frmMensaje)().ToList()
@@ -95,29 +96,29 @@ Friend Module Empresa85
     End Sub
 
     ' The message the form's pop-up shows.
-    Public Function Aviso(ByVal ventana As Form) As String
-        Return Control(Of WinPopup.WinPopup)(ventana, "WinPopup1").WinPopupMensaje
+    Public Shared Function Aviso(ByVal ventana As Form) As String
+        Return Hijo(Of WinPopup.WinPopup)(ventana, "WinPopup1").WinPopupMensaje
     End Function
 
     ' The report windows (VerInformes) open.
-    Public Function Informes() As List(Of VerInformes)
+    Public Shared Function VentanasDeInforme() As List(Of VerInformes)
         Return Application.OpenForms.OfType(Of VerInformes)().ToList()
     End Function
 
     ' The data of the report that the last report window shows (the DataSet the program's code
     ' gave it, kept by the Crystal stand-in), after closing that window.
-    Public Function InformeMostrado() As DataSet
-        Dim ventana As VerInformes = Informes().Last()
-        Dim informe As Object = Control(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(ventana, "MyCrystalReportViewer1").ReportSource
+    Public Shared Function InformeMostrado() As DataSet
+        Dim ventana As VerInformes = VentanasDeInforme().Last()
+        Dim informe As Object = Hijo(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(ventana, "MyCrystalReportViewer1").ReportSource
         ventana.Close()
         Return CType(GetType(CrystalDecisions.CrystalReports.Engine.ReportDocument).GetProperty("Datos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(informe), DataSet)
     End Function
 
-    Public Function Detalle(ByVal ds As DataSet) As DataRow()
+    Public Shared Function Detalle(ByVal ds As DataSet) As DataRow()
         Return ds.Tables("Detalle").Rows.Cast(Of DataRow).ToArray()
     End Function
 
-    Public Function Cabecera(ByVal ds As DataSet) As DataRow
+    Public Shared Function Cabecera(ByVal ds As DataSet) As DataRow
         Return ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
     End Function
-End Module
+End Class

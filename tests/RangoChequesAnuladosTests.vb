@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The voided cheques filter (RangoChequesAnulados): bank and account ranges, due dates and report
 ' currency; Mostrar shows InfRangoChequesAnulados over the rows of Empresa85.
@@ -47,7 +48,7 @@ Public Class RangoChequesAnuladosTests
                 Escribir(ventana, "TextBox4", "B20")
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("El Hasta no puede ser menor al desde. Favor Verifique..", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The reconciliation control filter (RangoConcBancaria): bank, account, reconciliation dates and
 ' the kind of listing; Mostrar shows InfConcBancaria over the rows of Empresa85.
@@ -16,7 +17,7 @@ Public Class RangoConcBancariaTests
                 Escribir(ventana, "TextBox2", "CTA2500")
                 Escribir(ventana, "Fecha1", "01/03/2026")
                 Escribir(ventana, "Fecha2", "31/03/2026")
-                Control(Of ComboBox)(ventana, "FlatComboBox1").SelectedItem = "No Conciliado"
+                Hijo(Of ComboBox)(ventana, "FlatComboBox1").SelectedItem = "No Conciliado"
                 Pulsar(ventana, "cmdActualiza")
                 ' What is not reconciled: the cheque due on 10/03, then the voided one.
                 Dim ds = InformeMostrado()
@@ -28,7 +29,7 @@ Public Class RangoConcBancariaTests
                 Assert.Equal("CHEQUE ANULADO", filas(1)("Campo3"))
                 Assert.Equal("admin", Cabecera(ds)("Campo4"))
 
-                Control(Of ComboBox)(ventana, "FlatComboBox1").SelectedItem = "Conciliado"
+                Hijo(Of ComboBox)(ventana, "FlatComboBox1").SelectedItem = "Conciliado"
                 Pulsar(ventana, "cmdActualiza")
                 filas = Detalle(InformeMostrado())
                 Assert.Equal(New Date(2026, 3, 20), CDate(filas(0)("Campo1")))
@@ -50,7 +51,7 @@ Public Class RangoConcBancariaTests
                 Escribir(ventana, "TextBox1", "B25")
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("Ingrese una Cuenta", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The reconciliation summary filter (RangoConciBancaria): bank, account and both dates; Mostrar
 ' shows InfConciBancaria over the rows of Empresa85.
@@ -45,7 +46,7 @@ Public Class RangoConciBancariaTests
                 Escribir(ventana, "TextBox2", "CTA2500")
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("Ingrese fecha desde", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

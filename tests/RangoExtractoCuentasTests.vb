@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The statement filter (RangoExtractoCuentas): bank, account, due dates and report currency;
 ' Mostrar shows the account's statement (InfExtractoCuentas) over the rows of Empresa85.
@@ -13,12 +14,12 @@ Public Class RangoExtractoCuentasTests
             Using ventana As New RangoExtractoCuentas
                 ventana.Show()
                 ' The default currency (guaraníes) is already chosen.
-                Assert.Equal("GUARANIES", Control(Of Label)(ventana, "Label12").Text)
+                Assert.Equal("GUARANIES", Hijo(Of Label)(ventana, "Label12").Text)
                 Escribir(ventana, "TextBox1", "B25")
                 Escribir(ventana, "TextBox2", "CTA2500")
                 Escribir(ventana, "Fecha1", "01/03/2026")
                 Escribir(ventana, "Fecha2", "31/03/2026")
-                Control(Of Button)(ventana, "cmdActualiza").PerformClick()
+                Hijo(Of Button)(ventana, "cmdActualiza").PerformClick()
                 Dim ds = InformeMostrado()
                 Dim filas = Detalle(ds)
                 Assert.Equal(3, filas.Length)
@@ -46,9 +47,9 @@ Public Class RangoExtractoCuentasTests
             Using ventana As New RangoExtractoCuentas
                 ventana.Show()
                 Escribir(ventana, "TextBox2", "CTA2500")
-                Control(Of Button)(ventana, "cmdActualiza").PerformClick()
+                Hijo(Of Button)(ventana, "cmdActualiza").PerformClick()
                 Assert.Equal("Debe ingresar un banco..verifique..!", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

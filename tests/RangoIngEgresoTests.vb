@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The bank book filter by income and expense (RangoIngEgreso): one or two banks and accounts, dates
 ' and report currency; Mostrar shows InfRangoIngEgreso over the rows of Empresa85 and, for the
@@ -61,7 +62,7 @@ Public Class RangoIngEgresoTests
                 Escribir(ventana, "Fecha1", "01/03/2026")
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("Debe ingresar una cuenta para el segundo banco... Verifique...!", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

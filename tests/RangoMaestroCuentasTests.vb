@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The available funds filter (RangoMaestroCuentas): a range of banks and the report currency with
 ' its rates; Mostrar shows InfMaestroCuentas, today's balance of each account, over the rows of
@@ -14,12 +15,12 @@ Public Class RangoMaestroCuentasTests
             Using ventana As New RangoMaestroCuentas
                 ventana.Show()
                 ' It opens in the main currency (MONEDA1).
-                Assert.Equal("GUARANIES", Control(Of Label)(ventana, "Label3").Text)
+                Assert.Equal("GUARANIES", Hijo(Of Label)(ventana, "Label3").Text)
                 Escribir(ventana, "TextBox1", "B25")
                 Escribir(ventana, "TextBox2", "B25")
                 ' In dollars, at their rate of 7.300.
                 Escribir(ventana, "TextBox3", "2")
-                Assert.Equal("DOLARES", Control(Of Label)(ventana, "Label3").Text)
+                Assert.Equal("DOLARES", Hijo(Of Label)(ventana, "Label3").Text)
                 Pulsar(ventana, "cmdActualiza")
                 Dim ds = InformeMostrado()
                 Dim fila = Detalle(ds).Single()

@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The filter of what is not reconciled (RangoNoConcBancaria): bank, account and dates; Mostrar
 ' shows InfConcBancaria's unreconciled movements over the rows of Empresa85.
@@ -41,7 +42,7 @@ Public Class RangoNoConcBancariaTests
                 Escribir(ventana, "TextBox2", "CTA2500")
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("Ingrese un banco", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

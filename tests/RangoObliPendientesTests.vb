@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The pending obligations filter (RangoObliPendientes): bank, account, due dates and report
 ' currency; Mostrar shows InfObliPendientes, the post-dated debits, over the rows of Empresa85.
@@ -54,7 +55,7 @@ Public Class RangoObliPendientesTests
                 Escribir(ventana, "TextBox1", "B25")
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("Ingrese una Cuenta", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

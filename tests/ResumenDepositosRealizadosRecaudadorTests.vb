@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The deposits by collector filter (ResumenDepositosRealizadosRecaudador): bank, accounts,
 ' collectors, dates, closing and report currency; Mostrar shows the summary and Mostrar Planilla
@@ -82,7 +83,7 @@ Public Class ResumenDepositosRealizadosRecaudadorTests
                 Escribir(ventana, "TextBox3", "R20")
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("El Hasta no puede ser menor al desde. Favor Verifique..", Aviso(ventana))
-                Assert.Empty(Informes())
+                Assert.Empty(VentanasDeInforme())
             End Using
         Finally
             Empresa85.Borrar()

@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The cheque types screen (TipoCheque) of company 85: Nuevo, Grabar, the browse buttons,
 ' Modificar, Eliminar and Reporte, as the user presses them.
@@ -19,29 +20,29 @@ Public Class TipoChequeTests
             Using ventana As New TipoCheque
                 ventana.Show()
                 Pulsar(ventana, "cmdNuevo")
-                Control(Of TextBox)(ventana, "TextBox2").Text = "TC25"
-                Control(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE AL DIA"
-                Control(Of RadioButton)(ventana, "Si").Checked = True
+                Hijo(Of TextBox)(ventana, "TextBox2").Text = "TC25"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE AL DIA"
+                Hijo(Of RadioButton)(ventana, "Si").Checked = True
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("Registro guardado correctamente", Aviso(ventana))
                 Pulsar(ventana, "cmdNuevo")
-                Control(Of TextBox)(ventana, "TextBox2").Text = "TC26"
-                Control(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE DIFERIDO"
-                Control(Of RadioButton)(ventana, "No").Checked = True
+                Hijo(Of TextBox)(ventana, "TextBox2").Text = "TC26"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE DIFERIDO"
+                Hijo(Of RadioButton)(ventana, "No").Checked = True
                 Pulsar(ventana, "cmdGrabar")
                 ' The screen shows the one just saved.
-                Assert.Equal("TC26", Control(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.Equal("TC26", Hijo(Of TextBox)(ventana, "TextBox2").Text)
 
                 Pulsar(ventana, "cmdPrimero")
-                Assert.Equal("TC25", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Assert.Equal("CHEQUE AL DIA", Control(Of TextBox)(ventana, "TextBox3").Text)
-                Assert.True(Control(Of RadioButton)(ventana, "Si").Checked)
+                Assert.Equal("TC25", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.Equal("CHEQUE AL DIA", Hijo(Of TextBox)(ventana, "TextBox3").Text)
+                Assert.True(Hijo(Of RadioButton)(ventana, "Si").Checked)
                 Pulsar(ventana, "cmdSiguiente")
-                Assert.Equal("TC26", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Assert.True(Control(Of RadioButton)(ventana, "No").Checked)
+                Assert.Equal("TC26", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.True(Hijo(Of RadioButton)(ventana, "No").Checked)
 
                 Pulsar(ventana, "cmdModificar")
-                Control(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE A 30 DIAS"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE A 30 DIAS"
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("Registro Modificado", Aviso(ventana))
                 Assert.Equal("CHEQUE AL DIA 1", Tipo("TC25"))
@@ -80,8 +81,8 @@ Public Class TipoChequeTests
                 Pulsar(ventana, "cmdNuevo")
                 Escribir(ventana, "TextBox2", "TC25")
                 Assert.Equal("Código Existe..!!!", Aviso(ventana))
-                Assert.Equal("", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Control(Of TextBox)(ventana, "TextBox3").Text = "OTRO"
+                Assert.Equal("", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "OTRO"
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("El Código no puede quedar en blanco", Aviso(ventana))
                 Assert.Equal("1", f.CONTADOR("CODTIPOCHEQUE", "TIPOCHEQUE", "CODEMPRESA = 85"))

@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The account types screen (TipoCuenta) of company 85: Nuevo, Grabar, the browse buttons,
 ' Modificar, Eliminar and Reporte, as the user presses them.
@@ -19,29 +20,29 @@ Public Class TipoCuentaTests
             Using ventana As New TipoCuenta
                 ventana.Show()
                 Pulsar(ventana, "cmdNuevo")
-                Control(Of TextBox)(ventana, "TextBox2").Text = "CC25"
-                Control(Of TextBox)(ventana, "TextBox3").Text = "CUENTA CORRIENTE"
-                Control(Of RadioButton)(ventana, "Si").Checked = True
+                Hijo(Of TextBox)(ventana, "TextBox2").Text = "CC25"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "CUENTA CORRIENTE"
+                Hijo(Of RadioButton)(ventana, "Si").Checked = True
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("Registro guardado correctamente", Aviso(ventana))
                 Pulsar(ventana, "cmdNuevo")
-                Control(Of TextBox)(ventana, "TextBox2").Text = "CA26"
-                Control(Of TextBox)(ventana, "TextBox3").Text = "CAJA DE AHORRO"
-                Control(Of RadioButton)(ventana, "No").Checked = True
+                Hijo(Of TextBox)(ventana, "TextBox2").Text = "CA26"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "CAJA DE AHORRO"
+                Hijo(Of RadioButton)(ventana, "No").Checked = True
                 Pulsar(ventana, "cmdGrabar")
                 ' The screen shows the one just saved.
-                Assert.Equal("CA26", Control(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.Equal("CA26", Hijo(Of TextBox)(ventana, "TextBox2").Text)
 
                 Pulsar(ventana, "cmdPrimero")
-                Assert.Equal("CC25", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Assert.Equal("CUENTA CORRIENTE", Control(Of TextBox)(ventana, "TextBox3").Text)
-                Assert.True(Control(Of RadioButton)(ventana, "Si").Checked)
+                Assert.Equal("CC25", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.Equal("CUENTA CORRIENTE", Hijo(Of TextBox)(ventana, "TextBox3").Text)
+                Assert.True(Hijo(Of RadioButton)(ventana, "Si").Checked)
                 Pulsar(ventana, "cmdSiguiente")
-                Assert.Equal("CA26", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Assert.True(Control(Of RadioButton)(ventana, "No").Checked)
+                Assert.Equal("CA26", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.True(Hijo(Of RadioButton)(ventana, "No").Checked)
 
                 Pulsar(ventana, "cmdModificar")
-                Control(Of TextBox)(ventana, "TextBox3").Text = "AHORRO A PLAZO"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "AHORRO A PLAZO"
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("Registro Modificado", Aviso(ventana))
                 Assert.Equal("CUENTA CORRIENTE 1", Tipo("CC25"))
@@ -80,8 +81,8 @@ Public Class TipoCuentaTests
                 Pulsar(ventana, "cmdNuevo")
                 Escribir(ventana, "TextBox2", "CC25")
                 Assert.Equal("Código Existe..!!!", Aviso(ventana))
-                Assert.Equal("", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Control(Of TextBox)(ventana, "TextBox3").Text = "OTRO"
+                Assert.Equal("", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "OTRO"
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("El Código no puede quedar en blanco", Aviso(ventana))
                 Assert.Equal("1", f.CONTADOR("CODTIPOCUENTA", "TIPOCUENTA", "CODEMPRESA = 85"))

@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Xunit
+Imports Bancos.Tests.Empresa85
 
 ' The debit types screen (TipoDebito) of company 85, each type with its ledger account and whether
 ' it prints a cheque: Nuevo, Grabar, the browse buttons, Modificar, Eliminar and Reporte, as the
@@ -22,38 +23,38 @@ Public Class TipoDebitoTests
             Using ventana As New TipoDebito
                 ventana.Show()
                 Pulsar(ventana, "cmdNuevo")
-                Control(Of TextBox)(ventana, "TextBox2").Text = "CH25"
-                Control(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE"
+                Hijo(Of TextBox)(ventana, "TextBox2").Text = "CH25"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE"
                 Escribir(ventana, "TxtConta1", "1.01.01.01.001")
-                Assert.Equal("BANCOS", Control(Of Label)(ventana, "Label13").Text)
-                Control(Of RadioButton)(ventana, "Si").Checked = True
-                Control(Of RadioButton)(ventana, "RadioButton1").Checked = True
+                Assert.Equal("BANCOS", Hijo(Of Label)(ventana, "Label13").Text)
+                Hijo(Of RadioButton)(ventana, "Si").Checked = True
+                Hijo(Of RadioButton)(ventana, "RadioButton1").Checked = True
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("Registro guardado correctamente", Aviso(ventana))
                 Pulsar(ventana, "cmdNuevo")
-                Control(Of TextBox)(ventana, "TextBox2").Text = "TR26"
-                Control(Of TextBox)(ventana, "TextBox3").Text = "TRANSFERENCIA"
-                Control(Of RadioButton)(ventana, "No").Checked = True
-                Control(Of RadioButton)(ventana, "RadioButton2").Checked = True
+                Hijo(Of TextBox)(ventana, "TextBox2").Text = "TR26"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "TRANSFERENCIA"
+                Hijo(Of RadioButton)(ventana, "No").Checked = True
+                Hijo(Of RadioButton)(ventana, "RadioButton2").Checked = True
                 Pulsar(ventana, "cmdGrabar")
-                Assert.Equal("TR26", Control(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.Equal("TR26", Hijo(Of TextBox)(ventana, "TextBox2").Text)
                 Assert.Equal("CHEQUE 2500 1 1", Tipo("CH25"))
                 ' The new type has no ledger account: not the one of the type shown before Nuevo.
                 Assert.Equal("TRANSFERENCIA - 0 0", Tipo("TR26"))
 
                 Pulsar(ventana, "cmdPrimero")
-                Assert.Equal("CH25", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Assert.Equal("1.01.01.01.001", Control(Of Control)(ventana, "TxtConta1").Text)
-                Assert.Equal("BANCOS", Control(Of Label)(ventana, "Label13").Text)
-                Assert.True(Control(Of RadioButton)(ventana, "RadioButton1").Checked)
+                Assert.Equal("CH25", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.Equal("1.01.01.01.001", Hijo(Of Control)(ventana, "TxtConta1").Text)
+                Assert.Equal("BANCOS", Hijo(Of Label)(ventana, "Label13").Text)
+                Assert.True(Hijo(Of RadioButton)(ventana, "RadioButton1").Checked)
                 Pulsar(ventana, "cmdSiguiente")
-                Assert.Equal("TR26", Control(Of TextBox)(ventana, "TextBox2").Text)
-                Assert.Equal("", Control(Of Control)(ventana, "TxtConta1").Text)
-                Assert.True(Control(Of RadioButton)(ventana, "RadioButton2").Checked)
+                Assert.Equal("TR26", Hijo(Of TextBox)(ventana, "TextBox2").Text)
+                Assert.Equal("", Hijo(Of Control)(ventana, "TxtConta1").Text)
+                Assert.True(Hijo(Of RadioButton)(ventana, "RadioButton2").Checked)
 
                 ' The transfer gets the ledger account too.
                 Pulsar(ventana, "cmdModificar")
-                Control(Of TextBox)(ventana, "TextBox3").Text = "TRANSFERENCIA BANCARIA"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "TRANSFERENCIA BANCARIA"
                 Escribir(ventana, "TxtConta1", "1010101001")
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("Registro Modificado", Aviso(ventana))
@@ -86,11 +87,11 @@ Public Class TipoDebitoTests
             Using ventana As New TipoDebito
                 ventana.Show()
                 Pulsar(ventana, "cmdNuevo")
-                Control(Of TextBox)(ventana, "TextBox2").Text = "CH25"
-                Control(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE"
+                Hijo(Of TextBox)(ventana, "TextBox2").Text = "CH25"
+                Hijo(Of TextBox)(ventana, "TextBox3").Text = "CHEQUE"
                 Escribir(ventana, "TxtConta1", "9999999999")
                 Assert.Equal("La cuenta contable no existe, ingrese otra", Aviso(ventana))
-                Assert.Equal("", Control(Of Control)(ventana, "TxtConta1").Text)
+                Assert.Equal("", Hijo(Of Control)(ventana, "TxtConta1").Text)
                 Pulsar(ventana, "cmdGrabar")
                 Assert.Equal("CHEQUE - 0 0", Tipo("CH25"))
             End Using
