@@ -237,6 +237,7 @@ Public Class TipoDebito
         TxtConta1.Reset = True
         TxtConta1.Mask = TxtConta1.Mask
         TxtConta1.DataBindings.Clear()
+        TxtConta1.Tag = 0
         TextBox2.TabIndex = 1
         TextBox3.TabIndex = 2
 
@@ -356,9 +357,9 @@ Public Class TipoDebito
                     TextBox5.Text = 0
                 End If
                 If cmdGrabar.Text = "&Grabar" Then
-                    ' Val(TxtConta1.Tag) is the internal account key set by TxtConta1_Validated or
-                    ' by the last record load, not the account number shown. A non-zero result
-                    ' means the row was inserted.
+                    ' Val(TxtConta1.Tag) is the internal account key set by TxtConta1_Validated (0
+                    ' after Nuevo's Limpiar), not the account number shown. A non-zero result means
+                    ' the row was inserted.
                     If sentTipoDebito.Insertar(TextBox2.Text, TextBox3.Text, Val(TxtConta1.Tag), TextBox4.Text, TextBox5.Text, RTrim(Label13.Text), UsuCodigo, EmpCodigo) <> 0 Then
                         Mensaje("Registro guardado correctamente")
                     Else
@@ -682,6 +683,22 @@ Public Class TipoDebito
     End Sub
     Private Sub cmdReporte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
         InformeTipoDebito()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the list of the company's types, each with whether it is the default.
+    ''' </summary>
+    Public Sub InformeTipoDebito()
+        Dim ventana As New VerInformes
+        Dim ruta As String = ann.AppPath(False)
+        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = New Reportes.InfTipoDebito
+        reporte.SetDataSource(New TalnoTec.Informes().InfTipoDebito(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
     End Sub
     Private Sub TxtConta1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtConta1.KeyDown
         Select Case e.KeyCode
