@@ -143,7 +143,7 @@ Partial Public Class MDIBancos
         End If
     End Sub
 
-    Private Sub ActualizaciónChequesDiferídosToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ActualizaciónChequesDiferídosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ActualizaciónChequesDiferídosToolStripMenuItem.Click
         Dim actu As New ActualizaCheDif
         ModuloCodigo = "ActualizaCheDif"
 
@@ -162,7 +162,7 @@ Partial Public Class MDIBancos
     ''' <summary>
     ''' Abre Conciliacion de Debitos
     ''' </summary>
-    Private Sub ConciliaciónDeChequesToolStripMenuItem_Click_2(sender As Object, e As EventArgs)
+    Private Sub ConciliaciónDeChequesToolStripMenuItem_Click_2(sender As Object, e As EventArgs) Handles ConciliaciónDeChequesToolStripMenuItem.Click
         Dim conciban As New ConciCheque
         ' These buttons are new local instances, not controls of the dialog. They fill the eight
         ' button parameters of Otorgarpermisos_sin_reporte.
@@ -198,7 +198,7 @@ Partial Public Class MDIBancos
     ''' <summary>
     ''' Abre Conciliacion de Creditos
     ''' </summary>
-    Private Sub ConciliaciónDeDepósitosToolStripMenuItem_Click_1(sender As Object, e As EventArgs)
+    Private Sub ConciliaciónDeDepósitosToolStripMenuItem_Click_1(sender As Object, e As EventArgs) Handles ConciliaciónDeDepósitosToolStripMenuItem.Click
         Dim conciban As New ConciliacionCreditos
         Dim btnAnterior As New Button
         Dim btnPrimero As New Button
@@ -271,7 +271,7 @@ Partial Public Class MDIBancos
         End If
     End Sub
 
-    Private Sub AcercaDeToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AcercaDeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AcercaDeToolStripMenuItem.Click
         Dim acerca As New AcercaDe
         ' There is no access check here, so any user can open the About window modally.
         acerca.ShowDialog()
@@ -375,7 +375,7 @@ Partial Public Class MDIBancos
     ''' <summary>
     ''' Abre Desconciliacion de cheques
     ''' </summary>
-    Private Sub DesconciliacionDeChequesToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub DesconciliacionDeChequesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DesconciliacionDeChequesToolStripMenuItem.Click
         Dim control As New DesConciCheque
 
         Dim btnAnterior As New Button
@@ -405,7 +405,7 @@ Partial Public Class MDIBancos
     ''' <summary>
     ''' Abre Desconciliacion de creditos
     ''' </summary>
-    Private Sub DesconciliacionDeCreditosToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub DesconciliacionDeCreditosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DesconciliacionDeCreditosToolStripMenuItem.Click
         Dim control As New DesconciliacionCreditos
 
         Dim btnAnterior As New Button
@@ -422,6 +422,96 @@ Partial Public Class MDIBancos
         Else
             control.ShowDialog()
             If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", btnAnterior, btnPrimero, btnSiguiente, btnUltimo, btnEliminar, btnBuscar, btnNuevo, btnModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Abre ventana de Tipos de Cuenta
+    ''' </summary>
+    Private Sub TipoDeCuentaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TipoDeCuentaToolStripMenuItem.Click
+        Dim tipocue As New TipoCuenta
+        ModuloCodigo = "Tipo de Cuenta"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(tipocue)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", tipocue.cmdAnterior, tipocue.cmdPrimero, tipocue.cmdSiguiente, tipocue.cmdUltimo, tipocue.cmdEliminar, tipocue.cmdBuscar, tipocue.cmdNuevo, tipocue.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Abre ventana de Tipos de Cheque
+    ''' </summary>
+    Private Sub TipoDeChequeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TipoDeChequeToolStripMenuItem.Click
+        Dim tipoche As New TipoCheque
+        ModuloCodigo = "Tipo de Cheque"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(tipoche)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", tipoche.cmdAnterior, tipoche.cmdPrimero, tipoche.cmdSiguiente, tipoche.cmdUltimo, tipoche.cmdEliminar, tipoche.cmdBuscar, tipoche.cmdNuevo, tipoche.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Abre ventana de Tipos de Débito
+    ''' </summary>
+    Private Sub TipoDeDébitoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TipoDeDébitoToolStripMenuItem.Click
+        Dim tipodeb As New TipoDebito
+        ModuloCodigo = "Tipo de Débito"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(tipodeb)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", tipodeb.cmdAnterior, tipodeb.cmdPrimero, tipodeb.cmdSiguiente, tipodeb.cmdUltimo, tipodeb.cmdEliminar, tipodeb.cmdBuscar, tipodeb.cmdNuevo, tipodeb.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Abre ventana de Cuenta Bancaria
+    ''' </summary>
+    Private Sub CuentaBancariaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CuentaBancariaToolStripMenuItem.Click
+        Dim cuenta As New CuentaBancaria
+        ModuloCodigo = "Cuenta Bancaria"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(cuenta)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", cuenta.cmdAnterior, cuenta.cmdPrimero, cuenta.cmdSiguiente, cuenta.cmdUltimo, cuenta.cmdEliminar, cuenta.cmdBuscar, cuenta.cmdNuevo, cuenta.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Abre ventana de Carga de Cheques
+    ''' </summary>
+    Private Sub ChequesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChequesToolStripMenuItem.Click
+        Dim cheques As New debitos
+        ModuloCodigo = "Carga Cheques"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(cheques)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", cheques.cmdAnterior, cheques.cmdPrimero, cheques.cmdSiguiente, cheques.cmdUltimo, cheques.cmdEliminar, cheques.cmdBuscar, cheques.cmdNuevo, cheques.cmdModificar, EmpCodigo) Then
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If
 
