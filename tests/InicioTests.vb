@@ -9,12 +9,13 @@ Public Class InicioTests
     Implements IDisposable
 
     ' The session as it was, put back at the end: other tests read these values.
-    Private ReadOnly sesion As Object() = {Principal.UsuCodigo, Principal.UsuDescripcion, Principal.UsuNivel, Principal.EmpCodigo, Principal.EmpDescripcion, Principal.SucCodigo, Principal.SucDescripcion, Principal.IpMaquina}
+    Private ReadOnly sesion As Object() = {Principal.UsuCodigo, Principal.UsuDescripcion, Principal.UsuNivel, Principal.EmpCodigo, Principal.EmpDescripcion, Principal.SucCodigo, Principal.SucDescripcion, Principal.IpMaquina, Principal.MDI}
 
     Private Sub Terminar() Implements IDisposable.Dispose
         Principal.UsuCodigo = sesion(0) : Principal.UsuDescripcion = sesion(1) : Principal.UsuNivel = sesion(2)
         Principal.EmpCodigo = sesion(3) : Principal.EmpDescripcion = sesion(4)
         Principal.SucCodigo = sesion(5) : Principal.SucDescripcion = sesion(6) : Principal.IpMaquina = sesion(7)
+        Principal.MDI = sesion(8)
         MyBase.Dispose()
     End Sub
 
