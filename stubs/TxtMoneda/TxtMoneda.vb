@@ -75,7 +75,7 @@ Public Class TxtMoneda
 
     Private Function CantidadDecimales() As Integer
         Dim n As Integer
-        If Integer.TryParse(Convert.ToString(decimales).Trim(), n) AndAlso n > 0 Then Return n
+        If Integer.TryParse(If(decimales, "").Trim(), n) AndAlso n > 0 Then Return n
         Return 0
     End Function
 
