@@ -63,6 +63,15 @@ Public Class TxtMoneda
         MyBase.OnLeave(e)
     End Sub
 
+    ' Mono keeps a Binding removed from DataBindings listening to the box's Validating (.NET lets
+    ' it go), and that binding cannot read an amount back from the box's text ("150.000,"), so it
+    ' cancels: a form that bound an amount and then cleared its bindings, as the browse screens do,
+    ' could never be left or closed again. Nothing in the program handles Validating itself, so a
+    ' box with no binding raises none.
+    Protected Overrides Sub OnValidating(ByVal e As System.ComponentModel.CancelEventArgs)
+        If DataBindings.Count > 0 Then MyBase.OnValidating(e)
+    End Sub
+
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
         Dim importe As Decimal
         If LeerImporte(Text, importe) Then
