@@ -566,6 +566,28 @@ Public Class ChequesEmitidos
             InformeChequesEmitidos()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Shows the cheques of the filter built by ArmarCondicion, by debit type, those still to be
+    ''' debited apart from those debited, in the currency of TextBox19 at the rate of TxtMoneda1.
+    ''' </summary>
+    Public Sub InformeChequesEmitidos()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfChequesEmitidos
+        reporte.SetDataSource(TalnoTec.InfChequesEmitidos(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, TextBox1.Text, TextBox2.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, CLng(Val(TextBox19.Tag)), TxtMoneda1.Text, condiciones, candecimales, Label12.Text, Label30.Text))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
     ''' <summary>
     ''' Builds today's date as dd/MM/yyyy, for example day 7 of month 3 gives "07/03/" followed by
     ''' the year.

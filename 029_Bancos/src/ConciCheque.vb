@@ -1409,6 +1409,28 @@ Public Class ConciCheque
     Private Sub cmdReporte_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
         InformeDebitos()
     End Sub
+
+    ''' <summary>
+    ''' Shows the company's debits (InfDebitos), each with its debit type and the user who saved it.
+    ''' </summary>
+    Public Sub InformeDebitos()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfDebitos
+        reporte.SetDataSource(sentInf.InfDebitos(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
     ''' <summary>
     ''' Loads the purchase and sale rates for the account's currency (TextBox13) on the document
     ''' date (TextBox4). It stores them in the Tags of the four radio buttons, so the radio handlers
@@ -1588,9 +1610,10 @@ Public Class ConciCheque
         If frmmensaje.DialogResult = Windows.Forms.DialogResult.Yes Then
             nomImpresora = ""
             Try
-                ' The printer is looked up by document type, workstation IP, company and branch.
-                ' When several rows come back, the last one read wins.
-                dr = sentdetpc.Ultimo(TextBox2.Tag, Principal.IpMaquina, Principal.EmpCodigo, Principal.SucCodigo)
+                ' The printer is looked up by the voucher type of the account's chequebook (as in
+                ' debitos), workstation IP, company and branch. When several rows come back, the last
+                ' one read wins.
+                dr = sentdetpc.Ultimo(Val(sentFuncion.Descripcion_Tabla("CODCOMPROBANTE", "CHEQUERA", "NUMCUENTA", TextBox5.Text, CStr(EmpCodigo & "  and CODBANCO = " & NumeroSql(TextBox14.Tag)))), Principal.IpMaquina, Principal.EmpCodigo, Principal.SucCodigo)
                 Try
                     While dr.Read()
                         nomImpresora = dr("impresora")

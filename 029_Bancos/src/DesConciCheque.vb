@@ -23,7 +23,6 @@ Public Class DesConciCheque
     Private candecimal As Long = CANDECIMALESIMPORTE
     Private Nombre_Reporte As String
     Private controlActual As String
-    Private Tcheque As String
 
 #Region " DESPLAZAMIENTO DE COLOR EN FORMULARIO "
 
@@ -1453,6 +1452,28 @@ Public Class DesConciCheque
         Exit Sub
     End Sub
 
+    ''' <summary>
+    ''' Shows the company's debits (InfDebitos), each with its debit type and the user who saved it.
+    ''' </summary>
+    Public Sub InformeDebitos()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfDebitos
+        reporte.SetDataSource(sentInf.InfDebitos(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
+
 
 #End Region
 #Region "COTIZACION,MONEDA Y CHEQUERA"
@@ -1626,7 +1647,8 @@ Public Class DesConciCheque
     End Sub
 
     ''' <summary>
-    ''' Printing is allowed only when the document type text equals Tcheque.
+    ''' Printing is allowed only when the document type text equals Tcheque, the cheque's debit type
+    ''' that the program reads from ElriVo.xml (TipoCh) into Principal.
     ''' </summary>
     Private Sub CmdImprimir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles debi.Click
         If Tcheque = TextBox2.Text Then
@@ -1639,8 +1661,9 @@ Public Class DesConciCheque
         End If
     End Sub
     ''' <summary>
-    ''' Prints only after a Yes answer. The printer comes from the workstation detail rows for this
-    ''' document type, IP, company and branch. When several rows come back, the last one read wins.
+    ''' Prints only after a Yes answer. The printer comes from the workstation detail rows for the
+    ''' voucher type of the account's chequebook (as in debitos), IP, company and branch. When
+    ''' several rows come back, the last one read wins.
     ''' </summary>
     Private Sub ImprimirCheque()
 
@@ -1651,7 +1674,7 @@ Public Class DesConciCheque
             ' impresión de un registro
             nomImpresora = ""
             Try
-                dr = sentdetpc.Ultimo(CLng(TextBox2.Tag), IpMaquina, EmpCodigo, SucCodigo)
+                dr = sentdetpc.Ultimo(Val(sentFuncion.Descripcion_Tabla("CODCOMPROBANTE", "CHEQUERA", "NUMCUENTA", TextBox5.Text, EmpCodigo & "  and CODBANCO = " & CodigoNumerico(TextBox14.Tag))), IpMaquina, EmpCodigo, SucCodigo)
                 Try
                     While dr.Read()
                         ' CStr of a DBNull value throws. The empty Catch leaves nomImpresora as it

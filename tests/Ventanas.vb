@@ -1,0 +1,96 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+' What the screen tests share: a form's controls by name (its designer declares them Friend), the
+' message its pop-up shows, typing into a box and leaving it as a user does (which runs the box's
+' Validated), the dialogs it opens answered as a user would, and the data of the report it shows
+' in VerInformes.
+Friend Module Ventanas
+
+    Function Control(Of T As Control)(ByVal ventana As Control, ByVal nombre As String) As T
+        Return CType(ventana.Controls.Find(nombre, True).Single(), T)
+    End Function
+
+    Function Caja(ByVal ventana As Control, ByVal nombre As String) As TextBox
+        Return Control(Of TextBox)(ventana, nombre)
+    End Function
+
+    Sub Pulsar(ByVal ventana As Control, ByVal nombre As String)
+        Control(Of Button)(ventana, nombre).PerformClick()
+    End Sub
+
+    ' Types texto into the box and leaves it: its Validating and Validated run, as when the focus
+    ' moves on (on Xvfb, with no window manager, the form never gets the focus to move).
+    Sub Escribir(ByVal ventana As Control, ByVal nombre As String, ByVal texto As String)
+        Dim c = Control(Of Control)(ventana, nombre)
+        c.Text = texto
+        Salir(c)
+    End Sub
+
+    Sub Salir(ByVal c As Control)
+        Dim validando As New System.ComponentModel.CancelEventArgs
+        Protegido(c, "OnValidating", validando)
+        If Not validando.Cancel Then Protegido(c, "OnValidated", EventArgs.Empty)
+    End Sub
+
+    Private Sub Protegido(ByVal c As Control, ByVal metodo As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e})
+    End Sub
+
+    ' Presses a key in the box, as the "*" that opens a search.
+    Sub Tecla(ByVal ventana As Control, ByVal nombre As String, ByVal letra As Char)
+        Protegido(Control(Of Control)(ventana, nombre), "OnKeyPress", New KeyPressEventArgs(letra))
+    End Sub
+
+    ' The last message of the form's pop-up (its Mensaje).
+    Function Aviso(ByVal ventana As Control) As String
+        Return Control(Of WinPopup.WinPopup)(ventana, "WinPopup1").WinPopupMensaje
+    End Function
+
+    ' Runs accion, answering with responder each dialog of type T that opens meanwhile (a timer of
+    ' the test's thread, which the dialog's own message loop runs); a dialog still open afterwards
+    ' is closed, so that the test fails instead of waiting. Returns how many opened.
+    Function Respondiendo(Of T As Form)(ByVal responder As Action(Of T), ByVal accion As Action) As Integer
+        Dim vistos As New HashSet(Of Form)
+        Using reloj As New Timer With {.Interval = 50}
+            AddHandler reloj.Tick, Sub()
+                                       For Each dialogo In Application.OpenForms.OfType(Of T)().ToList()
+                                           If dialogo.Visible AndAlso vistos.Add(dialogo) Then
+                                               responder(dialogo)
+                                               If dialogo.Visible Then dialogo.Close()
+                                           End If
+                                       Next
+                                   End Sub
+            reloj.Start()
+            accion()
+        End Using
+        Return vistos.Count
+    End Function
+
+    ' Answers frmMensaje's question with Yes (Enter) or No (Escape).
+    Function Contestar(ByVal si As Boolean) As Action(Of frmMensaje)
+        Return Sub(m)
+                   Dim boton = If(si, m.AcceptButton, m.CancelButton)
+                   boton.PerformClick()
+               End Sub
+    End Function
+
+    ' The report windows open now.
+    Function Informes() As List(Of VerInformes)
+        Return Application.OpenForms.OfType(Of VerInformes)().ToList()
+    End Function
+
+    ' The data of the report in the last VerInformes window opened, as its viewer holds it (the
+    ' ReportDocument's DataSet); the window is closed.
+    Function Informe() As DataSet
+        Dim ventana = Informes().Last()
+        Dim fuente = Control(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(ventana, "MyCrystalReportViewer1").ReportSource
+        Dim datos = GetType(CrystalDecisions.CrystalReports.Engine.ReportDocument).GetProperty("Datos", BindingFlags.NonPublic Or BindingFlags.Instance)
+        ventana.Close()
+        Return CType(datos.GetValue(fuente), DataSet)
+    End Function
+
+    Function Filas(ByVal ds As DataSet, Optional ByVal tabla As String = "Detalle") As DataRow()
+        Return ds.Tables(tabla).Rows.Cast(Of DataRow)().ToArray()
+    End Function
+End Module
