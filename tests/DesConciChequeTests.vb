@@ -44,9 +44,9 @@ Public Class DesConciChequeTests
         Return ventana
     End Function
 
-    ' Buscar, choosing the first reconciled cheque the search lists.
+    ' Buscar, choosing the reconciled cheque 2400 in the search's list.
     Private Shared Sub Buscar(ByVal ventana As Form)
-        Assert.Equal(1, Respondiendo(Of BuscadoresGrilla)(Sub(b) b.AcceptButton.PerformClick(), Sub() Pulsar(ventana, "cmdBuscar")))
+        Assert.Equal(1, Respondiendo(Of BuscadoresGrilla)(Elegir("2400"), Sub() Pulsar(ventana, "cmdBuscar")))
     End Sub
 
     <Fact>

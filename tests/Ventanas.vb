@@ -17,6 +17,8 @@ Friend Module Ventanas
 
     Sub Pulsar(ByVal ventana As Control, ByVal nombre As String)
         Control(Of Button)(ventana, nombre).PerformClick()
+        ' What the click left pending (the focus it moved) happens before the user's next step.
+        Application.DoEvents()
     End Sub
 
     ' Types texto into the box and leaves it: its Validating and Validated run, as when the focus
@@ -72,6 +74,19 @@ Friend Module Ventanas
         Return Sub(m)
                    Dim boton = If(si, m.AcceptButton, m.CancelButton)
                    boton.PerformClick()
+               End Sub
+    End Function
+
+    ' Chooses in a search dialog (BuscadoresGrilla, BuscarProducto) the row whose shown code is
+    ' codigo, as a click on it, and accepts. The codes listed are added to listadas, if given.
+    Function Elegir(ByVal codigo As String, Optional ByVal listadas As List(Of String) = Nothing) As Action(Of Form)
+        Return Sub(dialogo)
+                   Dim grilla = Control(Of DataGridView)(dialogo, "dgBuscar")
+                   Dim columna = grilla.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.DataPropertyName.ToUpper = "NUMCODIGO")
+                   Dim codigos = grilla.Rows.Cast(Of DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells(columna.Index).Value)).ToList()
+                   If listadas IsNot Nothing Then listadas.AddRange(codigos)
+                   If codigos.Contains(codigo) Then grilla.CurrentCell = grilla.Rows(codigos.IndexOf(codigo)).Cells(columna.Index)
+                   dialogo.AcceptButton.PerformClick()
                End Sub
     End Function
 

@@ -477,10 +477,10 @@ Public Class ConciCreditos
         ' Modificar) updates. MonedaCotizacion and TextBox4_GotFocus compare the same strings, so
         ' a caption change must be made everywhere at once.
         If cmdGrabar.Text = "&Grabar" Then
-            ' In this single-line If, Limpiar is part of the Else branch, so the fields are
-            ' cleared only when the insert fails. Moneda, banco and tipo crédito go in as their
-            ' Tag codes; the other values go in as typed text.
-            If SentConciCreditos.insertar(TextBox6.Text, TextBox5.Tag, TextBox9.Tag, TextBox2.Tag, TextBox3.Text, TextBox4.Text, TextBox7.Text, TxtMoneda2.Text, TxtMoneda3.Text, TxtMoneda4.Text, TxtMoneda5.Text, UsuCodigo, EmpCodigo, TextBox10.Text) = True Then Mensaje("Registro guardado correctamente") Else Mensaje("El registro no se ha guardado") : Limpiar()
+            ' SentConciCreditos.insertar takes nothing and saves nothing (this screen adds no
+            ' deposits), so the insert reports that nothing was saved. In this single-line If,
+            ' Limpiar is part of the Else branch, so the fields are cleared only then.
+            If SentConciCreditos.insertar() = True Then Mensaje("Registro guardado correctamente") Else Mensaje("El registro no se ha guardado") : Limpiar()
         End If
         If cmdGrabar.Text = "&Grabar Mod." Then
             ' The update also sends the record key from TextBox1 and the conciliation date from
@@ -527,9 +527,9 @@ Public Class ConciCreditos
             frm.lblMensaje.Text = "Esta seguro de eliminar el Nro de Depósito& " & TextBox3.Text & "?"
             frm.ShowDialog()
             If frm.DialogResult = DialogResult.Yes Then
-                ' After a successful delete the list is reloaded, so the deleted row no longer
-                ' appears while navigating.
-                If SentConciCreditos.eliminar(TextBox1.Text, EmpCodigo) = True Then
+                ' SentConciCreditos.eliminar takes nothing and deletes nothing (this screen removes
+                ' no deposits), so it reports that nothing was deleted.
+                If SentConciCreditos.eliminar() = True Then
                     Limpiar()
                     CargarDatos = True
                     VerificarDatos()
@@ -592,17 +592,19 @@ Public Class ConciCreditos
         NumCodigoBus = "NumCuenta"
         DescripcionBus = "Descripcion"
         NombretablaBus = "CUENTABANCARIA"
-        ' The bank code is formatted with the invariant culture, so the filter text does not
-        ' depend on regional number settings.
-        frmProductoElegido.sentencia_where = " CODBANCO = " & Val(TextBox9.Text).ToString(System.Globalization.CultureInfo.InvariantCulture) & " and CODEMPRESA = "
+        ' Accounts of the deposit's bank: its code, kept in TextBox9.Tag (the box shows its number).
+        ' The code is formatted with the invariant culture, so the filter text does not depend on
+        ' regional number settings.
+        frmProductoElegido.sentencia_where = " CODBANCO = " & Val(TextBox9.Tag).ToString(System.Globalization.CultureInfo.InvariantCulture) & " and CODEMPRESA = "
 
         frmProductoElegido.Text = "CUENTABANCARIA"
         frmProductoElegido.ShowDialog()
         If frmProductoElegido.DialogResult = DialogResult.OK Then
             result = frmProductoElegido.ResultadoBusqueda
             TextBox6.Tag = result.CodBuscar
-            If TextBox6.Tag <> 0 Then
-                Label7.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "CODTIPOCUENTA", TextBox6.Tag, EmpCodigo)
+            ' The key is the account number, text; "0" while nothing was chosen.
+            If TextBox6.Tag <> "0" Then
+                Label7.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox6.Tag, EmpCodigo)
                 TextBox6.Text = sentFuncion.Descripcion_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", TextBox6.Tag, EmpCodigo)
             End If
         End If
@@ -1216,6 +1218,28 @@ Public Class ConciCreditos
     End Sub
 
     ''' <summary>
+    ''' Shows the company's deposits (InfCreditos), each with its currency and credit type.
+    ''' </summary>
+    Public Sub InformeCreditos()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfCreditos
+        reporte.SetDataSource(sentInf.InfCreditos(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
+
+    ''' <summary>
     ''' A blank date shows two messages, because IsDate also fails on it. A valid date is rewritten
     ''' in the current culture's format. The rates are looked up again even outside edit mode, but
     ''' the rate fields are only written when cmdGrabar is enabled.
@@ -1387,8 +1411,8 @@ Public Class ConciCreditos
     End Sub
 
     ''' <summary>
-    ''' The conciliation date is set to today on load, on focus and again on Validated, so whatever
-    ''' is typed here is replaced before Grabar reads it.
+    ''' The conciliation date is set to today on load and on focus; the user types over it, and a
+    ''' box left empty goes back to today on Validated.
     ''' </summary>
     Private Sub TextBox11_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox11.GotFocus
         TextBox11.Text = Date.Today.ToShortDateString
@@ -1418,7 +1442,7 @@ Public Class ConciCreditos
     End Sub
 
     Private Sub TextBox11_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox11.Validated
-        TextBox11.Text = Date.Today.ToShortDateString
+        If RTrim(TextBox11.Text) = "" Then TextBox11.Text = Date.Today.ToShortDateString
     End Sub
 
 #End Region

@@ -2,7 +2,6 @@ Public Class DesConciCreditos
 
     Private SentConciCreditos As New SentConciCreditos.SentConciCreditos
     Private sentCadena As New Funcion.Cadenas
-    Private campo_clave_tablas As Long
     Private sentFuncion As New Funcion.Funcion
     Private cnn As New SqlClient.SqlConnection
     Private ann As New Funcion.Sistema
@@ -515,9 +514,9 @@ Public Class DesConciCreditos
         ' caption " Grabar". Any caption change must also be matched in Cancelar, MonedaCotizacion
         ' and TextBox4_GotFocus.
         If cmdGrabar.Text = "&Grabar" Then
-            ' Bank, currency and credit type are sent as the codes kept in each TextBox Tag.
-            ' Account, deposit number, date, ID number and amounts are sent as typed text.
-            If SentConciCreditos.insertar()(TextBox6.Text, TextBox5.Tag, TextBox9.Tag, TextBox2.Tag, TextBox3.Text, TextBox4.Text, TextBox7.Text, TxtMoneda2.Text, TxtMoneda3.Text, TxtMoneda4.Text, TxtMoneda5.Text, UsuCodigo, EmpCodigo, TextBox10.Text) = True Then
+            ' SentConciCreditos.insertar takes nothing and saves nothing (this screen adds no
+            ' deposits), so the insert reports that nothing was saved.
+            If SentConciCreditos.insertar() = True Then
                 Mensaje("Registro guardado correctamente")
             Else
                 Mensaje("El registro no se ha guardado")
@@ -572,10 +571,10 @@ Public Class DesConciCreditos
 
         formMensaje.lblMensaje.Text = "Esta seguro de eliminar el Nro de Depósito& " + TextBox3.Text + "?"
         formMensaje.ShowDialog()
-        ' Only an explicit Yes deletes. After a successful delete the list is reloaded and the
-        ' first record is shown.
+        ' Only an explicit Yes reaches SentConciCreditos.eliminar, which takes nothing and deletes
+        ' nothing (this screen removes no deposits), so it reports that nothing was deleted.
         If formMensaje.DialogResult = Windows.Forms.DialogResult.Yes Then
-            If SentConciCreditos.eliminar()(TextBox1.Text, EmpCodigo) = True Then
+            If SentConciCreditos.eliminar() = True Then
                 Limpiar()
                 CargarDatos = True
                 VerificarDatos()
@@ -633,18 +632,19 @@ Public Class DesConciCreditos
         NumCodigoBus = "NumCuenta"
         DescripcionBus = "Descripcion"
         NombretablaBus = "CUENTABANCARIA"
-        ' Accounts are limited to the bank typed in TextBox9. Val keeps the leading number, so
-        ' "12abc" filters on 12 and an empty box on 0. InvariantCulture keeps the number free of
-        ' culture separators.
-        buscador.sentencia_where = " CODBANCO = " & Val(TextBox9.Text).ToString(Globalization.CultureInfo.InvariantCulture) & " and CODEMPRESA = "
+        ' Accounts are limited to the deposit's bank: its code, kept in TextBox9.Tag (the box shows
+        ' its number); an empty Tag filters on 0. InvariantCulture keeps the number free of culture
+        ' separators.
+        buscador.sentencia_where = " CODBANCO = " & Val(TextBox9.Tag).ToString(Globalization.CultureInfo.InvariantCulture) & " and CODEMPRESA = "
         buscador.Text = "CUENTABANCARIA"
         buscador.ShowDialog()
         If buscador.DialogResult = Windows.Forms.DialogResult.OK Then
             With buscador.ResultadoBusqueda
                 TextBox6.Tag = .CodBuscar
-                ' A Tag of 0 means nothing was selected, and the labels keep their values.
-                If TextBox6.Tag <> 0 Then
-                    Label7.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "CODTIPOCUENTA", TextBox6.Tag, EmpCodigo)
+                ' The key is the account number, text; "0" means nothing was selected, and the
+                ' labels keep their values.
+                If TextBox6.Tag <> "0" Then
+                    Label7.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox6.Tag, EmpCodigo)
                     TextBox6.Text = sentFuncion.Descripcion_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", TextBox6.Tag, EmpCodigo)
                 End If
             End With
@@ -1149,6 +1149,28 @@ Public Class DesConciCreditos
     End Sub
     Private Sub cmdReporte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
         InformeCreditos()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the company's deposits (InfCreditos), each with its currency and credit type.
+    ''' </summary>
+    Public Sub InformeCreditos()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfCreditos
+        reporte.SetDataSource(sentInf.InfCreditos(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
     End Sub
 
 
