@@ -1611,8 +1611,8 @@ Public Class ConciCheque
             nomImpresora = ""
             Try
                 ' The printer is looked up by the voucher type of the account's chequebook (as in
-                ' debitos), workstation IP, company and branch. When several rows come back, the last
-                ' one read wins.
+                ' debitos), workstation IP, company and branch. When several rows come back, the
+                ' last one read wins.
                 dr = sentdetpc.Ultimo(Val(sentFuncion.Descripcion_Tabla("CODCOMPROBANTE", "CHEQUERA", "NUMCUENTA", TextBox5.Text, CStr(EmpCodigo & "  and CODBANCO = " & NumeroSql(TextBox14.Tag)))), Principal.IpMaquina, Principal.EmpCodigo, Principal.SucCodigo)
                 Try
                     While dr.Read()

@@ -679,6 +679,8 @@ Public Class CuentaBancaria
         Me.TextBox2.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMTIPOCUENTA"))
         Me.Label12.DataBindings.Add(New Binding("Text", DsMover, "Table.DESTIPOCUENTA"))
         Me.TxtConta1.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMPLANCUENTA"))
+        ' The ledger account's code, which Modificar saves.
+        Me.TxtConta1.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODPLANCUENTA"))
         Me.Label13.DataBindings.Add(New Binding("Text", DsMover, "Table.DESPLANCUENTA"))
         Me.TextBox4.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODMONEDA"))
         Me.TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMMONEDA"))
@@ -739,6 +741,8 @@ Public Class CuentaBancaria
         Me.TextBox2.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMTIPOCUENTA"))
         Me.Label12.DataBindings.Add(New Binding("Text", DsMover, "Table.DESTIPOCUENTA"))
         Me.TxtConta1.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMPLANCUENTA"))
+        ' The ledger account's code, which Modificar saves.
+        Me.TxtConta1.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODPLANCUENTA"))
         Me.Label13.DataBindings.Add(New Binding("Text", DsMover, "Table.DESPLANCUENTA"))
         Me.TextBox4.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODMONEDA"))
         Me.TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMMONEDA"))
@@ -1180,6 +1184,29 @@ Public Class CuentaBancaria
 
     Private Sub cmdReporte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
         InformeCuentaBancaria()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the company's bank accounts (InfCuentaBancaria) with their type, ledger account,
+    ''' currency and bank.
+    ''' </summary>
+    Public Sub InformeCuentaBancaria()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfCuentaBancaria
+        reporte.SetDataSource(sentInf.InfCuentaBancaria(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
     End Sub
 
 

@@ -433,6 +433,28 @@ Public Class DepositoFechaVenta
         If Validaciones() Then ArmarCondicion() : InformeDepositosRealizados()
 
     End Sub
+
+    ''' <summary>
+    ''' Shows the deposits of the filter built by ArmarCondicion by sale date
+    ''' (InfDepositosFechaVenta), in the currency of TextBox19 at the rate of TxtMoneda1.
+    ''' </summary>
+    Public Sub InformeDepositosRealizados()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfDepositosFechaVenta
+        reporte.SetDataSource(TalnoTec.InfDepositosFechaVenta(path, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, TextBox2.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, TxtMoneda1.Text, CLng(Val(TextBox19.Tag)), TextBox19.Text, Label12.Text, candecimales, condiciones, Label30.Text))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
     ''' <summary>
     ''' Builds day/month/four-digit year, zero-padded, always with "/" as the separator whatever the
     ''' culture.
