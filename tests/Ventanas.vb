@@ -21,6 +21,12 @@ Friend Module Ventanas
         Application.DoEvents()
     End Sub
 
+    ' Clicks the link of a LinkLabel.
+    Sub Seguir(ByVal ventana As Control, ByVal nombre As String)
+        Dim enlace = Control(Of LinkLabel)(ventana, nombre)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(enlace, New Object() {New LinkLabelLinkClickedEventArgs(enlace.Links(0))})
+    End Sub
+
     ' Types texto into the box and leaves it: its Validating and Validated run, as when the focus
     ' moves on (on Xvfb, with no window manager, the form never gets the focus to move).
     Sub Escribir(ByVal ventana As Control, ByVal nombre As String, ByVal texto As String)
@@ -51,12 +57,14 @@ Friend Module Ventanas
 
     ' Runs accion, answering with responder each dialog of type T that opens meanwhile (a timer of
     ' the test's thread, which the dialog's own message loop runs); a dialog still open afterwards
-    ' is closed, so that the test fails instead of waiting. Returns how many opened.
-    Function Respondiendo(Of T As Form)(ByVal responder As Action(Of T), ByVal accion As Action) As Integer
+    ' is closed, so that the test fails instead of waiting. Returns how many opened. cual, if
+    ' given, picks the dialogs among the forms of type T.
+    Function Respondiendo(Of T As Form)(ByVal responder As Action(Of T), ByVal accion As Action, Optional ByVal cual As Func(Of T, Boolean) = Nothing) As Integer
         Dim vistos As New HashSet(Of Form)
         Using reloj As New Timer With {.Interval = 50}
             AddHandler reloj.Tick, Sub()
                                        For Each dialogo In Application.OpenForms.OfType(Of T)().ToList()
+                                           If cual IsNot Nothing AndAlso Not cual(dialogo) Then Continue For
                                            If dialogo.Visible AndAlso vistos.Add(dialogo) Then
                                                responder(dialogo)
                                                If dialogo.Visible Then dialogo.Close()

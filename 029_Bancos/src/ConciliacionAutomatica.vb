@@ -558,6 +558,47 @@ Public Class ConciliacionAutomatica
         InformeConciliados()
     End Sub
 
+    ''' <summary>
+    ''' Shows the lines of the statement imported for the bank, account and reconciliation date
+    ''' (CondicionRpt) that are still unmatched, moved up to the end date of TextBox4, and why.
+    ''' </summary>
+    Public Sub InformeNoConciliados()
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+
+        CondicionRpt()
+        frm = New VerInformes
+        reporte = New Reportes.InfNoConciliados
+        reporte.SetDataSource(sentInf.infRangoNOCONCILIADOSEXPORTAR(condicion, TextBox4.Text))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the debits and deposits of the bank and account reconciled on the reconciliation date
+    ''' of TextBox5 (InfConcBancaria, reconciled view), with the running book balance.
+    ''' </summary>
+    Public Sub InformeConciliados()
+        Dim path As String
+        Dim frm As VerInformes
+        Dim sentInf As New TalnoTec.Informes
+        Dim objSistema As New Funcion.Sistema
+        path = objSistema.AppPath(False)
+        ' DsBalance.xsd sits beside the program, or one folder up when it runs from a "bin" folder.
+        If path.EndsWith("bin") Then path = path.Substring(0, path.Length - 4)
+        path = path & "\DsBalance.xsd"
+
+        frm = New VerInformes
+        reporte = New Reportes.InfConciliados
+        reporte.SetDataSource(sentInf.InfConcBancaria(path, Principal.EmpCodigo, Principal.EmpDescripcion, Principal.SucCodigo, Principal.SucDescripcion, TextBox1.Text, Label2.Text, CStr(Val(TextBox1.Tag)), TextBox2.Text.Trim, TextBox5.Text, TextBox5.Text, 0, Principal.UsuDescripcion))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
+    End Sub
+
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Liberar()
     End Sub

@@ -10,6 +10,7 @@ Public Class ExportarDatosPlanilla
     Dim sentcadena As New Funcion.Cadenas
     Dim sentDebito As New SentDebitos.SentDebitos
     Dim sentCredito As New SentCreditos.SentCreditos
+    Dim informe As New TalnoTec.Informes
     Dim ds As New DataSet
     Dim condiciondebito, condicion, condicioncredito, condicionid As String
 
@@ -421,7 +422,8 @@ Public Class ExportarDatosPlanilla
         libro = aplicacion.Workbooks.Add
         hoja1 = libro.Worksheets(1)
         i = 0
-        j = 0
+        ' Row 1 holds the header, so the first line goes to row 2.
+        j = 1
         'escribir datos
         dsEx.Tables("Detalle").DefaultView.Sort = "campo3"
         ' With zero rows the loop body never runs, so the saved workbook has no header either.

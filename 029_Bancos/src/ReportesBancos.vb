@@ -43,7 +43,9 @@ Namespace Reportes
         End Property
     End Class
 
-    ''' <summary>ConciliacionAutomatica: the statement lines left unmatched, infRangoNOCONCILIADOSEXPORTAR.</summary>
+    ''' <summary>
+    ''' ConciliacionAutomatica: the statement lines left unmatched, infRangoNOCONCILIADOSEXPORTAR.
+    ''' </summary>
     Public Class InfNoConciliados
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
 
