@@ -116,4 +116,32 @@ Friend Module Ventanas
     Function Filas(ByVal ds As DataSet, Optional ByVal tabla As String = "Detalle") As DataRow()
         Return ds.Tables(tabla).Rows.Cast(Of DataRow)().ToArray()
     End Function
+    Function Control(ByVal ventana As Control, ByVal nombre As String) As Control
+        Return ventana.Controls.Find(nombre, True)(0)
+    End Function
+
+    ' Types into caja and moves the focus to siguiente, as the user's Tab does.
+    Sub Escribir(ByVal ventana As Control, ByVal caja As String, ByVal texto As String, ByVal siguiente As String)
+        Control(ventana, caja).Focus()
+        Control(ventana, caja).Text = texto
+        Control(ventana, siguiente).Focus()
+    End Sub
+
+    ' The rows of a table (Cabecera, Detalle, ...) as the open report window (VerInformes) shows
+    ' them, one grid per table; Nothing when no report window is open.
+    Function Informe(ByVal tabla As String) As DataTable
+        Dim ventana As VerInformes = Application.OpenForms.OfType(Of VerInformes)().LastOrDefault()
+        If ventana Is Nothing Then Return Nothing
+        For Each pagina As TabPage In ventana.Controls.Find("MyCrystalReportViewer1", True)(0).Controls.OfType(Of TabControl)().Single().TabPages
+            If pagina.Text.StartsWith(tabla & " (") Then Return CType(pagina.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable)
+        Next
+        Return Nothing
+    End Function
+
+    ' Closes the report windows left open.
+    Sub CerrarInformes()
+        For Each ventana As VerInformes In Application.OpenForms.OfType(Of VerInformes)().ToList()
+            ventana.Close()
+        Next
+    End Sub
 End Module
