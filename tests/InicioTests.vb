@@ -19,44 +19,22 @@ Public Class InicioTests
         MyBase.Dispose()
     End Sub
 
-    Private Shared Function Caja(ByVal ventana As Form, ByVal nombre As String) As Control
-        Return ventana.Controls.Find(nombre, True)(0)
-    End Function
-
     <Fact>
     Public Sub Main_pide_el_ingreso_y_abre_MDIBancos_con_la_sesion_del_usuario()
         Principal.EmpCodigo = 0
         Principal.UsuCodigo = 0
-        Principal.MDI = Nothing
         Dim rotulos As String = Nothing
-        Dim vueltas As Integer = 0
-        ' The user's hands: fills the sign-in when it shows, then reads the main window and closes
-        ' it, which ends the program (after 30 s, whatever is open is closed).
-        Dim usuario As New Timer With {.Interval = 100}
-        AddHandler usuario.Tick, Sub()
-                                     vueltas += 1
-                                     Dim ingreso As Inicio = Application.OpenForms.OfType(Of Inicio)().FirstOrDefault(Function(x) x.Visible)
-                                     If ingreso IsNot Nothing Then
-                                         If vueltas > 300 Then ingreso.Close() : Return
-                                         Caja(ingreso, "txtUsuario").Text = "admin"
-                                         Caja(ingreso, "txtPassword").Text = "admin"
-                                         CType(Caja(ingreso, "cmdAceptar"), Button).PerformClick()
-                                         Return
-                                     End If
-                                     If Principal.MDI IsNot Nothing AndAlso Principal.MDI.Visible Then
-                                         usuario.Stop()
-                                         rotulos = Caja(Principal.MDI, "lblEmpresa").Text & " | " & Caja(Principal.MDI, "lblDatosSucursal").Text & " | " & Caja(Principal.MDI, "lblUsuario").Text
-                                         Principal.MDI.Close()
-                                     ElseIf vueltas > 300 AndAlso Principal.MDI IsNot Nothing Then
-                                         Principal.MDI.Close()
-                                     End If
-                                 End Sub
-        usuario.Start()
-        Try
-            Principal.Main()
-        Finally
-            usuario.Dispose()
-        End Try
+        ' The user signs in, reads the main window and closes it, which ends the program.
+        Respondiendo(Of MDIBancos)(Sub(ventana)
+                                       rotulos = Control(ventana, "lblEmpresa").Text & " | " & Control(ventana, "lblDatosSucursal").Text & " | " & Control(ventana, "lblUsuario").Text
+                                       ventana.Close()
+                                   End Sub,
+                                   Sub() Respondiendo(Of Inicio)(Sub(ingreso)
+                                                                     Caja(ingreso, "txtUsuario").Text = "admin"
+                                                                     Caja(ingreso, "txtPassword").Text = "admin"
+                                                                     Pulsar(ingreso, "cmdAceptar")
+                                                                 End Sub,
+                                                                 AddressOf Principal.Main))
 
         Assert.Empty(Mensajes)
         Assert.IsType(Of MDIBancos)(Principal.MDI)
@@ -75,16 +53,16 @@ Public Class InicioTests
         Principal.UsuCodigo = 0
         Using ingreso As New Inicio
             ingreso.Show()
-            Assert.Equal("EMPRESA PRINCIPAL", Caja(ingreso, "cboEmpresa").Text)
+            Assert.Equal("EMPRESA PRINCIPAL", Control(ingreso, "cboEmpresa").Text)
             Caja(ingreso, "txtUsuario").Text = "admin"
             Caja(ingreso, "txtPassword").Text = "otra"
-            CType(Caja(ingreso, "cmdAceptar"), Button).PerformClick()
+            Pulsar(ingreso, "cmdAceptar")
             ' The server compares without case; the password is compared as typed.
             Caja(ingreso, "txtPassword").Text = "ADMIN"
-            CType(Caja(ingreso, "cmdAceptar"), Button).PerformClick()
+            Pulsar(ingreso, "cmdAceptar")
             Caja(ingreso, "txtUsuario").Text = "  "
             Caja(ingreso, "txtPassword").Text = "admin"
-            CType(Caja(ingreso, "cmdAceptar"), Button).PerformClick()
+            Pulsar(ingreso, "cmdAceptar")
 
             Assert.Equal({"Usuario o contraseña incorrectos", "Usuario o contraseña incorrectos", "Ingrese el usuario"}, Mensajes)
             Assert.True(ingreso.Visible)

@@ -1,9 +1,10 @@
 Imports System.Windows.Forms
 Imports Xunit
 
-' MDIBancos' menu under Xvfb, as the signed-in user works it: Bancos › Cambiar de Empresa closes
-' the open screens and asks the sign-in again, here for company 88 (branch and user 2801), whose
-' session and labels follow.
+' MDIBancos' menu under Xvfb, as the signed-in user works it: an entry joined to its screen opens
+' it (Archivos › Tablas › Tipo de Cuenta), and not for a user without the right to its module;
+' Bancos › Cambiar de Empresa closes the open screens and asks the sign-in again, here for company
+' 88 (branch and user 2801, who has no module rights), whose session and labels follow.
 Public Class MDIBancosMenuTests
     Inherits CierraMensajes
     Implements IDisposable
@@ -34,13 +35,9 @@ Public Class MDIBancosMenuTests
         MyBase.Dispose()
     End Sub
 
-    Private Shared Function Caja(ByVal ventana As Form, ByVal nombre As String) As Control
-        Return ventana.Controls.Find(nombre, True)(0)
-    End Function
-
     ' Clicks the entry of the main menu with that name.
-    Private Shared Sub Elegir(ByVal ventana As MDIBancos, ByVal entrada As String)
-        Buscar(CType(Caja(ventana, "msMenuPrincipal"), MenuStrip).Items, entrada).PerformClick()
+    Private Shared Sub ElegirEnElMenu(ByVal ventana As MDIBancos, ByVal entrada As String)
+        Buscar(Control(Of MenuStrip)(ventana, "msMenuPrincipal").Items, entrada).PerformClick()
     End Sub
 
     Private Shared Function Buscar(ByVal items As ToolStripItemCollection, ByVal nombre As String) As ToolStripItem
@@ -55,31 +52,46 @@ Public Class MDIBancosMenuTests
     End Function
 
     <Fact>
+    Public Sub Tipo_de_Cuenta_abre_su_pantalla()
+        Using ventana As New MDIBancos
+            ventana.Show()
+            ElegirEnElMenu(ventana, "TipoDeCuentaToolStripMenuItem")
+            Assert.Empty(Mensajes)
+            Dim pantalla As TipoCuenta = Assert.IsType(Of TipoCuenta)(Assert.Single(ventana.MdiChildren))
+            ' Chosen again, the open screen is brought forward, not opened twice.
+            ElegirEnElMenu(ventana, "TipoDeCuentaToolStripMenuItem")
+            Assert.Same(pantalla, Assert.Single(ventana.MdiChildren))
+            ventana.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Un_usuario_sin_derecho_al_modulo_no_entra()
+        Principal.UsuCodigo = 2801
+        Using ventana As New MDIBancos
+            ventana.Show()
+            ElegirEnElMenu(ventana, "TipoDeCuentaToolStripMenuItem")
+            Assert.Equal({"Acceso Denegado"}, Mensajes)
+            Assert.Empty(ventana.MdiChildren)
+            ventana.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Cambiar_de_Empresa_cierra_las_pantallas_y_pasa_la_sesion_a_la_empresa_elegida()
         Using ventana As New MDIBancos
             ventana.Show()
-            Assert.Equal("EMPRESA PRINCIPAL", Caja(ventana, "lblEmpresa").Text)
-            Dim pantalla As New Pc With {.MdiParent = ventana}
-            pantalla.Show()
+            Assert.Equal("EMPRESA PRINCIPAL", Control(ventana, "lblEmpresa").Text)
+            ElegirEnElMenu(ventana, "ConfiguraciónPCToolStripMenuItem")
+            Dim pantalla As Form = Assert.Single(ventana.MdiChildren)
 
-            ' The user's hands on the sign-in that the entry asks.
-            Dim usuario As New Timer With {.Interval = 100}
-            AddHandler usuario.Tick, Sub()
-                                         Dim ingreso As Inicio = Application.OpenForms.OfType(Of Inicio)().FirstOrDefault(Function(x) x.Visible)
-                                         If ingreso Is Nothing Then Return
-                                         usuario.Stop()
-                                         CType(Caja(ingreso, "cboEmpresa"), ComboBox).SelectedValue = 88D
-                                         Caja(ingreso, "txtUsuario").Text = "usuario2801"
-                                         Caja(ingreso, "txtPassword").Text = "clave2801"
-                                         CType(Caja(ingreso, "cmdAceptar"), Button).PerformClick()
-                                         If ingreso.Visible Then ingreso.Close()
-                                     End Sub
-            usuario.Start()
-            Try
-                Elegir(ventana, "CambiarDeEmpresaToolStripMenuItem")
-            Finally
-                usuario.Dispose()
-            End Try
+            Respondiendo(Of Inicio)(Sub(ingreso)
+                                        Control(Of ComboBox)(ingreso, "cboEmpresa").SelectedValue = 88D
+                                        Caja(ingreso, "txtUsuario").Text = "usuario2801"
+                                        Caja(ingreso, "txtPassword").Text = "clave2801"
+                                        Pulsar(ingreso, "cmdAceptar")
+                                    End Sub,
+                                    Sub() ElegirEnElMenu(ventana, "CambiarDeEmpresaToolStripMenuItem"))
 
             Assert.Empty(Mensajes)
             Assert.True(pantalla.IsDisposed)
@@ -88,7 +100,7 @@ Public Class MDIBancosMenuTests
             Assert.Equal(2801L, Principal.SucCodigo)
             Assert.Equal(2801L, Principal.UsuCodigo)
             Assert.Equal(2, Principal.UsuNivel)
-            Assert.Equal("EMPRESA 88 | 2801 SUCURSAL 2801 | usuario2801", Caja(ventana, "lblEmpresa").Text & " | " & Caja(ventana, "lblDatosSucursal").Text & " | " & Caja(ventana, "lblUsuario").Text)
+            Assert.Equal("EMPRESA 88 | 2801 SUCURSAL 2801 | usuario2801", Control(ventana, "lblEmpresa").Text & " | " & Control(ventana, "lblDatosSucursal").Text & " | " & Control(ventana, "lblUsuario").Text)
             ventana.Close()
         End Using
     End Sub
