@@ -15,8 +15,10 @@ Public Class MDIBancosTests
         Principal.NumSistemas = "BANCOS"
         Assert.True(f.Insertar("DELETE FROM MODULOS WHERE CODMODULO IN (17, 29)"))
         Try
-            Dim ventana As New MDIBancos
-            ventana.VerificarModulos()
+            ' Disposed, so that its clock (Hora) stops.
+            Using ventana As New MDIBancos
+                ventana.VerificarModulos()
+            End Using
             Assert.Equal({"Módulos verificados: 2 agregados"}, Mensajes)
             Assert.Equal("Moneda 1 1", f.ExecuteScalar("SELECT RTRIM(DESMODULO) + ' ' + CONVERT(VARCHAR(5), CODSISTEMAS) + ' ' + CONVERT(VARCHAR(5), USUARIO) FROM MODULOS WHERE CODMODULO = 17"))
             Assert.Equal("Tipo de Comprobante 1 1", f.ExecuteScalar("SELECT RTRIM(DESMODULO) + ' ' + CONVERT(VARCHAR(5), CODSISTEMAS) + ' ' + CONVERT(VARCHAR(5), USUARIO) FROM MODULOS WHERE CODMODULO = 29"))
