@@ -23,6 +23,8 @@ Public Class WinPopup
         MyBase.New()
         SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint, True)
         Size = New Size(230, 100)
+        ' Nothing shows until there is a message.
+        Visible = False
     End Sub
 
     Public Property WinPopupTitulo() As String
