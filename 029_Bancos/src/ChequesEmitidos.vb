@@ -8,7 +8,7 @@ Public Class ChequesEmitidos
     Inherits System.Windows.Forms.Form
     Dim TalnoTec As New TalnoTec.Informes
     Dim sentFuncion As New Funcion.Funcion
-    Dim condiciones As String = ""
+    Protected condiciones As String = ""
     Dim orden As String = ""
     Dim existencia As Long = 0
     Dim costo As Long = 0
@@ -22,7 +22,7 @@ Public Class ChequesEmitidos
     Private Color1 As String
     Private Color2 As String
     Private decimales As Integer
-    Private candecimales As Integer
+    Protected candecimales As Integer
 
     ''' <summary>
     ''' Repaints with the new colours and keeps their names, which the Closing handler writes back
@@ -79,7 +79,7 @@ Public Class ChequesEmitidos
         For Each MiNodo In Doc.Item("configuration").Item("Usuario")
             If (MiNodo.Name = "add") Then
 
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidos" Then
+                If MiNodo.Attributes.GetNamedItem("key").Value = Me.Name Then
                     ' "1" means maximised; any other value, including an empty one, restores the
                     ' normal state.
                     If MiNodo.Attributes.GetNamedItem("value").Value = "1" Then
@@ -88,10 +88,10 @@ Public Class ChequesEmitidos
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosColor1" Then
+                If MiNodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color1" Then
                     TopLeftColor.Color = Color.FromName(MiNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosColor2" Then
+                If MiNodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color2" Then
                     BottomRightColor.Color = Color.FromName(MiNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
@@ -118,18 +118,18 @@ Public Class ChequesEmitidos
         For Each MiNodo In Doc.Item("configuration").Item("Usuario")
             If (MiNodo.Name = "add") Then
 
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidos" Then
+                If MiNodo.Attributes.GetNamedItem("key").Value = Me.Name Then
                     If Me.WindowState = FormWindowState.Maximized Then
                         MiNodo.Attributes.GetNamedItem("value").Value = "1"
                     Else
                         MiNodo.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosColor1" Then
+                If MiNodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color1" Then
                     ' Color1 and Color2 are assigned only in ColorChanged.
                     MiNodo.Attributes.GetNamedItem("value").Value = Color1
                 End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosColor2" Then
+                If MiNodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color2" Then
                     MiNodo.Attributes.GetNamedItem("value").Value = Color2
                 End If
             End If
@@ -199,7 +199,7 @@ Public Class ChequesEmitidos
     ''' Fecha2's date. Campo_clave_tablas is reset so an earlier lookup result is not picked up
     ''' again.
     ''' </summary>
-    Public Sub Limpiar()
+    Public Overridable Sub Limpiar()
         TextBox1.Text = ""
         TextBox2.Text = ""
         Fecha1.ResetText()
@@ -212,7 +212,7 @@ Public Class ChequesEmitidos
         MonedaPredeterminada()
         TextBox1.Focus()
     End Sub
-    Public Sub texto()
+    Public Overridable Sub texto()
         Label1.Text = "Banco*"
         Label13.Text = "Nro. de Cuenta*"
         Label5.Text = "Desde Fecha  Mov"
@@ -234,7 +234,7 @@ Public Class ChequesEmitidos
         Configuraciones()
     End Sub
 
-    Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
+    Protected Overridable Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         Dim tecla As Short = Asc(e.KeyChar)
         If tecla = 13 Then
             TextBox2.Focus()
@@ -280,7 +280,7 @@ Public Class ChequesEmitidos
         End If
         f.Dispose()
     End Sub
-    Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
+    Protected Overridable Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
         Dim tecla As Short = Asc(e.KeyChar)
         Dim str As Object
         ' Any key not in this set is swallowed. '*' is included so that it can reach the lookup
@@ -451,7 +451,7 @@ Public Class ChequesEmitidos
     ''' Only the account is required. The order of the dates is checked only when both are filled
     ''' in, and equal dates pass.
     ''' </summary>
-    Function Validaciones() As Boolean
+    Overridable Function Validaciones() As Boolean
         If TextBox2.Text.Trim = "" Then
             Mensaje("Ingrese una Cuenta")
             TextBox2.Focus()
@@ -472,7 +472,7 @@ Public Class ChequesEmitidos
     ''' Each clause starts with " AND " and uses the alias D. The bank filter uses the code in Tag
     ''' rather than the typed number, and quotes in the account are doubled.
     ''' </summary>
-    Private Sub ArmarCondicion()
+    Protected Overridable Sub ArmarCondicion()
         condiciones = ""
         If Not TextBox1.Text.Length = 0 Then
             condiciones = condiciones & " AND D.CODBANCO =  " & TextBox1.Tag & " "
@@ -497,7 +497,7 @@ Public Class ChequesEmitidos
     ''' <summary>
     ''' Turns the typed bank number into CODBANCO in Tag. A Tag of 0 means the bank was not found.
     ''' </summary>
-    Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
+    Protected Overridable Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
         If Not RTrim(TextBox1.Text.Trim) = "" Then
             TextBox1.Tag = sentFuncion.Validar_Tabla("CODBANCO", "BANCO", "NUMBANCO", TextBox1.Text, EmpCodigo)
             Label18.Text = sentFuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", TextBox1.Tag, EmpCodigo)
@@ -511,7 +511,7 @@ Public Class ChequesEmitidos
             TextBox1.Focus()
         End If
     End Sub
-    Private Sub TextBoX2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Validated
+    Protected Overridable Sub TextBoX2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Validated
         ' Tag is recomputed even when the text is empty.
         TextBox2.Tag = sentFuncion.Validar_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Text, EmpCodigo)
         If Not RTrim(TextBox2.Text) = "" Then
@@ -571,7 +571,7 @@ Public Class ChequesEmitidos
     ''' Shows the cheques of the filter built by ArmarCondicion, by debit type, those still to be
     ''' debited apart from those debited, in the currency of TextBox19 at the rate of TxtMoneda1.
     ''' </summary>
-    Public Sub InformeChequesEmitidos()
+    Public Overridable Sub InformeChequesEmitidos()
         Dim path As String
         Dim frm As VerInformes
         Dim objSistema As New Funcion.Sistema

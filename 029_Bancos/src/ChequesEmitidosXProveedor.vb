@@ -1,235 +1,22 @@
-Imports System.Data.SqlClient
-Imports CrystalDecisions.Windows.Forms
-Imports System.IO
-Imports System.Xml
-Imports System.Reflection.Assembly
-Imports System.ComponentModel
 ''' <summary>
 ''' "Listado de Cheques Emitidos por Proveedor": a range of suppliers, the dates of issue and the
 ''' currency and rate of ChequesEmitidos's filter, for the cheques that paid the suppliers' payment
-''' orders, TalnoTec.Informes.InfChequesXProveedor.
+''' orders, TalnoTec.Informes.InfChequesXProveedor. Its first two boxes, the bank and the account
+''' on ChequesEmitidos, are the first and the last supplier here.
 ''' </summary>
 Public Class ChequesEmitidosXProveedor
-    Inherits System.Windows.Forms.Form
-    Dim sentFuncion As New Funcion.Funcion
-    Dim condiciones As String = ""
-    Private Color1 As String
-    Private Color2 As String
-    Private candecimales As Integer
+    Inherits ChequesEmitidos
 
-    ''' <summary>
-    ''' Repaints with the new colours and keeps their names, which the Closing handler writes back
-    ''' to ElriVo.xml.
-    ''' </summary>
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
-        Me.Refresh()
-        Color1 = TopLeftColor.Color.Name.ToString
-        Color2 = BottomRightColor.Color.Name.ToString
-    End Sub
-    ''' <summary>
-    ''' Paints the whole client area as a diagonal gradient from TopLeftColor to BottomRightColor.
-    ''' LinearGradientBrush throws on an empty rectangle, as when the form is minimised, so any
-    ''' failure just leaves the background unpainted.
-    ''' </summary>
-    Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
-        Dim Brush As Brush
-        Try
-            Brush = New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, TopLeftColor.Color, BottomRightColor.Color, Drawing2D.LinearGradientMode.ForwardDiagonal)
-            e.Graphics.FillRectangle(Brush, Me.ClientRectangle)
-        Catch
-            'don't paint anything
-        Finally
-            ' Brush stays Nothing if the constructor threw, so only a created brush is disposed.
-            If Brush IsNot Nothing Then Brush.Dispose()
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' The gradient is stretched over the client rectangle, so a resize must repaint everything,
-    ''' not only the newly exposed strip.
-    ''' </summary>
-    Private Sub Linea_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
-        Me.Refresh()
-    End Sub
-    ''' <summary>
-    ''' Reads ElriVo.xml from the folder of the executing assembly; Doc.Load throws if the file is
-    ''' missing. Only "add" nodes under configuration/Usuario are used, and keys not present leave
-    ''' the designer defaults.
-    ''' </summary>
-    Public Sub Configuraciones()
-        Dim stubAsm As System.Reflection.Assembly
-        Dim nombre As String
-        Dim load As String
-        stubAsm = System.Reflection.Assembly.GetExecutingAssembly
-        nombre = stubAsm.Location
-        load = nombre
-        load = System.IO.Path.GetDirectoryName(nombre)
-
-        Dim archivo As New FileInfo(load & "\ElriVo.xml")
-        Dim Doc As New XmlDocument
-        Doc.Load(archivo.FullName)
-        Dim MiNodo As XmlNode
-        For Each MiNodo In Doc.Item("configuration").Item("Usuario")
-            If (MiNodo.Name = "add") Then
-
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosXProveedor" Then
-                    ' "1" means maximised; any other value, including an empty one, restores the
-                    ' normal state.
-                    If MiNodo.Attributes.GetNamedItem("value").Value = "1" Then
-                        Me.WindowState = FormWindowState.Maximized
-                    Else
-                        Me.WindowState = FormWindowState.Normal
-                    End If
-                End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosXProveedorColor1" Then
-                    TopLeftColor.Color = Color.FromName(MiNodo.Attributes.GetNamedItem("value").Value.ToString)
-                End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosXProveedorColor2" Then
-                    BottomRightColor.Color = Color.FromName(MiNodo.Attributes.GetNamedItem("value").Value.ToString)
-                End If
-            End If
-        Next
-
-    End Sub
-    ''' <summary>
-    ''' Writes the window state and colours back into ElriVo.xml. Only existing "add" entries are
-    ''' updated, so a key that is not in the file is never created.
-    ''' </summary>
-    Private Sub ChequesEmitidosXProveedor_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim stubAsm As System.Reflection.Assembly
-        Dim nombre As String
-        Dim load As String
-        stubAsm = System.Reflection.Assembly.GetExecutingAssembly
-        nombre = stubAsm.Location
-        load = nombre
-        load = System.IO.Path.GetDirectoryName(nombre)
-
-        Dim archivo As New FileInfo(load & "\ElriVo.xml")
-        Dim Doc As New XmlDocument
-        Doc.Load(archivo.FullName)
-        Dim MiNodo As XmlNode
-        For Each MiNodo In Doc.Item("configuration").Item("Usuario")
-            If (MiNodo.Name = "add") Then
-
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosXProveedor" Then
-                    If Me.WindowState = FormWindowState.Maximized Then
-                        MiNodo.Attributes.GetNamedItem("value").Value = "1"
-                    Else
-                        MiNodo.Attributes.GetNamedItem("value").Value = "0"
-                    End If
-                End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosXProveedorColor1" Then
-                    ' Color1 and Color2 are assigned only in ColorChanged.
-                    MiNodo.Attributes.GetNamedItem("value").Value = Color1
-                End If
-                If MiNodo.Attributes.GetNamedItem("key").Value = "ChequesEmitidosXProveedorColor2" Then
-                    MiNodo.Attributes.GetNamedItem("value").Value = Color2
-                End If
-            End If
-        Next
-
-        Doc.Save(archivo.FullName)
-    End Sub
-    Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        Dim tecla As Short = Asc(e.KeyChar)
-
-        If tecla = 27 Then
-            Me.Close()
-        End If
-    End Sub
-    ''' <summary>
-    ''' Styles and hooks only the direct children of elControl, not controls nested inside
-    ''' containers. Types are matched by exact runtime name, so derived controls such as Fecha or
-    ''' TxtMoneda keep their own font and colour. CByte throws if a colour component is above 255.
-    ''' </summary>
-    Private Sub AsignarEventos(ByVal elControl As System.Windows.Forms.Control)
-
-        Dim funcion As New Funcion.Funcion
-        ' Each font size is the configured size plus a quarter point.
-        Dim t1 As Single = CDbl(Principal.TAMANO1) + 0.25
-        Dim t2 As Single = CDbl(Principal.TAMANO2) + 0.25
-        Dim t3 As Single = CDbl(Principal.TAMANO3) + 0.25
-        Dim t4 As Single = CDbl(Principal.TAMANO4) + 0.25
-        Dim Ctl As System.Windows.Forms.Control
-        For Each Ctl In elControl.Controls
-            ' Every direct child gets the Esc handler, so Esc closes the form from any field.
-            AddHandler Ctl.KeyPress, AddressOf Salir
-            If Ctl.GetType.Name = "TextBox" Or _
-            Ctl.GetType.Name = "RadioButton" Or Ctl.GetType.Name = "TxtConta" Or Ctl.GetType.Name = "ComboBox" Then
-                Ctl.Font = New Font("Microsoft Sans Serif", t1, FontStyle.Regular, GraphicsUnit.Point, 0)
-                Ctl.ForeColor = Color.FromArgb(CByte(funcion.ColorRed(Principal.CONCOLOR1)), CByte(funcion.ColorGreen(Principal.CONCOLOR1)), CByte(funcion.ColorBlue(Principal.CONCOLOR1)))
-            End If
-            If Ctl.GetType.Name = "Label" Or Ctl.GetType.Name = "GroupBox" Then
-                Ctl.Font = New Font("Microsoft Sans Serif", t2, FontStyle.Regular, GraphicsUnit.Point, 0)
-                Ctl.ForeColor = Color.FromArgb(CByte(funcion.ColorRed(Principal.CONCOLOR2)), CByte(funcion.ColorGreen(Principal.CONCOLOR2)), CByte(funcion.ColorBlue(Principal.CONCOLOR2)))
-            End If
-            If Ctl.GetType.Name = "CheckBox" Then
-                Ctl.Font = New Font("Microsoft Sans Serif", t1, FontStyle.Regular, GraphicsUnit.Point, 0)
-                Ctl.ForeColor = Color.FromArgb(CByte(funcion.ColorRed(Principal.CONCOLOR4)), CByte(funcion.ColorGreen(Principal.CONCOLOR4)), CByte(funcion.ColorBlue(Principal.CONCOLOR4)))
-            End If
-            If Ctl.GetType.Name = "Button" Then
-                Ctl.Font = New Font("Microsoft Sans Serif", t3, FontStyle.Regular, GraphicsUnit.Point, 0)
-                Ctl.ForeColor = Color.FromArgb(CByte(funcion.ColorRed(Principal.CONCOLOR3)), CByte(funcion.ColorGreen(Principal.CONCOLOR3)), CByte(funcion.ColorBlue(Principal.CONCOLOR3)))
-            End If
-        Next
-    End Sub
-    ''' <summary>
-    ''' "0" is the value the validation helpers pass for "nothing to report", so it never opens the
-    ''' popup.
-    ''' </summary>
-    Public Sub Mensaje(ByVal mensaje_desplegar As String)
-        If Not mensaje_desplegar = "0" Then
-            WinPopup1.WinPopupTitulo = "ElriVo"
-            WinPopup1.WinPopupMensaje = mensaje_desplegar
-            WinPopup1.WinPopupAutoHide = True
-            WinPopup1.WinPopupGosthSpeed = 25
-            WinPopup1.WinPopupAutoShow = True
-            WinPopup1.WinPopupGosth = True
-        End If
-    End Sub
-    ''' <summary>
-    ''' Fecha2 is set to today before MonedaPredeterminada runs, because the rate lookup uses
-    ''' Fecha2's date. Campo_clave_tablas is reset so an earlier lookup result is not picked up
-    ''' again.
-    ''' </summary>
-    Public Sub Limpiar()
-        TextBox1.Text = ""
-        TextBox2.Text = ""
-        Fecha1.ResetText()
-        Fecha2.ResetText()
-        Label18.Text = ""
-        Label30.Text = ""
-        Fecha2.Text = Today.ToShortDateString
-        Campo_clave_tablas = 0
-        MonedaPredeterminada()
-        TextBox1.Focus()
-    End Sub
-    Public Sub texto()
+    Public Overrides Sub texto()
+        MyBase.texto()
         Label1.Text = "Desde Proveedor"
         Label13.Text = "Hasta Proveedor"
-        Label5.Text = "Desde Fecha  Mov"
-        Label2.Text = "Hasta Fecha  Mov"
-        Label38.Text = "Moneda*"
-        Label39.Text = "Cotización"
-        cmdActualiza.Text = "&Mostrar"
-        cmdLimpiar.Text = "&Limpiar"
-    End Sub
-
-    ''' <summary>
-    ''' Styling runs before Limpiar and texto set the field and label values, and saved window state
-    ''' and colours are applied last.
-    ''' </summary>
-    Private Sub ChequesEmitidosXProveedor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        AsignarEventos(Me)
-        Limpiar()
-        texto()
-        Configuraciones()
     End Sub
 
     ''' <summary>
     ''' The supplier boxes (from, to): "*" opens the search of suppliers, Enter goes on.
     ''' </summary>
-    Private Sub Proveedor_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress, TextBox2.KeyPress
+    Private Sub Proveedor_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim tecla As Short = Asc(e.KeyChar)
         If tecla = 13 Then
             If sender Is TextBox1 Then TextBox2.Focus() Else Fecha1.Focus()
@@ -243,125 +30,24 @@ Public Class ChequesEmitidosXProveedor
             e.Handled = True
         End If
     End Sub
-    Private Sub TextBox19_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox19.KeyPress
-        Dim tecla As Short = Asc(e.KeyChar)
-
-
-        If tecla = 13 Then
-            TxtMoneda1.Focus()
-        End If
-        If tecla = 42 Then
-            Buscar_Tabla("MONEDA", "DESMONEDA", "CODMONEDA", "NUMMONEDA", "", "", "", "", "", "", "", "", "", "", "", "", "")
-            If Campo_clave_tablas = 0 Then
-                TextBox19.Tag = 0
-                TextBox19.Text = ""
-
-                Label12.Text = ""
-            Else
-                TextBox19.Tag = Campo_clave_tablas
-                TextBox19.Text = sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", Campo_clave_tablas, EmpCodigo)
-                Label12.Text = sentFuncion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", Campo_clave_tablas, EmpCodigo)
-            End If
-            tecla = 0
-        End If
-        If tecla = 0 Then e.Handled = True
+    Protected Overrides Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        Proveedor_KeyPress(sender, e)
     End Sub
-    Private Sub TxtMoneda1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda1.KeyPress
-        Dim tecla As Short = Asc(e.KeyChar)
-
-        ' Only characters in StringCadena are accepted as the rate is typed.
-        If InStr(StringCadena, Chr(tecla)) = 0 Then
-            tecla = 0
-        Else
-            If tecla = 13 Then
-                cmdActualiza.Focus()
-            End If
-        End If
-        If tecla = 0 Then e.Handled = True
+    Protected Overrides Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        Proveedor_KeyPress(sender, e)
     End Sub
-    Private Sub Fecha1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha1.KeyPress
-        Dim tecla As Short = Asc(e.KeyChar)
-
-        If tecla = 13 Then
-            Fecha2.Focus()
-        End If
-        If tecla = 42 Then
-            Mensaje(Fecha1.Mensaje)
-        End If
-
+    Protected Overrides Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+        Mensaje(funcion.descripcion_rango(TextBox1, Label18, "NUMPROVEEDOR", "PROVEEDOR", "RTRIM(NOMBRE) + ' ' + RTRIM(APELLIDO)", EmpCodigo))
     End Sub
-    Private Sub Fecha2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha2.KeyPress
-        Dim tecla As Short = Asc(e.KeyChar)
-
-        If tecla = 13 Then
-            TextBox19.Focus()
-        End If
-        If tecla = 42 Then
-            Mensaje(Fecha2.Mensaje)
-        End If
-
-    End Sub
-
-    ''' <summary>
-    ''' Up and Down move through a closed cycle: TextBox1, TextBox2, Fecha1, Fecha2, TextBox19,
-    ''' TxtMoneda1, then back to TextBox1.
-    ''' </summary>
-    Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
-        Select Case e.KeyCode
-            Case Keys.Up
-                TxtMoneda1.Focus()
-            Case Keys.Down
-                TextBox2.Focus()
-        End Select
-    End Sub
-    Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
-        Select Case e.KeyCode
-            Case Keys.Up
-                TextBox1.Focus()
-            Case Keys.Down
-                Fecha1.Focus()
-        End Select
-    End Sub
-    Private Sub TextBox19_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox19.KeyDown
-        Select Case e.KeyCode
-            Case Keys.Up
-                Fecha2.Focus()
-            Case Keys.Down
-                TxtMoneda1.Focus()
-        End Select
-    End Sub
-    Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
-        Select Case e.KeyCode
-            Case Keys.Up
-                TextBox2.Focus()
-            Case Keys.Down
-                Fecha2.Focus()
-        End Select
-    End Sub
-    Private Sub Fecha2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha2.KeyDown
-        Select Case e.KeyCode
-            Case Keys.Up
-                Fecha1.Focus()
-            Case Keys.Down
-                TextBox19.Focus()
-        End Select
-    End Sub
-    Private Sub TxtMoneda1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda1.KeyDown
-        Select Case e.KeyCode
-            Case Keys.Up
-                TextBox19.Focus()
-            Case Keys.Down
-                TextBox1.Focus()
-        End Select
-    End Sub
-    Private Sub cmdLimpiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLimpiar.Click
-        Limpiar()
+    Protected Overrides Sub TextBoX2_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+        Mensaje(funcion.descripcion_rango(TextBox2, Label30, "NUMPROVEEDOR", "PROVEEDOR", "RTRIM(NOMBRE) + ' ' + RTRIM(APELLIDO)", EmpCodigo))
+        Mensaje(funcion.validacion_rango_informe(TextBox1, TextBox2))
     End Sub
 
     ''' <summary>
     ''' The order of the dates is checked only when both are filled in, and equal dates pass.
     ''' </summary>
-    Function Validaciones() As Boolean
+    Public Overrides Function Validaciones() As Boolean
         If Not Fecha1.FechaCadena = "" And Not Fecha2.FechaCadena = "" Then
             If Fecha2.FechaDate < Fecha1.FechaDate Then
                 Mensaje("La fecha debe ser mayor")
@@ -375,7 +61,7 @@ Public Class ChequesEmitidosXProveedor
     ''' Each clause starts with " AND ": the range of suppliers (PRO, by NUMPROVEEDOR, quotes
     ''' doubled) and the dates of issue of the cheques (D), either end open.
     ''' </summary>
-    Private Sub ArmarCondicion()
+    Protected Overrides Sub ArmarCondicion()
         condiciones = ""
         If Not TextBox1.Text.Length = 0 Then
             condiciones = condiciones & " AND PRO.NUMPROVEEDOR >= '" & TextBox1.Text.Replace("'", "''") & "' "
@@ -391,100 +77,12 @@ Public Class ChequesEmitidosXProveedor
         End If
     End Sub
 
-    Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
-        Mensaje(funcion.descripcion_rango(TextBox1, Label18, "NUMPROVEEDOR", "PROVEEDOR", "RTRIM(NOMBRE) + ' ' + RTRIM(APELLIDO)", EmpCodigo))
-    End Sub
-    Private Sub TextBox2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Validated
-        Mensaje(funcion.descripcion_rango(TextBox2, Label30, "NUMPROVEEDOR", "PROVEEDOR", "RTRIM(NOMBRE) + ' ' + RTRIM(APELLIDO)", EmpCodigo))
-        Mensaje(funcion.validacion_rango_informe(TextBox1, TextBox2))
-    End Sub
-    ''' <summary>
-    ''' A blank currency falls back to the default one. Otherwise decimals are set before the rate
-    ''' is loaded.
-    ''' </summary>
-    Private Sub TextBox19_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox19.Validated
-        Mensaje(funcion.validacion_codigo_tabla_dependiente(cmdActualiza, TextBox19, Label12, "CODMONEDA", "MONEDA", "DESMONEDA", "NUMMONEDA", EmpCodigo))
-        If TextBox19.Text = "" Then
-            MonedaPredeterminada()
-        Else
-            DecimalMoneda()
-            MonedaCotizacion()
-        End If
-    End Sub
-    Private Sub Fecha1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha1.Validated
-        Mensaje(Fecha1.Mensaje)
-    End Sub
-    Private Sub Fecha2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha2.Validated
-        Mensaje(Fecha2.Mensaje)
-        ' A blank end date reverts to today, which is also the date the rate lookup uses.
-        If Fecha2.FechaCadena = "" Then
-            Fecha2.Text = Today.ToShortDateString
-        End If
-    End Sub
-    Private Sub cmdActualiza_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdActualiza.Click
-        If Validaciones() Then
-            ArmarCondicion()
-            InformeChequesXProveedor()
-        End If
-    End Sub
-    ''' <summary>
-    ''' Any failure, such as no default row making Rows(0) throw, is swallowed. The prompt then
-    ''' depends only on whether TextBox19 ended up filled.
-    ''' </summary>
-    Private Sub MonedaPredeterminada()
-        Try
-            Dim dt As New DataTable
-            dt = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo).Tables("Table")
-            TextBox19.Tag = dt.Rows(0).Item("CODMONEDA")
-            TextBox19.Text = dt.Rows(0).Item("NUMMONEDA")
-            Label12.Text = dt.Rows(0).Item("DESMONEDA")
-            DecimalMoneda()
-            MonedaCotizacion()
-        Catch
-
-        Finally
-            If TextBox19.Text = "" Then Mensaje("No existe una moneda predeterminada, por favor ingrese una")
-        End Try
-    End Sub
-    Private Sub MonedaCotizacion()
-        Try
-            Dim dt As New DataTable
-            ' The rate is looked up for the currency in TextBox19.Tag on Fecha2's date.
-            dt = funcion.Moneda_Cotizacion(EmpCodigo, TextBox19.Tag, Fecha2.FechaCadena).Tables("Table")
-            TxtMoneda1.TextoSQL(dt.Rows(0).Item("COTIZACION1VENTA"))
-        Catch ex As Exception
-        Finally
-            ' A missing row leaves the previous text in place, and a zero rate also asks the user
-            ' to enter one.
-            If CDbl(TxtMoneda1.Text) = 0 Or TxtMoneda1.Text = "" Then Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una")
-        End Try
-    End Sub
-    ''' <summary>
-    ''' The display decimals of TxtMoneda1 follow the company setting. candecimales follows the
-    ''' currency's own DECIMALES column, where "0" means no decimals.
-    ''' </summary>
-    Private Sub DecimalMoneda()
-        If Not funcion.DecimalPrincipal(EmpCodigo) Then
-            TxtMoneda1.TxtMonedaDecimales = 0
-        Else
-            TxtMoneda1.TxtMonedaDecimales = CANDECIMALESIMPORTE
-        End If
-
-        If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", TextBox19.Tag, EmpCodigo) = "0" Then
-            candecimales = 0
-        Else
-            candecimales = CANDECIMALESIMPORTE
-        End If
-    End Sub
-
-
-
     ''' <summary>
     ''' Shows the report InfChequesXProveedor.rpt in a VerInformes window, with the data that
     ''' TalnoTec.Informes.InfChequesXProveedor builds for the filter on screen (on the layout
     ''' DsBalance.xsd beside the program).
     ''' </summary>
-    Private Sub InformeChequesXProveedor()
+    Public Overrides Sub InformeChequesEmitidos()
         Dim path As String
         Dim frm As VerInformes
         Dim sentInf As New TalnoTec.Informes
@@ -505,4 +103,3 @@ Public Class ChequesEmitidosXProveedor
     End Sub
 
 End Class
-
