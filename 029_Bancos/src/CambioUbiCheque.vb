@@ -287,7 +287,7 @@ Public Class CambioUbiCheque
                 TextBox3.Focus()
             End If
             If KeyAscii = 42 Then
-                Buscar_Tabla("CUENTABANCARIA", "DESCRIPCION", "NUMCUENTA", "NUMCUENTA", "Buscar Banco", " CODBANCO = " & Val(TextBox1.Tag) & "  AND  CODEMPRESA = ", "", "", "", "", "", "", "", "", "", "", "")
+                Buscar_Tabla("CUENTABANCARIA", "DESCRIPCION", "NUMCUENTA", "NUMCUENTA", "Buscar Cuenta", " CODBANCO = " & Val(TextBox1.Tag) & "  AND  CODEMPRESA = ", "", "", "", "", "", "", "", "", "", "", "")
                 If Not Campo_clave_tablas = "0" Then
                     TextBox2.Tag = Campo_clave_tablas
                     TextBox2.Text = Campo_numero_tablas
