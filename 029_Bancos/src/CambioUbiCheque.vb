@@ -196,7 +196,7 @@ Public Class CambioUbiCheque
         Campo_clave_tablas = CStr(0)
         TextBox1.Focus()
     End Sub
-    Public Sub texto()
+    Public Overridable Sub texto()
         Label1.Text = "Banco*"
         Label3.Text = "Cuenta*"
         Label5.Text = "Nº Cheque*"
@@ -233,7 +233,7 @@ Public Class CambioUbiCheque
     ''' Saves only when the three required fields are filled and the user answers Yes. The cheque is
     ''' identified by TextBox3.Tag and the new location by TextBox23.Tag.
     ''' </summary>
-    Private Sub cmdAnular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnular.Click
+    Protected Overridable Sub cmdAnular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnular.Click
         If Validaciones() Then
             Dim F As New frmMensaje
             F.lblMensaje.Text = "Esta seguro de que desea modificar la ubicacion del cheque Nº " & TextBox3.Text & " ?"
