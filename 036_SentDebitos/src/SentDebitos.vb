@@ -738,86 +738,29 @@ Public Class SentDebitos
     Public Function ConciliarDebitos_Automatico(ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
                                                 ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
                                                 ByVal condicion As String, ByVal nroOperacion As String) As Boolean
-        Dim cont As Integer
-        Dim dtConciliar As New DataTable
-        Dim bd As New BD.ABD
-        cnn = bd.Abrir
-        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "ConciliarDebitosAutomatico")
-        cmd.Connection = cnn
-        cmd.Transaction = myTrans
-        Try
-            sql = ""
-            sql = " SELECT D.CODDEBITO AS CODDEBITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
-                    " FROM DEBITOS D, IMPORTARDATOSDETALLE ID " & _
-                    " WHERE D.CODEMPRESA = @CODEMPRESA " & _
-                    " AND ID.CODOPERACION IN (SELECT I.CODOPERACION FROM IMPORTARDATOS I " & _
-                    " WHERE I.CODBANCO = @CODBANCO AND RTRIM(I.NUMCUENTA) = @NUMCUENTA AND I.FECHA = CAST(@FECHA AS DATETIME)) " & _
-                    " AND ID.REALIZADO IS NULL AND ID.IMPORTED > 0 " & _
-                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(D.NUMBOLETA AS VARCHAR(18)) " & _
-                    " AND ID.IMPORTED = D.IMPORTE " & _
-                    " AND ISNULL(D.ANULADO,0) <> 1 " & condicion & " "
-            cmd.CommandText = sql
-            cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
-            cmd.Parameters.AddWithValue("@CODBANCO", codBanco)
-            cmd.Parameters.AddWithValue("@NUMCUENTA", RTrim(If(cuenta, "")))
-            cmd.Parameters.AddWithValue("@FECHA", If(fecha, ""))
-            da = New SqlDataAdapter(cmd)
-            da.Fill(dtConciliar)
-            cmd.Parameters.Clear()
-
-            If dtConciliar.Rows.Count = 0 Then
-                myTrans.Rollback("ConciliarDebitosAutomatico")
-                Return False
-            End If
-
-            For i = 0 To dtConciliar.Rows.Count - 1
-                cmd.CommandText = "UPDATE DEBITOS SET FECHACONCILIACION = @FECHACONCILIACION " & _
-                                  " WHERE CODDEBITO = @CODDEBITO AND CODEMPRESA = @CODEMPRESA "
-                cmd.Parameters.AddWithValue("@FECHACONCILIACION", If(fecha, ""))
-                cmd.Parameters.AddWithValue("@CODDEBITO", dtConciliar.Rows(i).Item("CODDEBITO"))
-                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
-                cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-
-                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = 1 " & _
-                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
-                cmd.Parameters.AddWithValue("@CODOPERACION", dtConciliar.Rows(i).Item("CODOPERACION"))
-                cmd.Parameters.AddWithValue("@LINEANUMERO", dtConciliar.Rows(i).Item("LINEANUMERO"))
-                cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-                cont = cont + 1
-            Next
-
-            auditoria.InsertarMovimiento("Conciliación Automática de Débitos", _
-                                         "", _
-                                         "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
-                                         If(nroOperacion, ""), _
-                                         "", _
-                                         "", _
-                                         "", _
-                                         "Hasta Fecha = " & hastafecha, _
-                                         "Fecha Conciliación = " & fecha, _
-                                         "", _
-                                         "", _
-                                         cont, _
-                                         1, 0, 0, codUsuario, codEmpresa, _
-                                         cmd)
-            myTrans.Commit()
-            Return True
-        Catch ex As Exception
-            MsgBox(ex.ToString)
-            Try
-                myTrans.Rollback("ConciliarDebitosAutomatico")
-            Catch
-                If Not myTrans.Connection Is Nothing Then
-                    Return False
-                End If
-            End Try
-            Return False
-        Finally
-            bd.Cerrar(cnn)
-        End Try
+        sql = ""
+        sql = " SELECT D.CODDEBITO AS CODDEBITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                " FROM DEBITOS D, IMPORTARDATOSDETALLE ID " & _
+                " WHERE D.CODEMPRESA = @CODEMPRESA " & _
+                " AND ID.CODOPERACION IN (SELECT I.CODOPERACION FROM IMPORTARDATOS I " & _
+                " WHERE I.CODBANCO = @CODBANCO AND RTRIM(I.NUMCUENTA) = @NUMCUENTA AND I.FECHA = CAST(@FECHA AS DATETIME)) " & _
+                " AND ID.REALIZADO IS NULL AND ID.IMPORTED > 0 " & _
+                " AND RTRIM(ID.COMPROBANTENRO) = CAST(D.NUMBOLETA AS VARCHAR(18)) " & _
+                " AND ID.IMPORTED = D.IMPORTE " & _
+                " AND ISNULL(D.ANULADO,0) <> 1 " & condicion & " "
+        Return ConciliacionAutomatica("ConciliarDebitosAutomatico", sql, _
+                                      New SqlParameter() {New SqlParameter("@CODEMPRESA", codEmpresa), _
+                                                          New SqlParameter("@CODBANCO", codBanco), _
+                                                          New SqlParameter("@NUMCUENTA", RTrim(If(cuenta, ""))), _
+                                                          New SqlParameter("@FECHA", If(fecha, ""))}, _
+                                      "CODDEBITO", _
+                                      "UPDATE DEBITOS SET FECHACONCILIACION = @FECHACONCILIACION " & _
+                                      " WHERE CODDEBITO = @CODDEBITO AND CODEMPRESA = @CODEMPRESA ", _
+                                      If(fecha, ""), _
+                                      "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = 1 " & _
+                                      " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO ", _
+                                      "Conciliación Automática de Débitos", If(nroOperacion, ""), _
+                                      fecha, codBanco, cuenta, hastafecha, codUsuario, codEmpresa)
     End Function
 
     ''' <summary>
@@ -832,84 +775,27 @@ Public Class SentDebitos
                                                  ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
                                                  ByVal condicion As String, ByVal condicionid As String, _
                                                  ByVal condicionduplicado As String, ByVal nroOperacion As String) As Boolean
-        Dim cont As Integer
-        Dim dtConciliar As New DataTable
-        Dim bd As New BD.ABD
-        cnn = bd.Abrir
-        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "ConciliarDepositosAutomatico")
-        cmd.Connection = cnn
-        cmd.Transaction = myTrans
-        Try
-            sql = ""
-            sql = " SELECT C.CODCREDITO AS CODCREDITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
-                    " FROM CREDITOS C, IMPORTARDATOSDETALLE ID " & _
-                    " WHERE C.CODEMPRESA = @CODEMPRESA " & _
-                    " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
-                    " AND ID.REALIZADO IS NULL AND ID.IMPORTEC > 0 " & _
-                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(C.NUMDEPOSITO AS VARCHAR(18)) " & _
-                    " AND ID.IMPORTEC = ISNULL(C.IMPORTE,0) + ISNULL(C.EFECTIVO,0) " & _
-                    " AND NOT EXISTS (SELECT C1.CODCREDITO FROM CREDITOS C1 WHERE " & condicionduplicado & _
-                    " AND C1.CODEMPRESA = @CODEMPRESA AND C1.NUMDEPOSITO = C.NUMDEPOSITO AND C1.CODCREDITO <> C.CODCREDITO) " & _
-                    condicion & " "
-            cmd.CommandText = sql
-            cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
-            da = New SqlDataAdapter(cmd)
-            da.Fill(dtConciliar)
-            cmd.Parameters.Clear()
-
-            If dtConciliar.Rows.Count = 0 Then
-                myTrans.Rollback("ConciliarDepositosAutomatico")
-                Return False
-            End If
-
-            For i = 0 To dtConciliar.Rows.Count - 1
-                cmd.CommandText = "UPDATE CREDITOS SET FECHACONCILIACION = @FECHACONCILIACION " & _
-                                  " WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA "
-                cmd.Parameters.AddWithValue("@FECHACONCILIACION", If(fecha, ""))
-                cmd.Parameters.AddWithValue("@CODCREDITO", dtConciliar.Rows(i).Item("CODCREDITO"))
-                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
-                cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-
-                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = 1 " & _
-                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
-                cmd.Parameters.AddWithValue("@CODOPERACION", dtConciliar.Rows(i).Item("CODOPERACION"))
-                cmd.Parameters.AddWithValue("@LINEANUMERO", dtConciliar.Rows(i).Item("LINEANUMERO"))
-                cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-                cont = cont + 1
-            Next
-
-            auditoria.InsertarMovimiento("Conciliación Automática de Depósitos", _
-                                         "", _
-                                         "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
-                                         If(nroOperacion, ""), _
-                                         "", _
-                                         "", _
-                                         "", _
-                                         "Hasta Fecha = " & hastafecha, _
-                                         "Fecha Conciliación = " & fecha, _
-                                         "", _
-                                         "", _
-                                         cont, _
-                                         1, 0, 0, codUsuario, codEmpresa, _
-                                         cmd)
-            myTrans.Commit()
-            Return True
-        Catch ex As Exception
-            MsgBox(ex.ToString)
-            Try
-                myTrans.Rollback("ConciliarDepositosAutomatico")
-            Catch
-                If Not myTrans.Connection Is Nothing Then
-                    Return False
-                End If
-            End Try
-            Return False
-        Finally
-            bd.Cerrar(cnn)
-        End Try
+        sql = ""
+        sql = " SELECT C.CODCREDITO AS CODCREDITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                " FROM CREDITOS C, IMPORTARDATOSDETALLE ID " & _
+                " WHERE C.CODEMPRESA = @CODEMPRESA " & _
+                " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
+                " AND ID.REALIZADO IS NULL AND ID.IMPORTEC > 0 " & _
+                " AND RTRIM(ID.COMPROBANTENRO) = CAST(C.NUMDEPOSITO AS VARCHAR(18)) " & _
+                " AND ID.IMPORTEC = ISNULL(C.IMPORTE,0) + ISNULL(C.EFECTIVO,0) " & _
+                " AND NOT EXISTS (SELECT C1.CODCREDITO FROM CREDITOS C1 WHERE " & condicionduplicado & _
+                " AND C1.CODEMPRESA = @CODEMPRESA AND C1.NUMDEPOSITO = C.NUMDEPOSITO AND C1.CODCREDITO <> C.CODCREDITO) " & _
+                condicion & " "
+        Return ConciliacionAutomatica("ConciliarDepositosAutomatico", sql, _
+                                      New SqlParameter() {New SqlParameter("@CODEMPRESA", codEmpresa)}, _
+                                      "CODCREDITO", _
+                                      "UPDATE CREDITOS SET FECHACONCILIACION = @FECHACONCILIACION " & _
+                                      " WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA ", _
+                                      If(fecha, ""), _
+                                      "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = 1 " & _
+                                      " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO ", _
+                                      "Conciliación Automática de Depósitos", If(nroOperacion, ""), _
+                                      fecha, codBanco, cuenta, hastafecha, codUsuario, codEmpresa)
     End Function
 
     ''' <summary>
@@ -921,81 +807,25 @@ Public Class SentDebitos
     Public Function DesConciliarDebitos_Automatico(ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
                                                    ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
                                                    ByVal condicion As String, ByVal condicionid As String) As Boolean
-        Dim cont As Integer
-        Dim dtDesconciliar As New DataTable
-        Dim bd As New BD.ABD
-        cnn = bd.Abrir
-        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DesconciliarDebitosAutomatico")
-        cmd.Connection = cnn
-        cmd.Transaction = myTrans
-        Try
-            sql = ""
-            sql = " SELECT D.CODDEBITO AS CODDEBITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
-                    " FROM DEBITOS D, IMPORTARDATOSDETALLE ID " & _
-                    " WHERE D.CODEMPRESA = @CODEMPRESA " & _
-                    " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
-                    " AND ID.REALIZADO = 1 AND ID.IMPORTED > 0 " & _
-                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(D.NUMBOLETA AS VARCHAR(18)) " & _
-                    " AND ID.IMPORTED = D.IMPORTE " & _
-                    " AND ISNULL(D.ANULADO,0) <> 1 " & condicion & " "
-            cmd.CommandText = sql
-            cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
-            da = New SqlDataAdapter(cmd)
-            da.Fill(dtDesconciliar)
-            cmd.Parameters.Clear()
-
-            If dtDesconciliar.Rows.Count = 0 Then
-                myTrans.Rollback("DesconciliarDebitosAutomatico")
-                Return False
-            End If
-
-            For i = 0 To dtDesconciliar.Rows.Count - 1
-                cmd.CommandText = "UPDATE DEBITOS SET FECHACONCILIACION = NULL " & _
-                                  " WHERE CODDEBITO = @CODDEBITO AND CODEMPRESA = @CODEMPRESA "
-                cmd.Parameters.AddWithValue("@CODDEBITO", dtDesconciliar.Rows(i).Item("CODDEBITO"))
-                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
-                cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-
-                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = NULL " & _
-                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
-                cmd.Parameters.AddWithValue("@CODOPERACION", dtDesconciliar.Rows(i).Item("CODOPERACION"))
-                cmd.Parameters.AddWithValue("@LINEANUMERO", dtDesconciliar.Rows(i).Item("LINEANUMERO"))
-                cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-                cont = cont + 1
-            Next
-
-            auditoria.InsertarMovimiento("Desconciliación Automática de Débitos", _
-                                         "", _
-                                         "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
-                                         "", _
-                                         "", _
-                                         "", _
-                                         "", _
-                                         "Hasta Fecha = " & hastafecha, _
-                                         "Fecha Conciliación = " & fecha, _
-                                         "", _
-                                         "", _
-                                         cont, _
-                                         1, 0, 0, codUsuario, codEmpresa, _
-                                         cmd)
-            myTrans.Commit()
-            Return True
-        Catch ex As Exception
-            MsgBox(ex.ToString)
-            Try
-                myTrans.Rollback("DesconciliarDebitosAutomatico")
-            Catch
-                If Not myTrans.Connection Is Nothing Then
-                    Return False
-                End If
-            End Try
-            Return False
-        Finally
-            bd.Cerrar(cnn)
-        End Try
+        sql = ""
+        sql = " SELECT D.CODDEBITO AS CODDEBITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                " FROM DEBITOS D, IMPORTARDATOSDETALLE ID " & _
+                " WHERE D.CODEMPRESA = @CODEMPRESA " & _
+                " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
+                " AND ID.REALIZADO = 1 AND ID.IMPORTED > 0 " & _
+                " AND RTRIM(ID.COMPROBANTENRO) = CAST(D.NUMBOLETA AS VARCHAR(18)) " & _
+                " AND ID.IMPORTED = D.IMPORTE " & _
+                " AND ISNULL(D.ANULADO,0) <> 1 " & condicion & " "
+        Return ConciliacionAutomatica("DesconciliarDebitosAutomatico", sql, _
+                                      New SqlParameter() {New SqlParameter("@CODEMPRESA", codEmpresa)}, _
+                                      "CODDEBITO", _
+                                      "UPDATE DEBITOS SET FECHACONCILIACION = NULL " & _
+                                      " WHERE CODDEBITO = @CODDEBITO AND CODEMPRESA = @CODEMPRESA ", _
+                                      Nothing, _
+                                      "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = NULL " & _
+                                      " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO ", _
+                                      "Desconciliación Automática de Débitos", "", _
+                                      fecha, codBanco, cuenta, hastafecha, codUsuario, codEmpresa)
     End Function
 
     ''' <summary>
@@ -1008,56 +838,83 @@ Public Class SentDebitos
     Public Function DesConciliarCreditos_Automatico(ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
                                                     ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
                                                     ByVal condicion As String, ByVal condicionid As String) As Boolean
+        sql = ""
+        sql = " SELECT C.CODCREDITO AS CODCREDITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
+                " FROM CREDITOS C, IMPORTARDATOSDETALLE ID " & _
+                " WHERE C.CODEMPRESA = @CODEMPRESA " & _
+                " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
+                " AND ID.REALIZADO = 1 AND ID.IMPORTEC > 0 " & _
+                " AND RTRIM(ID.COMPROBANTENRO) = CAST(C.NUMDEPOSITO AS VARCHAR(18)) " & _
+                " AND ID.IMPORTEC = ISNULL(C.IMPORTE,0) + ISNULL(C.EFECTIVO,0) " & _
+                condicion & " "
+        Return ConciliacionAutomatica("DesconciliarDepositosAutomatico", sql, _
+                                      New SqlParameter() {New SqlParameter("@CODEMPRESA", codEmpresa)}, _
+                                      "CODCREDITO", _
+                                      "UPDATE CREDITOS SET FECHACONCILIACION = NULL " & _
+                                      " WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA ", _
+                                      Nothing, _
+                                      "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = NULL " & _
+                                      " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO ", _
+                                      "Desconciliación Automática de Depósitos", "", _
+                                      fecha, codBanco, cuenta, hastafecha, codUsuario, codEmpresa)
+    End Function
+
+    ''' <summary>
+    ''' The body of the four automatic (des)reconciliations, in the transaction named transaccion:
+    ''' the pairs of sqlPares with its parametros (columns campo, the debit's or deposit's code, and
+    ''' CODOPERACION, LINEANUMERO, the statement line's); for each, sqlMovimiento on the debit or
+    ''' deposit (@campo, @CODEMPRESA and, unless fechaConciliacion is Nothing, @FECHACONCILIACION) and
+    ''' sqlDetalle on the line (@CODOPERACION, @LINEANUMERO); then one audit row movimiento for the
+    ''' bank and account with nroOperacion and the count. False, rolled back, when there is no pair
+    ''' or on an error (shown).
+    ''' </summary>
+    Private Function ConciliacionAutomatica(ByVal transaccion As String, ByVal sqlPares As String, ByVal parametros As SqlParameter(), _
+                                            ByVal campo As String, ByVal sqlMovimiento As String, ByVal fechaConciliacion As String, _
+                                            ByVal sqlDetalle As String, ByVal movimiento As String, ByVal nroOperacion As String, _
+                                            ByVal fecha As String, ByVal codBanco As Long, ByVal cuenta As String, _
+                                            ByVal hastafecha As String, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
         Dim cont As Integer
-        Dim dtDesconciliar As New DataTable
+        Dim dtPares As New DataTable
         Dim bd As New BD.ABD
         cnn = bd.Abrir
-        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DesconciliarDepositosAutomatico")
+        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, transaccion)
         cmd.Connection = cnn
         cmd.Transaction = myTrans
         Try
-            sql = ""
-            sql = " SELECT C.CODCREDITO AS CODCREDITO, ID.CODOPERACION AS CODOPERACION, ID.LINEANUMERO AS LINEANUMERO " & _
-                    " FROM CREDITOS C, IMPORTARDATOSDETALLE ID " & _
-                    " WHERE C.CODEMPRESA = @CODEMPRESA " & _
-                    " AND ID.CODOPERACION IN (SELECT CODOPERACION FROM IMPORTARDATOS WHERE " & condicionid & ") " & _
-                    " AND ID.REALIZADO = 1 AND ID.IMPORTEC > 0 " & _
-                    " AND RTRIM(ID.COMPROBANTENRO) = CAST(C.NUMDEPOSITO AS VARCHAR(18)) " & _
-                    " AND ID.IMPORTEC = ISNULL(C.IMPORTE,0) + ISNULL(C.EFECTIVO,0) " & _
-                    condicion & " "
-            cmd.CommandText = sql
+            cmd.CommandText = sqlPares
             cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+            cmd.Parameters.AddRange(parametros)
             da = New SqlDataAdapter(cmd)
-            da.Fill(dtDesconciliar)
+            da.Fill(dtPares)
             cmd.Parameters.Clear()
 
-            If dtDesconciliar.Rows.Count = 0 Then
-                myTrans.Rollback("DesconciliarDepositosAutomatico")
+            If dtPares.Rows.Count = 0 Then
+                myTrans.Rollback(transaccion)
                 Return False
             End If
 
-            For i = 0 To dtDesconciliar.Rows.Count - 1
-                cmd.CommandText = "UPDATE CREDITOS SET FECHACONCILIACION = NULL " & _
-                                  " WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA "
-                cmd.Parameters.AddWithValue("@CODCREDITO", dtDesconciliar.Rows(i).Item("CODCREDITO"))
+            For i = 0 To dtPares.Rows.Count - 1
+                cmd.CommandText = sqlMovimiento
+                If Not fechaConciliacion Is Nothing Then
+                    cmd.Parameters.AddWithValue("@FECHACONCILIACION", fechaConciliacion)
+                End If
+                cmd.Parameters.AddWithValue("@" & campo, dtPares.Rows(i).Item(campo))
                 cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
                 cmd.ExecuteNonQuery()
                 cmd.Parameters.Clear()
 
-                cmd.CommandText = "UPDATE IMPORTARDATOSDETALLE SET REALIZADO = NULL " & _
-                                  " WHERE CODOPERACION = @CODOPERACION AND LINEANUMERO = @LINEANUMERO "
-                cmd.Parameters.AddWithValue("@CODOPERACION", dtDesconciliar.Rows(i).Item("CODOPERACION"))
-                cmd.Parameters.AddWithValue("@LINEANUMERO", dtDesconciliar.Rows(i).Item("LINEANUMERO"))
+                cmd.CommandText = sqlDetalle
+                cmd.Parameters.AddWithValue("@CODOPERACION", dtPares.Rows(i).Item("CODOPERACION"))
+                cmd.Parameters.AddWithValue("@LINEANUMERO", dtPares.Rows(i).Item("LINEANUMERO"))
                 cmd.ExecuteNonQuery()
                 cmd.Parameters.Clear()
                 cont = cont + 1
             Next
 
-            auditoria.InsertarMovimiento("Desconciliación Automática de Depósitos", _
+            auditoria.InsertarMovimiento(movimiento, _
                                          "", _
                                          "Banco = " & sentfuncion.Descripcion_Tabla("DESBANCO", "BANCO", "CODBANCO", codBanco, codEmpresa) & " Cuenta = " & cuenta, _
-                                         "", _
+                                         nroOperacion, _
                                          "", _
                                          "", _
                                          "", _
@@ -1073,7 +930,7 @@ Public Class SentDebitos
         Catch ex As Exception
             MsgBox(ex.ToString)
             Try
-                myTrans.Rollback("DesconciliarDepositosAutomatico")
+                myTrans.Rollback(transaccion)
             Catch
                 If Not myTrans.Connection Is Nothing Then
                     Return False
