@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Moneda
-    Inherits System.Windows.Forms.Form
+    Inherits Mantenimiento
 
     'Form reemplaza a Dispose para limpiar la lista de componentes.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -30,20 +30,6 @@ Partial Class Moneda
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents cmdNuevo As System.Windows.Forms.Button
-    Friend WithEvents cmdModificar As System.Windows.Forms.Button
-    Friend WithEvents cmdGrabar As System.Windows.Forms.Button
-    Friend WithEvents cmdCancelar As System.Windows.Forms.Button
-    Friend WithEvents cmdEliminar As System.Windows.Forms.Button
-    Friend WithEvents cmdPrimero As System.Windows.Forms.Button
-    Friend WithEvents cmdAnterior As System.Windows.Forms.Button
-    Friend WithEvents cmdSiguiente As System.Windows.Forms.Button
-    Friend WithEvents cmdUltimo As System.Windows.Forms.Button
-    Friend WithEvents cmdBuscar As System.Windows.Forms.Button
-    Friend WithEvents TopLeftColor As LaMarvin.Windows.Forms.ColorPicker
-    Friend WithEvents BottomRightColor As LaMarvin.Windows.Forms.ColorPicker
-    Friend WithEvents WinPopup1 As WinPopup.WinPopup
-    Friend WithEvents Tool As System.Windows.Forms.ToolTip
     'Requerido por el Diseñador de Windows Forms
     Private components As System.ComponentModel.IContainer
 
@@ -71,20 +57,6 @@ Partial Class Moneda
         Me.Label4 = New System.Windows.Forms.Label
         Me.Label6 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.cmdNuevo = New System.Windows.Forms.Button
-        Me.cmdModificar = New System.Windows.Forms.Button
-        Me.cmdGrabar = New System.Windows.Forms.Button
-        Me.cmdCancelar = New System.Windows.Forms.Button
-        Me.cmdEliminar = New System.Windows.Forms.Button
-        Me.cmdPrimero = New System.Windows.Forms.Button
-        Me.cmdAnterior = New System.Windows.Forms.Button
-        Me.cmdSiguiente = New System.Windows.Forms.Button
-        Me.cmdUltimo = New System.Windows.Forms.Button
-        Me.cmdBuscar = New System.Windows.Forms.Button
-        Me.TopLeftColor = New LaMarvin.Windows.Forms.ColorPicker
-        Me.BottomRightColor = New LaMarvin.Windows.Forms.ColorPicker
-        Me.WinPopup1 = New WinPopup.WinPopup
-        Me.Tool = New System.Windows.Forms.ToolTip(Me.components)
         Me.SuspendLayout()
         '
         'TextBox1
@@ -278,169 +250,8 @@ Partial Class Moneda
         Me.Label7.Text = "Label7"
         Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'cmdNuevo
-        '
-        Me.cmdNuevo.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdNuevo.BackColor = System.Drawing.Color.Transparent
-        Me.cmdNuevo.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdNuevo.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdNuevo.Location = New System.Drawing.Point(535, 16)
-        Me.cmdNuevo.Name = "cmdNuevo"
-        Me.cmdNuevo.Size = New System.Drawing.Size(96, 23)
-        Me.cmdNuevo.TabIndex = 0
-        Me.cmdNuevo.Text = "&Nuevo"
-        '
-        'cmdModificar
-        '
-        Me.cmdModificar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdModificar.BackColor = System.Drawing.Color.Transparent
-        Me.cmdModificar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdModificar.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdModificar.Location = New System.Drawing.Point(535, 40)
-        Me.cmdModificar.Name = "cmdModificar"
-        Me.cmdModificar.Size = New System.Drawing.Size(96, 23)
-        Me.cmdModificar.TabIndex = 1
-        Me.cmdModificar.Text = "Modificar"
-        '
-        'cmdGrabar
-        '
-        Me.cmdGrabar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdGrabar.BackColor = System.Drawing.Color.Transparent
-        Me.cmdGrabar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdGrabar.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdGrabar.Location = New System.Drawing.Point(535, 64)
-        Me.cmdGrabar.Name = "cmdGrabar"
-        Me.cmdGrabar.Size = New System.Drawing.Size(96, 23)
-        Me.cmdGrabar.TabIndex = 2
-        Me.cmdGrabar.Text = " Grabar"
-        '
-        'cmdCancelar
-        '
-        Me.cmdCancelar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdCancelar.BackColor = System.Drawing.Color.Transparent
-        Me.cmdCancelar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdCancelar.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdCancelar.Location = New System.Drawing.Point(535, 88)
-        Me.cmdCancelar.Name = "cmdCancelar"
-        Me.cmdCancelar.Size = New System.Drawing.Size(96, 23)
-        Me.cmdCancelar.TabIndex = 3
-        Me.cmdCancelar.Text = "Cancelar"
-        '
-        'cmdEliminar
-        '
-        Me.cmdEliminar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdEliminar.BackColor = System.Drawing.Color.Transparent
-        Me.cmdEliminar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdEliminar.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdEliminar.Location = New System.Drawing.Point(535, 112)
-        Me.cmdEliminar.Name = "cmdEliminar"
-        Me.cmdEliminar.Size = New System.Drawing.Size(96, 23)
-        Me.cmdEliminar.TabIndex = 4
-        Me.cmdEliminar.Text = "Eliminar"
-        '
-        'cmdPrimero
-        '
-        Me.cmdPrimero.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdPrimero.BackColor = System.Drawing.Color.Transparent
-        Me.cmdPrimero.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdPrimero.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdPrimero.Location = New System.Drawing.Point(630, 16)
-        Me.cmdPrimero.Name = "cmdPrimero"
-        Me.cmdPrimero.Size = New System.Drawing.Size(96, 23)
-        Me.cmdPrimero.TabIndex = 5
-        Me.cmdPrimero.Text = "Primero"
-        '
-        'cmdAnterior
-        '
-        Me.cmdAnterior.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdAnterior.BackColor = System.Drawing.Color.Transparent
-        Me.cmdAnterior.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdAnterior.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdAnterior.Location = New System.Drawing.Point(630, 40)
-        Me.cmdAnterior.Name = "cmdAnterior"
-        Me.cmdAnterior.Size = New System.Drawing.Size(96, 23)
-        Me.cmdAnterior.TabIndex = 6
-        Me.cmdAnterior.Text = "Anterior"
-        '
-        'cmdSiguiente
-        '
-        Me.cmdSiguiente.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdSiguiente.BackColor = System.Drawing.Color.Transparent
-        Me.cmdSiguiente.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdSiguiente.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdSiguiente.Location = New System.Drawing.Point(630, 64)
-        Me.cmdSiguiente.Name = "cmdSiguiente"
-        Me.cmdSiguiente.Size = New System.Drawing.Size(96, 23)
-        Me.cmdSiguiente.TabIndex = 7
-        Me.cmdSiguiente.Text = "Siguiente"
-        '
-        'cmdUltimo
-        '
-        Me.cmdUltimo.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdUltimo.BackColor = System.Drawing.Color.Transparent
-        Me.cmdUltimo.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdUltimo.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdUltimo.Location = New System.Drawing.Point(630, 88)
-        Me.cmdUltimo.Name = "cmdUltimo"
-        Me.cmdUltimo.Size = New System.Drawing.Size(96, 23)
-        Me.cmdUltimo.TabIndex = 8
-        Me.cmdUltimo.Text = "Ultimo"
-        '
-        'cmdBuscar
-        '
-        Me.cmdBuscar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdBuscar.BackColor = System.Drawing.Color.Transparent
-        Me.cmdBuscar.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdBuscar.ForeColor = System.Drawing.Color.SteelBlue
-        Me.cmdBuscar.Location = New System.Drawing.Point(630, 112)
-        Me.cmdBuscar.Name = "cmdBuscar"
-        Me.cmdBuscar.Size = New System.Drawing.Size(96, 23)
-        Me.cmdBuscar.TabIndex = 9
-        Me.cmdBuscar.Text = "Buscar"
-        '
-        'TopLeftColor
-        '
-        Me.TopLeftColor.Color = System.Drawing.Color.SteelBlue
-        Me.TopLeftColor.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.TopLeftColor.ForeColor = System.Drawing.Color.Cyan
-        Me.TopLeftColor.Location = New System.Drawing.Point(0, 0)
-        Me.TopLeftColor.Name = "TopLeftColor"
-        Me.TopLeftColor.Size = New System.Drawing.Size(12, 12)
-        Me.TopLeftColor.TabIndex = 201
-        Me.TopLeftColor.Text = "ColorPicker1"
-        Me.TopLeftColor.TextDisplayed = False
-        '
-        'BottomRightColor
-        '
-        Me.BottomRightColor.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.BottomRightColor.Color = System.Drawing.Color.PapayaWhip
-        Me.BottomRightColor.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.BottomRightColor.Location = New System.Drawing.Point(732, 266)
-        Me.BottomRightColor.Name = "BottomRightColor"
-        Me.BottomRightColor.Size = New System.Drawing.Size(12, 12)
-        Me.BottomRightColor.TabIndex = 202
-        Me.BottomRightColor.Text = "ColorPicker1"
-        Me.BottomRightColor.TextDisplayed = False
-        '
-        'WinPopup1
-        '
-        Me.WinPopup1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.WinPopup1.BackColor = System.Drawing.SystemColors.ActiveCaption
-        Me.WinPopup1.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Me.WinPopup1.Location = New System.Drawing.Point(496, 168)
-        Me.WinPopup1.Name = "WinPopup1"
-        Me.WinPopup1.Size = New System.Drawing.Size(230, 100)
-        Me.WinPopup1.TabIndex = 200
-        Me.WinPopup1.Visible = False
-        Me.WinPopup1.WinPopupAutoHide = False
-        Me.WinPopup1.WinPopupAutoShow = False
-        Me.WinPopup1.WinPopupGosth = False
-        Me.WinPopup1.WinPopupGosthSpeed = 25
-        '
         'Moneda
         '
-        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(744, 278)
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.TextBox2)
         Me.Controls.Add(Me.TextBox3)
@@ -459,21 +270,7 @@ Partial Class Moneda
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.Label7)
-        Me.Controls.Add(Me.cmdNuevo)
-        Me.Controls.Add(Me.cmdModificar)
-        Me.Controls.Add(Me.cmdGrabar)
-        Me.Controls.Add(Me.cmdCancelar)
-        Me.Controls.Add(Me.cmdEliminar)
-        Me.Controls.Add(Me.cmdPrimero)
-        Me.Controls.Add(Me.cmdAnterior)
-        Me.Controls.Add(Me.cmdSiguiente)
-        Me.Controls.Add(Me.cmdUltimo)
-        Me.Controls.Add(Me.cmdBuscar)
-        Me.Controls.Add(Me.TopLeftColor)
-        Me.Controls.Add(Me.BottomRightColor)
-        Me.Controls.Add(Me.WinPopup1)
         Me.Name = "Moneda"
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Monedas y Cotización"
         Me.ResumeLayout(False)
 
