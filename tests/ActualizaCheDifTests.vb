@@ -1,7 +1,9 @@
+Imports System.Windows.Forms
 Imports Xunit
 
 ' The post-dated cheques due in a range (026_SentActualizaCheDif), as ActualizaCheDif's Procesar
-' asks for them, on an account of its own (bank 1351).
+' asks for them, on an account of its own (bank 1351); and the screen (Utilidades › Actualización
+' Cheques Diferidos) that sets them back to not debited, on company 79 (bank 3001).
 Public Class ActualizaCheDifTests
     Inherits CierraMensajes
 
@@ -43,6 +45,42 @@ Public Class ActualizaCheDifTests
             Assert.Empty(Mensajes)
         Finally
             Limpiar()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Procesar_deja_sin_debitar_los_diferidos_de_la_cuenta_que_vencen_en_el_rango()
+        Dim borrar = "DELETE FROM DEBITOS WHERE CODEMPRESA = 79 DELETE FROM TIPOCHEQUE WHERE CODEMPRESA = 79 DELETE FROM TIPODEBITO WHERE CODEMPRESA = 79 " &
+                     "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 79 DELETE FROM BANCO WHERE CODEMPRESA = 79"
+        Assert.True(f.Insertar(borrar))
+        Principal.EmpCodigo = 79
+        Principal.UsuCodigo = 1
+        Dim ventana As New ActualizaCheDif
+        Try
+            Assert.True(f.Insertar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (3001, 'B3001', 'BANCO 3001', 79) " &
+                "INSERT INTO CUENTABANCARIA (NUMCUENTA, DESCRIPCION, CODBANCO, CODMONEDA, CODEMPRESA) VALUES ('3001-01', 'CUENTA 3001', 3001, 1, 79) " &
+                "INSERT INTO TIPODEBITO (CODTIPODEBITO, NUMTIPODEBITO, DESTIPODEBITO, IMPRIMECHEQUE, CODEMPRESA) VALUES (3001, 'CH', 'CHEQUE', 1, 79) " &
+                "INSERT INTO TIPOCHEQUE (CODTIPOCHEQUE, NUMTIPOCHEQUE, DESTIPOCHEQUE, CODEMPRESA) VALUES (3001, 'DIF', 'DIFERIDO', 79)"))
+            ' 3001 and 3002 fall due in January, 3003 in March.
+            For Each c In {"3001 10/01/2027", "3002 31/01/2027", "3003 10/03/2027"}.Select(Function(s) s.Split(" "c))
+                Assert.True(f.Insertar("INSERT INTO DEBITOS (CODDEBITO, CODEMPRESA, CODBANCO, NUMCUENTA, NUMBOLETA, FECHA, FECHAVENCIMIENTO, IMPORTE, COTIZACION1, NOMBREBENE, " &
+                    "CODTIPODEBITO, CODTIPOCHEQUE, DEBITADO, ANULADO) VALUES (" & c(0) & ", 79, 3001, '3001-01', " & c(0) & ", '15/12/2026', '" & c(1) & "', 1000, 1, 'PROVEEDOR', 3001, 3001, 1, 0)"))
+            Next
+            ventana.Show()
+            Escribir(ventana, "TextBox1", "B3001")
+            Assert.Equal("BANCO 3001", Control(Of Label)(ventana, "Label18").Text)
+            Escribir(ventana, "TextBox2", "3001-01")
+            Assert.Equal("CUENTA 3001", Control(Of Label)(ventana, "Label30").Text)
+            Escribir(ventana, "Fecha1", "01/01/2027")
+            Escribir(ventana, "Fecha2", "31/01/2027")
+            Pulsar(ventana, "CmdProcesa")
+            Assert.Equal("El Proceso se realizo con Exito", Aviso(ventana))
+            Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM DEBITOS WHERE CODEMPRESA = 79 AND DEBITADO = 1 AND CODDEBITO IN (3001, 3002)"))
+            Assert.Equal("1", f.ExecuteScalar("SELECT DEBITADO FROM DEBITOS WHERE CODDEBITO = 3003"))
+            Assert.Empty(Mensajes)
+        Finally
+            ventana.Close()
+            Assert.True(f.Insertar(borrar))
         End Try
     End Sub
 End Class
