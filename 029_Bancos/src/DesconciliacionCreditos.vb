@@ -701,7 +701,7 @@ Public Class DesconciliacionCreditos
             Dim mDataGridCell As DataGridCell = New DataGridCell(j - 1, 1)
             dgDetalle.Select(j - 1)
             dgDetalle.CurrentCell = mDataGridCell
-            dtDetalle.Rows(j - 1).Item("CONCILIADO") = True
+            detConci.Rows(j - 1).Item("CONCILIAR") = True
         End If
 
         TextBox4.Text = ""
