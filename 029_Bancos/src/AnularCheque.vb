@@ -3,8 +3,7 @@
 ''' cheque number, among those not annulled yet, and shown), whose button annuls the cheque through
 ''' SentDebitos.Anular once the user confirms, instead of saving a new location. The location's box
 ''' and labels are taken off the form: off it they have no BindingContext, so the bindings
-''' CambioUbiCheque's datosCheque gives them (to location columns SentDebitos.DsRecorrerDescripcion
-''' does not return) stay idle.
+''' CambioUbiCheque's datosCheque gives them stay idle.
 ''' </summary>
 Public Class AnularCheque
     Inherits CambioUbiCheque
