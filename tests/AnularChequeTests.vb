@@ -35,10 +35,7 @@ Public Class AnularChequeTests
             Escribir(ventana, "TextBox3", "2601", "cmdAnular")
             Assert.Equal("JUAN PEREZ", Control(ventana, "Label9").Text)
             Assert.Equal("150.000,", Control(ventana, "TxtMoneda1").Text)
-            Using si As New ContestaSi
-                CType(Control(ventana, "cmdAnular"), Button).PerformClick()
-                Assert.Equal({"Esta seguro de que desea anular el cheque Nº 2601 ?"}, si.Preguntas)
-            End Using
+            Assert.Equal({"Esta seguro de que desea anular el cheque Nº 2601 ?"}, ContestandoSi(Sub() CType(Control(ventana, "cmdAnular"), Button).PerformClick()))
             Assert.Equal({"Cheque Anulado"}, Mensajes)
             Assert.Equal("1", f.ExecuteScalar("SELECT ANULADO FROM DEBITOS WHERE CODDEBITO = 2601"))
             Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM ORDENPAGOCHEQUE WHERE CODDEBITO = 2601"))

@@ -41,10 +41,7 @@ Public Class BilletesTests
             Assert.Equal("CINCUENTA MIL 50000.00", f.ExecuteScalar("SELECT RTRIM(DESBILLETE) + ' ' + CONVERT(VARCHAR(18), IMPORTE) FROM BILLETES WHERE CODBILLETE = " & codigo))
 
             Pulsar(ventana, "cmdPrimero")
-            Using si As New ContestaSi
-                Pulsar(ventana, "cmdEliminar")
-                Assert.Equal({"Esta seguro de eliminar el Billete CINCUENTA MIL?"}, si.Preguntas)
-            End Using
+            Assert.Equal({"Esta seguro de eliminar el Billete CINCUENTA MIL?"}, ContestandoSi(Sub() Pulsar(ventana, "cmdEliminar")))
             Assert.Equal("Registro Eliminado", CObj(Control(ventana, "WinPopup1")).WinPopupMensaje)
             Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM BILLETES WHERE CODEMPRESA = 86"))
         Finally

@@ -58,10 +58,7 @@ Public Class ComprobanteTests
             Assert.Equal("CHEQUE EMITIDO 0000000011 NULL", Fila(codigo))
 
             Pulsar(ventana, "cmdUltimo")
-            Using si As New ContestaSi
-                Pulsar(ventana, "cmdEliminar")
-                Assert.Equal({"Esta seguro de eliminar el Tipo de Comprobante CHEQUE EMITIDO?"}, si.Preguntas)
-            End Using
+            Assert.Equal({"Esta seguro de eliminar el Tipo de Comprobante CHEQUE EMITIDO?"}, ContestandoSi(Sub() Pulsar(ventana, "cmdEliminar")))
             Assert.Equal("Registro Eliminado", CObj(Control(ventana, "WinPopup1")).WinPopupMensaje)
             Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM TIPOCOMPROBANTE WHERE CODEMPRESA = 86"))
         Finally

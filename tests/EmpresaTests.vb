@@ -35,10 +35,7 @@ Public Class EmpresaTests
             Assert.Equal("Registro Modificado", CObj(Control(ventana, "WinPopup1")).WinPopupMensaje)
             Assert.Equal("EMPRESA 2601 AVDA. ESPAÑA 2601", f.ExecuteScalar("SELECT RTRIM(NOMFANTASIA) + ' ' + RTRIM(DIRECCION) FROM EMPRESA WHERE CODEMPRESA = " & codigo))
 
-            Using si As New ContestaSi
-                Pulsar(ventana, "cmdEliminar")
-                Assert.Equal({"Esta seguro de eliminar la Empresa EMPRESA 2601?"}, si.Preguntas)
-            End Using
+            Assert.Equal({"Esta seguro de eliminar la Empresa EMPRESA 2601?"}, ContestandoSi(Sub() Pulsar(ventana, "cmdEliminar")))
             Assert.Equal("Registro Eliminado", CObj(Control(ventana, "WinPopup1")).WinPopupMensaje)
             Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM EMPRESA WHERE CODEMPRESA = " & codigo))
             Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM EMPRESA WHERE CODEMPRESA = 1"))

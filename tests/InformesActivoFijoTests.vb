@@ -3,13 +3,7 @@ Imports Xunit
 ' The fixed-asset reports of TalnoTec.Informes (useful lives, legal coefficients, the revaluation
 ' worksheet), each over rows of company 95 that the test puts in.
 Public Class InformesActivoFijoTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
+    Inherits InformesPrueba
 
     <Fact>
     Public Sub InfVidaUtil_lista_las_vidas_utiles_en_anios()

@@ -6,13 +6,7 @@ Imports Xunit
 ' reconciled), a voided cheque of 50.000 and a deposit of 400.000 in cheques plus 100.000 in cash
 ' on 15/03, reconciled on 20/03.
 Public Class InformesBancosTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
+    Inherits InformesPrueba
 
     Private Sub Sembrar()
         Ejecutar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (1500, 'B15', 'BANCO QUINCE', 95) " &
@@ -36,14 +30,6 @@ Public Class InformesBancosTests
                  "DELETE FROM TIPODEBITO WHERE CODEMPRESA = 95 DELETE FROM TIPOCREDITO WHERE CODEMPRESA = 95 " &
                  "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 95 DELETE FROM BANCO WHERE CODEMPRESA = 95")
     End Sub
-
-    Private Shared Function Detalle(ByVal ds As DataSet) As DataRow()
-        Return ds.Tables("Detalle").Rows.Cast(Of DataRow).ToArray()
-    End Function
-
-    Private Shared Function Cabecera(ByVal ds As DataSet) As DataRow
-        Return ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
-    End Function
 
     <Fact>
     Public Sub InfLibroBancos_da_los_movimientos_del_mes_con_el_saldo_que_arrastra()

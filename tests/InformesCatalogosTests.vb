@@ -4,24 +4,7 @@ Imports Xunit
 ' charge, families, lines, headings, units, product states and discounts, product movements,
 ' coupon states, co-debtors, suppliers), each over rows of company 95 that the test puts in.
 Public Class InformesCatalogosTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
-
-    Private Shared Function Fila(ByVal ds As DataSet, ByVal campo1 As String) As DataRow
-        Return ds.Tables("Detalle").Select("Campo1 = '" & campo1 & "'").Single()
-    End Function
-
-    Private Shared Sub Cabecera(ByVal ds As DataSet, ByVal filas As Integer)
-        Dim cab = ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
-        Assert.Equal("EMPRESA 95", cab("Campo1"))
-        Assert.Equal(CDec(filas), CDec(cab("Numero1")))
-        Assert.Equal(filas, ds.Tables("Detalle").Rows.Count)
-    End Sub
+    Inherits InformesPrueba
 
     <Fact>
     Public Sub InfColor_lista_todos_o_los_del_rango()

@@ -4,9 +4,7 @@ Imports Xunit
 ' the cheque layout (ImpCheque, ImpChequeDife) and the range prints, read from DsBalance.xsd
 ' beside the program as the program reads it.
 Public Class InformesChequesTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
+    Inherits InformesPrueba
 
     ' Cheques of company 95 on account CTA1500: 1500 for 1.500.000, issued on 05/03/2026 and due on
     ' 15/12/2026, paid through an order with a concept; 1501 voided; 1502 for 2.799.916, whose

@@ -8,13 +8,7 @@ Imports Xunit
 ' against cash). The rubros are passed as the accounting screens pass them: 1 assets, 2
 ' liabilities, 3 equity, 4 income, 5 expenses, 6 results.
 Public Class InformesContabilidadTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
+    Inherits InformesPrueba
 
     Private Sub Sembrar()
         Dim plan = ""
@@ -46,14 +40,6 @@ Public Class InformesContabilidadTests
         Ejecutar("DELETE FROM DETASIENTO WHERE CODASIENTO IN (1500, 1501, 1502) DELETE FROM ASIENTOS WHERE CODEMPRESA = 95 " &
                  "DELETE FROM CONPARAMETRO WHERE CODEMPRESA = 95 DELETE FROM EMPRESA WHERE CODEMPRESA = 95 DELETE FROM PLANCUENTAS WHERE CODEMPRESA = 95")
     End Sub
-
-    Private Shared Function Detalle(ByVal ds As DataSet) As DataRow()
-        Return ds.Tables("Detalle").Rows.Cast(Of DataRow).ToArray()
-    End Function
-
-    Private Shared Function Cabecera(ByVal ds As DataSet) As DataRow
-        Return ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
-    End Function
 
     Private Shared Function Numeros(ByVal fila As DataRow, ByVal ParamArray columnas() As String) As Decimal()
         Return columnas.Select(Function(c) If(IsDBNull(fila(c)), 0D, CDec(fila(c)))).ToArray()

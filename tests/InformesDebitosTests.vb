@@ -5,16 +5,10 @@ Imports Xunit
 ' 20/04, debited and reconciled on 10/04, paying orders LUZ and AGUA, both of supplier P15; 1502
 ' voided; and a transfer 1503 (a debit type that prints no cheque).
 Public Class InformesDebitosTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
+    Inherits InformesPrueba
 
     ' ChequesEmitidos's filter for the account and March.
     Private Const Marzo As String = " AND D.CODBANCO =  1500  AND D.NUMCUENTA = 'CTA1500' AND D.FECHA >= CAST('01/03/2026 00:00:00 ' AS DATETIME) AND D.FECHA <= CAST('31/03/2026 23:59:59 ' AS DATETIME) "
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
 
     Private Sub Sembrar()
         Ejecutar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (1500, 'B15', 'BANCO QUINCE', 95) " &
@@ -46,14 +40,6 @@ Public Class InformesDebitosTests
                  "DELETE FROM TIPOCHEQUE WHERE CODEMPRESA = 95 DELETE FROM TIPODEBITO WHERE CODEMPRESA = 95 " &
                  "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 95 DELETE FROM BANCO WHERE CODEMPRESA = 95")
     End Sub
-
-    Private Shared Function Detalle(ByVal ds As DataSet) As DataRow()
-        Return ds.Tables("Detalle").Rows.Cast(Of DataRow).ToArray()
-    End Function
-
-    Private Shared Function Cabecera(ByVal ds As DataSet) As DataRow
-        Return ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
-    End Function
 
     <Fact>
     Public Sub InfChequesEmitidos_separa_los_cheques_por_debitar_de_los_debitados()

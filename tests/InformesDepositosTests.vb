@@ -5,16 +5,10 @@ Imports Xunit
 ' collector R1, whose cash was closed that day; on 16/03 number 7002, 250.000 in cash, sold on
 ' 15/03, by the collector R2.
 Public Class InformesDepositosTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
+    Inherits InformesPrueba
 
     ' The date filters as the deposit forms build them.
     Private Const Marzo As String = " AND CR.FECHA >= CAST('01/03/2026 00:00:00 ' AS DATETIME) AND CR.FECHA <= CAST('31/03/2026 23:59:59 ' AS DATETIME) "
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
 
     Private Sub Sembrar()
         Ejecutar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (1500, 'B15', 'BANCO QUINCE', 95) " &
@@ -38,14 +32,6 @@ Public Class InformesDepositosTests
                  "DELETE FROM USUARIOCAUDALES WHERE CODEMPRESA = 95 DELETE FROM TIPOCREDITO WHERE CODEMPRESA = 95 " &
                  "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 95 DELETE FROM BANCO WHERE CODEMPRESA = 95")
     End Sub
-
-    Private Shared Function Detalle(ByVal ds As DataSet) As DataRow()
-        Return ds.Tables("Detalle").Rows.Cast(Of DataRow).ToArray()
-    End Function
-
-    Private Shared Function Cabecera(ByVal ds As DataSet) As DataRow
-        Return ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
-    End Function
 
     <Fact>
     Public Sub InfDepositosRealizados_da_cada_deposito_con_cheques_efectivo_y_total()

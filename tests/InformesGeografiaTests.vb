@@ -4,13 +4,7 @@ Imports Xunit
 ' filtered versions of Informes.vb and the plain ones of Informes.10.vb, over two chains of company
 ' 95: PARAGUAY > CENTRAL > LUQUE > ZONA NORTE and ARGENTINA > BUENOS AIRES > LA PLATA > ZONA SUR.
 Public Class InformesGeografiaTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
+    Inherits InformesPrueba
 
     Private Sub Sembrar()
         Ejecutar("INSERT INTO PAIS (CODPAIS, NUMPAIS, DESPAIS, PRIORIDAD, CODUSUARIO, CODEMPRESA) VALUES (1500, 'PY', 'PARAGUAY', 1, 1, 95) " &
@@ -26,17 +20,6 @@ Public Class InformesGeografiaTests
     Private Sub Borrar()
         Ejecutar("DELETE FROM ZONA WHERE CODEMPRESA = 95 DELETE FROM CIUDAD WHERE CODEMPRESA = 95 " &
                  "DELETE FROM DEPARTAMENTO WHERE CODEMPRESA = 95 DELETE FROM PAIS WHERE CODEMPRESA = 95")
-    End Sub
-
-    Private Shared Function Fila(ByVal ds As DataSet, ByVal campo1 As String) As DataRow
-        Return ds.Tables("Detalle").Select("Campo1 = '" & campo1 & "'").Single()
-    End Function
-
-    Private Shared Sub Cabecera(ByVal ds As DataSet, ByVal filas As Integer)
-        Dim cab = ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
-        Assert.Equal("EMPRESA 95", cab("Campo1"))
-        Assert.Equal(CDec(filas), CDec(cab("Numero1")))
-        Assert.Equal(filas, ds.Tables("Detalle").Rows.Count)
     End Sub
 
     <Fact>

@@ -3,24 +3,7 @@ Imports Xunit
 ' The listings of the banking tables that TalnoTec.Informes builds (types, banks, accounts,
 ' chequebooks, notes, debits and credits), each over rows of company 95 that the test puts in.
 Public Class InformesTablasTests
-    Private ReadOnly f As New Funcion.Funcion
-    Private ReadOnly xsd As String = New Funcion.Sistema().AppPath() & "\DsBalance.xsd"
-    Private ReadOnly informes As New TalnoTec.Informes
-
-    Private Sub Ejecutar(ByVal sql As String)
-        Assert.True(f.Insertar(sql), sql)
-    End Sub
-
-    Private Shared Function Fila(ByVal ds As DataSet, ByVal campo1 As String) As DataRow
-        Return ds.Tables("Detalle").Select("Campo1 = '" & campo1 & "'").Single()
-    End Function
-
-    Private Shared Sub Cabecera(ByVal ds As DataSet, ByVal filas As Integer)
-        Dim cab = ds.Tables("Cabecera").Rows.Cast(Of DataRow).Single()
-        Assert.Equal("EMPRESA 95", cab("Campo1"))
-        Assert.Equal(CDec(filas), CDec(cab("Numero1")))
-        Assert.Equal(filas, ds.Tables("Detalle").Rows.Count)
-    End Sub
+    Inherits InformesPrueba
 
     <Fact>
     Public Sub InfTipoDebito_lista_los_tipos_con_su_predeterminado()

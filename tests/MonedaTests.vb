@@ -43,10 +43,7 @@ Public Class MonedaTests
             Assert.Equal("Registro Modificado", CObj(Control(ventana, "WinPopup1")).WinPopupMensaje)
             Assert.Equal("MONEDA DOS MIL SEISCIENTOS UNO 1", f.ExecuteScalar("SELECT RTRIM(DESMONEDA) + ' ' + CONVERT(VARCHAR(5), PRIORIDAD) FROM MONEDA WHERE CODMONEDA = " & codigo))
 
-            Using si As New ContestaSi
-                Pulsar(ventana, "cmdEliminar")
-                Assert.Equal({"Esta seguro de eliminar la Moneda MONEDA DOS MIL SEISCIENTOS UNO?"}, si.Preguntas)
-            End Using
+            Assert.Equal({"Esta seguro de eliminar la Moneda MONEDA DOS MIL SEISCIENTOS UNO?"}, ContestandoSi(Sub() Pulsar(ventana, "cmdEliminar")))
             Assert.Equal("Registro Eliminado", CObj(Control(ventana, "WinPopup1")).WinPopupMensaje)
             Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM MONEDA WHERE CODEMPRESA = 86"))
         Finally

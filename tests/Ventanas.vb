@@ -85,6 +85,17 @@ Friend Module Ventanas
                End Sub
     End Function
 
+    ' Runs accion answering Yes each question (frmMensaje) it asks, as the user confirming a delete
+    ' or an annulment; returns the questions asked.
+    Function ContestandoSi(ByVal accion As Action) As List(Of String)
+        Dim preguntas As New List(Of String)
+        Respondiendo(Of frmMensaje)(Sub(m)
+                                        preguntas.Add(Control(Of Label)(m, "lblMensaje").Text)
+                                        Contestar(True)(m)
+                                    End Sub, accion)
+        Return preguntas
+    End Function
+
     ' Chooses in a search dialog (BuscadoresGrilla, BuscarProducto) the row whose shown code is
     ' codigo, as a click on it, and accepts. The codes listed are added to listadas, if given.
     Function Elegir(ByVal codigo As String, Optional ByVal listadas As List(Of String) = Nothing) As Action(Of Form)
