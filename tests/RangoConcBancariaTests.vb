@@ -5,6 +5,7 @@ Imports Bancos.Tests.Empresa85
 ' The reconciliation control filter (RangoConcBancaria): bank, account, reconciliation dates and
 ' the kind of listing; Mostrar shows InfConcBancaria over the rows of Empresa85.
 Public Class RangoConcBancariaTests
+    Inherits CierraMensajes
 
     <Fact>
     Public Sub Mostrar_da_la_clase_de_listado_elegida()
@@ -52,6 +53,35 @@ Public Class RangoConcBancariaTests
                 Pulsar(ventana, "cmdActualiza")
                 Assert.Equal("Ingrese una Cuenta", Aviso(ventana))
                 Assert.Empty(VentanasDeInforme())
+            End Using
+        Finally
+            Empresa85.Borrar()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Sin_fecha_desde_lista_desde_el_principio()
+        Empresa85.Sesion()
+        Empresa85.Sembrar()
+        Try
+            Using ventana As New RangoConcBancaria
+                ventana.Show()
+                Escribir(ventana, "TextBox1", "B25")
+                Escribir(ventana, "TextBox2", "CTA2500")
+                Escribir(ventana, "Fecha2", "31/03/2026")
+                Hijo(Of ComboBox)(ventana, "FlatComboBox1").SelectedItem = "Conciliado"
+                Pulsar(ventana, "cmdActualiza")
+                ' The empty "desde" is SQL Server's 1900-01-01: no opening balance, and what was
+                ' reconciled in February too, by reconciliation date; the voided cheque last.
+                Dim filas = Detalle(InformeMostrado())
+                Assert.Empty(Mensajes)
+                Assert.Equal(4, filas.Length)
+                Assert.Equal(New Date(2026, 2, 25), CDate(filas(0)("Campo1")))
+                Assert.Equal(0D, CDec(filas(0)("Numero4")))
+                Assert.Equal(1000000D, CDec(filas(0)("Numero3")))
+                Assert.Equal(300000D, CDec(filas(1)("Numero10")))
+                Assert.Equal(1200000D, CDec(filas(2)("Numero2")))
+                Assert.Equal("CHEQUE ANULADO", filas(3)("Campo3"))
             End Using
         Finally
             Empresa85.Borrar()

@@ -137,14 +137,20 @@ BEGIN
   END IF;
 END $$;
 
+-- A string as a date, as SQL Server reads it: a blank one is its first date, 1900-01-01 (PostgreSQL's
+-- own input rejects it); any other through PostgreSQL's input, under the session's DateStyle.
+CREATE OR REPLACE FUNCTION tsql.fecha(v text) RETURNS timestamp LANGUAGE sql STABLE STRICT AS $$
+SELECT CASE WHEN length(btrim(v)) = 0 THEN '1900-01-01'::timestamp ELSE timestamp_in(v::cstring, 0, -1) END $$;
+CREATE OR REPLACE FUNCTION tsql.fecha(v character) RETURNS timestamp LANGUAGE sql STABLE STRICT AS $$ SELECT tsql.fecha(v::text) $$;
+
 -- A date compared with a string expression (FECHA BETWEEN @f1 AND ' ' + @f2): the string is
 -- converted to a date, as SQL Server does.
 DO $$
 DECLARE p text[];
 BEGIN
   FOREACH p SLICE 1 IN ARRAY ARRAY[['=', 'eq'], ['<>', 'ne'], ['<', 'lt'], ['<=', 'le'], ['>', 'gt'], ['>=', 'ge']] LOOP
-    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a timestamp, b text) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT a %s b::timestamp $f$', p[2], p[1]);
-    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a text, b timestamp) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT a::timestamp %s b $f$', p[2], p[1]);
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a timestamp, b text) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT a %s tsql.fecha(b) $f$', p[2], p[1]);
+    EXECUTE format('CREATE OR REPLACE FUNCTION tsql.fecha_%s(a text, b timestamp) RETURNS boolean LANGUAGE sql STABLE AS $f$ SELECT tsql.fecha(a) %s b $f$', p[2], p[1]);
     IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = p[1] AND oprleft = 'timestamp'::regtype AND oprright = 'text'::regtype) THEN
       EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = timestamp, RIGHTARG = text, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
       EXECUTE format('CREATE OPERATOR tsql.%s (LEFTARG = text, RIGHTARG = timestamp, FUNCTION = tsql.fecha_%s)', p[1], p[2]);
@@ -160,14 +166,22 @@ BEGIN
   END LOOP;
 END $$;
 
--- Strings are stored into number, date and BIT columns, as SQL Server converts them on assignment.
+-- Strings are stored into number, date and BIT columns, as SQL Server converts them on assignment;
+-- into dates through tsql.fecha (CAST('' AS DATETIME), a blank string stored or compared below).
 DO $$
 DECLARE o text; d text;
 BEGIN
   FOREACH o IN ARRAY ARRAY['text', 'character varying', 'character'] LOOP
     FOREACH d IN ARRAY ARRAY['numeric', 'integer', 'bigint', 'smallint', 'double precision', 'real', 'timestamp', 'boolean'] LOOP
+      IF d = 'timestamp' AND EXISTS (SELECT 1 FROM pg_cast WHERE castsource = o::regtype AND casttarget = d::regtype AND castmethod <> 'f') THEN
+        EXECUTE format('DROP CAST (%s AS %s)', o, d);     -- made WITH INOUT by an earlier version
+      END IF;
       IF NOT EXISTS (SELECT 1 FROM pg_cast WHERE castsource = o::regtype AND casttarget = d::regtype) THEN
-        EXECUTE format('CREATE CAST (%s AS %s) WITH INOUT AS ASSIGNMENT', o, d);
+        IF d = 'timestamp' THEN
+          EXECUTE format('CREATE CAST (%s AS %s) WITH FUNCTION tsql.fecha(%s) AS ASSIGNMENT', o, d, CASE o WHEN 'character' THEN 'character' ELSE 'text' END);
+        ELSE
+          EXECUTE format('CREATE CAST (%s AS %s) WITH INOUT AS ASSIGNMENT', o, d);
+        END IF;
       END IF;
     END LOOP;
   END LOOP;

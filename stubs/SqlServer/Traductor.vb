@@ -425,8 +425,11 @@ Friend Module Lector
     End Function
 
     ' A string as a PostgreSQL literal. Dates as es-PY writes them ("15/12/2026 10:30:00 p. m.")
-    ' get AM/PM, which PostgreSQL's date input reads.
+    ' get AM/PM, which PostgreSQL's date input reads. A blank string is typed text, so that where a
+    ' date is wanted it goes through the casts and operators of Preparacion (tsql.fecha: 1900-01-01)
+    ' instead of PostgreSQL's date input, which rejects it.
     Public Function Literal(ByVal s As String) As String
+        If s.Trim(" "c) = "" Then Return "CAST('" & s & "' AS text)"
         Dim m = System.Text.RegularExpressions.Regex.Match(s, "^(\s*\d{1,2}/\d{1,2}/\d{4}\s+\d{1,2}:\d{2}(:\d{2})?)\s*([ap])\.\s?m\.(\s*)$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         If m.Success Then s = m.Groups(1).Value & " " & m.Groups(3).Value.ToUpperInvariant() & "M" & m.Groups(4).Value
         Return "'" & s.Replace("'", "''") & "'"
