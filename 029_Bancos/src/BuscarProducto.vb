@@ -13,8 +13,12 @@ Public Class BuscarProducto
     ' " CODBANCO = 3 and CODEMPRESA = ". Empty lists every row of the company.
     Public sentencia_where As String = ""
     Public ResultadoBusqueda As New Parametros
-    Private datos As DataTable
+    Protected datos As DataTable
     Private vista As DataView
+    ' The columns listed and filtered: the number (headed tituloNumero) and the description.
+    Protected columnaNumero As String = "NUMCODIGO"
+    Protected columnaDescripcion As String = "DESCRIPCION"
+    Protected tituloNumero As String = "Código"
 
     ''' <summary>
     ''' Lists the rows of a reader with the columns Codigo, NumCodigo and Descripcion (as
@@ -27,19 +31,14 @@ Public Class BuscarProducto
     End Sub
 
     Private Sub BuscarProducto_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If datos Is Nothing Then
-            Dim sentFuncion As New Funcion.Funcion
-            datos = sentFuncion.Buscar_Datos(CodigoBus, NumCodigoBus, DescripcionBus, NombretablaBus, sentencia_where, EmpCodigo, 0)
-            ' Buscar_Datos has already shown its error, and gives nothing back.
-            If datos Is Nothing Then datos = New DataTable("Buscar")
-        End If
+        If datos Is Nothing Then Leer()
         vista = New DataView(datos)
         dgBuscar.DataSource = vista
         For Each columna As DataGridViewColumn In dgBuscar.Columns
             Select Case columna.DataPropertyName.ToUpper
-                Case "NUMCODIGO"
-                    columna.HeaderText = "Código"
-                Case "DESCRIPCION"
+                Case columnaNumero
+                    columna.HeaderText = tituloNumero
+                Case columnaDescripcion
                     columna.HeaderText = "Descripción"
                     columna.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
                 Case Else
@@ -47,6 +46,16 @@ Public Class BuscarProducto
             End Select
         Next
         Me.ActiveControl = txtBuscar
+    End Sub
+
+    ''' <summary>
+    ''' The rows listed when the caller handed none over: Principal's table.
+    ''' </summary>
+    Protected Overridable Sub Leer()
+        Dim sentFuncion As New Funcion.Funcion
+        datos = sentFuncion.Buscar_Datos(CodigoBus, NumCodigoBus, DescripcionBus, NombretablaBus, sentencia_where, EmpCodigo, 0)
+        ' Buscar_Datos has already shown its error, and gives nothing back.
+        If datos Is Nothing Then datos = New DataTable("Buscar")
     End Sub
 
     Private Sub BuscarProducto_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -68,7 +77,7 @@ Public Class BuscarProducto
         If texto = "" Then
             vista.RowFilter = ""
         Else
-            vista.RowFilter = "CONVERT(NUMCODIGO, 'System.String') LIKE '%" & texto & "%' OR CONVERT(DESCRIPCION, 'System.String') LIKE '%" & texto & "%'"
+            vista.RowFilter = "CONVERT(" & columnaNumero & ", 'System.String') LIKE '%" & texto & "%' OR CONVERT(" & columnaDescripcion & ", 'System.String') LIKE '%" & texto & "%'"
         End If
         FilaActual()
     End Sub
@@ -118,14 +127,17 @@ Public Class BuscarProducto
     End Sub
 
     ''' <summary>
-    ''' Closes with OK and the current row's key; with no row the dialog stays open.
+    ''' Closes with OK and the current row in ResultadoBusqueda; with no row the dialog stays open.
     ''' </summary>
     Private Sub Aceptar()
         If dgBuscar.CurrentRow Is Nothing Then Return
-        Dim fila As DataRowView = CType(dgBuscar.CurrentRow.DataBoundItem, DataRowView)
         ResultadoBusqueda = New Parametros
-        ResultadoBusqueda.CodBuscar = Convert.ToString(fila("CODIGO"))
+        Elegir(CType(dgBuscar.CurrentRow.DataBoundItem, DataRowView))
         Me.DialogResult = DialogResult.OK
+    End Sub
+
+    Protected Overridable Sub Elegir(ByVal fila As DataRowView)
+        ResultadoBusqueda.CodBuscar = Convert.ToString(fila("CODIGO"))
     End Sub
 
 End Class
