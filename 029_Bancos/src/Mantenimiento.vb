@@ -144,14 +144,7 @@ Public Class Mantenimiento
         cmdUltimo.Enabled = False
     End Sub
     Sub Mensaje(ByVal mensaje_desplegar As String)
-        If mensaje_desplegar <> "0" Then
-            WinPopup1.WinPopupTitulo = "ElriVo"
-            WinPopup1.WinPopupMensaje = mensaje_desplegar
-            WinPopup1.WinPopupAutoHide = True
-            WinPopup1.WinPopupGosthSpeed = 25
-            WinPopup1.WinPopupAutoShow = True
-            WinPopup1.WinPopupGosth = True
-        End If
+        Principal.Mensaje(mensaje_desplegar, WinPopup1)
     End Sub
     Sub VerificarDatos()
         If CargarDatos Then

@@ -123,14 +123,7 @@ Public Class RangoImpreCheque
         Next
     End Sub
     Public Sub Mensaje(ByVal mensaje_desplegar As String)
-        If Not mensaje_desplegar = "0" Then
-            WinPopup1.WinPopupTitulo = "ElriVo"
-            WinPopup1.WinPopupMensaje = mensaje_desplegar
-            WinPopup1.WinPopupAutoHide = True
-            WinPopup1.WinPopupGosthSpeed = 25
-            WinPopup1.WinPopupAutoShow = True
-            WinPopup1.WinPopupGosth = True
-        End If
+        Principal.Mensaje(mensaje_desplegar, WinPopup1)
     End Sub
     Public Sub Limpiar()
         TextBox1.Text = "" : TextBox1.Tag = 0
