@@ -59,22 +59,15 @@ Public Class PlanillaOrdenTrabajoExcel2Tests
     ' The link "load the statement" opens PlanillaOrdenTrabajo; there the sheet is chosen as its
     ' "..." button leaves it (the file and the workbook's sheets), and Aceptar pressed.
     Private Sub Cargar_planilla()
-        Dim reloj As New Timer With {.Interval = 50}
-        AddHandler reloj.Tick, Sub()
-                                   For Each abierta As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If TypeOf abierta Is PlanillaOrdenTrabajo Then
-                                           reloj.Stop()
-                                           abierta.Controls.Find("TextBox1", True)(0).Text = archivo
-                                           Dim hojas = CType(abierta.Controls.Find("ComboBox1", True)(0), ComboBox)
-                                           hojas.Items.Add("Hoja1")
-                                           hojas.SelectedIndex = 0
-                                           CType(abierta.Controls.Find("cmdAceptar", True)(0), Button).PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-        reloj.Start()
         Dim enlace As LinkLabel = C("LinkLabel1")
-        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(enlace, {New LinkLabelLinkClickedEventArgs(enlace.Links(0))})
+        Respondiendo(Of PlanillaOrdenTrabajo)(Sub(abierta)
+                                                  abierta.Controls.Find("TextBox1", True)(0).Text = archivo
+                                                  Dim hojas = CType(abierta.Controls.Find("ComboBox1", True)(0), ComboBox)
+                                                  hojas.Items.Add("Hoja1")
+                                                  hojas.SelectedIndex = 0
+                                                  CType(abierta.Controls.Find("cmdAceptar", True)(0), Button).PerformClick()
+                                              End Sub,
+                                              Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(enlace, {New LinkLabelLinkClickedEventArgs(enlace.Links(0))}))
     End Sub
 
     ' A new import: the account and the day of the statement, typed as the searches leave them.
