@@ -74,16 +74,10 @@ Public Class DesconciliacionExtractoTests
     ' Presses Procesar; a frmMensaje it opens is answered Sí (Enter). Returns its question.
     Private Shared Function Procesar(ByVal ventana As Form) As String
         Dim pregunta As String = Nothing
-        Using reloj As New Timer With {.Interval = 50}
-            AddHandler reloj.Tick, Sub()
-                                       For Each dialogo In Application.OpenForms.OfType(Of frmMensaje)().ToList()
-                                           pregunta = Hijo(dialogo, "lblMensaje").Text
-                                           dialogo.AcceptButton.PerformClick()
-                                       Next
-                                   End Sub
-            reloj.Start()
-            CType(Hijo(ventana, "cmdGrabar"), Button).PerformClick()
-        End Using
+        Respondiendo(Of frmMensaje)(Sub(dialogo)
+                                        pregunta = Hijo(dialogo, "lblMensaje").Text
+                                        Contestar(True)(dialogo)
+                                    End Sub, Sub() CType(Hijo(ventana, "cmdGrabar"), Button).PerformClick())
         Return pregunta
     End Function
 

@@ -79,20 +79,7 @@ Friend NotInheritable Class Empresa85
 
     ' Runs accion, answering the confirmation it asks (frmMensaje) with Yes (Enter) or No (Escape).
     Public Shared Sub Confirmar(ByVal si As Boolean, ByVal accion As Action)
-        Dim reloj As New Timer With {.Interval = 100}
-        AddHandler reloj.Tick, Sub()
-                                   For Each mensaje As frmMensaje In Application.OpenForms.OfType(Of frmMensaje)().ToList()
-                                       reloj.Stop()
-                                       If si Then mensaje.AcceptButton.PerformClick() Else mensaje.CancelButton.PerformClick()
-                                       If mensaje.DialogResult = DialogResult.None Then mensaje.Close()
-                                   Next
-                               End Sub
-        reloj.Start()
-        Try
-            accion()
-        Finally
-            reloj.Dispose()
-        End Try
+        Respondiendo(Of frmMensaje)(Contestar(si), accion)
     End Sub
 
     ' The message the form's pop-up shows.

@@ -74,20 +74,6 @@ Public Class TransferenciaTests
         Assert.Equal("Registro guardado correctamente", Aviso())
     End Sub
 
-    ' Answers the confirmation that Eliminar asks, as the user would.
-    Private Sub Confirmar(ByVal boton As String)
-        Dim reloj As New Timer With {.Interval = 50}
-        AddHandler reloj.Tick, Sub()
-                                   For Each abierta As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If TypeOf abierta Is frmMensaje Then
-                                           reloj.Stop()
-                                           CType(abierta.Controls.Find(boton, True)(0), Button).PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-        reloj.Start()
-    End Sub
-
     <Fact>
     Public Sub Transferencia_se_graba_se_modifica_y_se_elimina_desde_la_pantalla()
         Sembrar()
@@ -113,8 +99,8 @@ Public Class TransferenciaTests
             Assert.Equal("300000", f.ExecuteScalar("SELECT CAST(EFECTIVO AS INT) FROM CREDITOS WHERE CODCREDITO = " & cod))
             Assert.Equal("2203", f.ExecuteScalar("SELECT NUMDEPOSITO FROM CREDITOS WHERE CODCREDITO = " & cod))
 
-            Confirmar("cmdSi")
-            C("cmdEliminar").PerformClick()
+            ' The confirmation that Eliminar asks, answered Yes.
+            Respondiendo(Of frmMensaje)(Contestar(True), Sub() C("cmdEliminar").PerformClick())
             Assert.Equal("Registro Eliminado", Aviso())
             Assert.Equal("0", f.CONTADOR("CODDEBITO", "DEBITOS", "CODEMPRESA = 82"))
             Assert.Equal("0", f.CONTADOR("CODCREDITO", "CREDITOS", "CODEMPRESA = 82"))
