@@ -22,7 +22,7 @@ Public Class MDIBancosTests
             Assert.Equal({"Módulos verificados: 2 agregados"}, Mensajes)
             Assert.Equal("Moneda 1 1", f.ExecuteScalar("SELECT RTRIM(DESMODULO) + ' ' + CONVERT(VARCHAR(5), CODSISTEMAS) + ' ' + CONVERT(VARCHAR(5), USUARIO) FROM MODULOS WHERE CODMODULO = 17"))
             Assert.Equal("Tipo de Comprobante 1 1", f.ExecuteScalar("SELECT RTRIM(DESMODULO) + ' ' + CONVERT(VARCHAR(5), CODSISTEMAS) + ' ' + CONVERT(VARCHAR(5), USUARIO) FROM MODULOS WHERE CODMODULO = 29"))
-            Assert.Equal("34", f.ExecuteScalar("SELECT COUNT(*) FROM MODULOS WHERE CODSISTEMAS = 1"))
+            Assert.Equal("40", f.ExecuteScalar("SELECT COUNT(*) FROM MODULOS WHERE CODSISTEMAS = 1"))
             Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM SISTEMAS WHERE NUMSISTEMAS = 'BANCOS' AND CODEMPRESA = 1"))
             ' Entering the menu item works again.
             Assert.NotEqual(0L, f.Entrar_OpciondeMenu(1, "Tipo de Comprobante", 1, "BANCOS"))

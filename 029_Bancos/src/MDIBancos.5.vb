@@ -3,7 +3,7 @@ Partial Public Class MDIBancos
 
     ''' <summary>
     ''' The module keys that the menu handlers pass as ModuloCodigo, each at the position of its
-    ''' CODMODULO less one (1 ActualizaCheDif ... 34 Carga Cheques, as the first rows in
+    ''' CODMODULO less one (1 ActualizaCheDif ... 40 Depósitos, as the first rows in
     ''' Bancos.sql number them).
     ''' </summary>
     Private Shared ReadOnly ModulosDelMenu() As String = { _
@@ -14,7 +14,8 @@ Partial Public Class MDIBancos
         "Madre", "Moneda", "Pc", "RangoConcBancaria", "RangoConciBancaria", "RangoDistriCheques", _
         "RangoExtractoCuentas", "RangoImpreCheque", "RangoLIbroBancos", "RangoMaestroCuentas", _
         "RangoNoConcBancaria", "RangoObliPendientes", "ResumenDepositosRealizados", "Tipo de Comprobante", _
-        "Tipo de Cuenta", "Tipo de Cheque", "Tipo de Débito", "Cuenta Bancaria", "Carga Cheques"}
+        "Tipo de Cuenta", "Tipo de Cheque", "Tipo de Débito", "Cuenta Bancaria", "Carga Cheques", _
+        "Banco", "Tipo de Crédito", "Chequera", "Formato de Cheque", "Configuración del Sistema", "Depósitos"}
 
     ''' <summary>
     ''' Bancos › Módulos: makes sure that this system (NumSistemas) is in SISTEMAS for the company
