@@ -155,4 +155,20 @@ Friend Module Ventanas
             ventana.Close()
         Next
     End Sub
+
+    ' Clicks the entry of the main menu with that name.
+    Sub ElegirEnElMenu(ByVal ventana As MDIBancos, ByVal entrada As String)
+        Buscar(Control(Of MenuStrip)(ventana, "msMenuPrincipal").Items, entrada).PerformClick()
+    End Sub
+
+    Private Function Buscar(ByVal items As ToolStripItemCollection, ByVal nombre As String) As ToolStripItem
+        For Each item As ToolStripItem In items
+            If item.Name = nombre Then Return item
+            If TypeOf item Is ToolStripMenuItem Then
+                Dim hallado As ToolStripItem = Buscar(CType(item, ToolStripMenuItem).DropDownItems, nombre)
+                If hallado IsNot Nothing Then Return hallado
+            End If
+        Next
+        Return Nothing
+    End Function
 End Module
