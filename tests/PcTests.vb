@@ -3,7 +3,8 @@ Imports System.Windows.Forms
 Imports System.Xml
 Imports Xunit
 
-' A form's settings in ElriVo.xml beside the program: read on opening, written back on closing.
+' A form's settings in ElriVo.xml beside the program: read on opening, written back on closing;
+' Configuración PC's printers are those of the print system.
 Public Class PcTests
     Private ReadOnly archivo As String = Path.Combine(Path.GetDirectoryName(GetType(Pc).Assembly.Location), "ElriVo.xml")
 
@@ -26,6 +27,8 @@ Public Class PcTests
             Assert.Equal(FormWindowState.Maximized, ventana.WindowState)
             Assert.Equal("Moccasin", CObj(ventana.Controls.Find("TopLeftColor", True)(0)).Color.Name)
             ventana.Show()
+            ' Its printer list is the print system's: CUPS's PDF printer.
+            Assert.Contains("PDF", CType(ventana.Controls.Find("ComboBox1", True)(0), ComboBox).Items.Cast(Of String)())
             ventana.WindowState = FormWindowState.Normal
             ventana.Close()
             Assert.Equal("0", Valor("Pc"))

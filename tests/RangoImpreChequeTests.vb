@@ -2,8 +2,8 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ' "Impresión de Cheques por Rango" (RangoImpreCheque) on company 86: cheques 2601 to 2602 of
-' account CTA2601 go to the printer that DETPC gives this workstation for the chequebook's voucher.
-' The machines here have no printer installed, so the print stops there, and says which printer.
+' account CTA2601 go to the printer that DETPC gives this workstation for the chequebook's voucher:
+' CUPS's PDF printer, whose PDF holds the cheque's amount in words and its payee.
 Public Class RangoImpreChequeTests
     Inherits CierraMensajes
 
@@ -29,7 +29,7 @@ Public Class RangoImpreChequeTests
                 "INSERT INTO TIPODEBITO (CODTIPODEBITO, NUMTIPODEBITO, DESTIPODEBITO, IMPRIMECHEQUE, CODEMPRESA) VALUES (2601, 'CH', 'CHEQUE', 1, 86) " &
                 "INSERT INTO TIPOCHEQUE (CODTIPOCHEQUE, NUMTIPOCHEQUE, DESTIPOCHEQUE, CODEMPRESA) VALUES (2601, 'DIA', 'AL DIA', 86) " &
                 "INSERT INTO CHEQUERA (CODBANCO, NUMCUENTA, CODTIPOCHEQUE, NOMREPORT, CODCOMPROBANTE, CODEMPRESA) VALUES (2601, 'CTA2601', 2601, 'Generico', 2601, 86) " &
-                "INSERT INTO DETPC (CODEMPRESA, CODSUCURSAL, IP, CODCOMPROBANTE, IMPRESORA) VALUES (86, 2601, '10.0.26.1', 2601, 'IMPRESORA 2601') " &
+                "INSERT INTO DETPC (CODEMPRESA, CODSUCURSAL, IP, CODCOMPROBANTE, IMPRESORA) VALUES (86, 2601, '10.0.26.1', 2601, 'PDF') " &
                 "INSERT INTO DEBITOS (CODDEBITO, CODEMPRESA, CODBANCO, NUMCUENTA, NUMBOLETA, FECHA, FECHAVENCIMIENTO, IMPORTE, COTIZACION1, NOMBREBENE, CODTIPODEBITO, CODTIPOCHEQUE, DEBITADO, ANULADO) " &
                 "VALUES (2601, 86, 2601, 'CTA2601', 2601, '05/03/2026', '05/03/2026', 100000, 1, 'JUAN PEREZ', 2601, 2601, 0, 0)"))
             ventana.Show()
@@ -39,8 +39,10 @@ Public Class RangoImpreChequeTests
             Assert.Equal("AL DIA", Control(ventana, "Label4").Text)
             Escribir(ventana, "TextBox4", "2601", "TextBox5")
             Escribir(ventana, "TextBox5", "2602", "cmdActualiza")
-            Pulsar(ventana, "cmdActualiza")
-            Assert.Equal("La impresora 'IMPRESORA 2601' no está instalada.", CObj(Control(ventana, "WinPopup1")).WinPopupMensaje)
+            ' The cheque of the range goes to the workstation's printer for its voucher type, PDF.
+            Dim texto = Impreso(Sub() Pulsar(ventana, "cmdActualiza"))
+            Assert.Contains("CIEN MIL", texto)
+            Assert.Contains("JUAN PEREZ", texto)
         Finally
             ventana.Close()
             Limpiar()

@@ -171,4 +171,24 @@ Friend Module Ventanas
         Next
         Return Nothing
     End Function
+
+    ' Runs accion and returns the text (pdftotext) of the PDF file that it printed on the PDF
+    ' printer: CUPS writes it to ~/PDF a moment after the job is sent. "" when none came.
+    Function Impreso(ByVal accion As Action) As String
+        Dim carpeta = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim Archivos = Function() If(IO.Directory.Exists(carpeta), IO.Directory.GetFiles(carpeta, "*.pdf"), New String() {})
+        Dim antes = Archivos()
+        accion()
+        For intento = 1 To 100
+            For Each nuevo In Archivos().Except(antes)
+                Using texto = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & nuevo & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                    Dim salida = texto.StandardOutput.ReadToEnd()
+                    texto.WaitForExit()
+                    If texto.ExitCode = 0 AndAlso salida.Trim() <> "" Then Return salida
+                End Using
+            Next
+            Threading.Thread.Sleep(100)
+        Next
+        Return ""
+    End Function
 End Module

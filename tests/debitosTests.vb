@@ -306,11 +306,15 @@ Public Class debitosTests
             Assert.Equal("No ha seleccionado una impresora", Aviso(ventana))
             Assert.Empty(Mensajes)
 
-            ' With its printer: the cheque's data (TalnoTec.Informes.ImpCheque) goes to it; this
-            ' machine has no such printer, and the Crystal stand-in says so.
+            ' With a printer that this machine does not have, the Crystal stand-in says so.
             Assert.True(f.Insertar("INSERT INTO DETPC (CODCOMPROBANTE, CODEMPRESA, CODSUCURSAL, IMPRESORA, IP, RANGO1, RANGO2, ULTIMO) VALUES (2101, 81, 1, 'EPSON 2101', '10.0.21.1', 1, 900, 1)"))
             Pulsar(ventana, "debi")
             Assert.Equal("La impresora 'EPSON 2101' no está instalada.", Assert.Single(Mensajes))
+            ' With CUPS's PDF printer: the cheque's data (TalnoTec.Informes.ImpCheque) is printed.
+            Assert.True(f.Insertar("UPDATE DETPC SET IMPRESORA = 'PDF' WHERE CODEMPRESA = 81"))
+            Dim texto = Impreso(Sub() Pulsar(ventana, "debi"))
+            Assert.Contains("UN MILLON QUINIENTOS MIL", texto)
+            Assert.Contains("BENE 503", texto)
         Finally
             ventana.Close()
             Limpiar()
