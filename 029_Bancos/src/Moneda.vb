@@ -1,7 +1,8 @@
 ''' <summary>
 ''' "Monedas y Cotización": the company's currencies (MONEDA) through SentMoneda.Moneda, browsed
 ''' one at a time as TipoCuenta browses its types, with the buying and selling rate of today that
-''' Funcion.Moneda_Cotizacion reads for the currency shown.
+''' Funcion.Moneda_Cotizacion reads for the currency shown; Grabar records the rates typed as the
+''' currency's rate of today (SentMoneda.Cotizar), which the screens that convert amounts read.
 ''' </summary>
 Public Class Moneda
     Dim sentMoneda As New SentMoneda.Moneda
@@ -33,7 +34,7 @@ Public Class Moneda
         Label4.Text = "Decimales"
         Label6.Text = "Cotización Compra"
         Label7.Text = "Cotización Venta"
-        ' The rates are only shown: no screen of the program writes COTIZACION.
+        ' The rates are typed only while a currency is new or being modified.
         TxtMoneda1.ReadOnly = True
         TxtMoneda2.ReadOnly = True
         TxtMoneda1.TxtMonedaDecimales = CANDECIMALESIMPORTE
@@ -49,18 +50,23 @@ Public Class Moneda
 
     Protected Overrides Sub Nuevo()
         MyBase.Nuevo()
+        TxtMoneda1.ReadOnly = False
+        TxtMoneda2.ReadOnly = False
         TextBox2.Focus()
     End Sub
     Protected Overrides Sub Modificar()
         ' The code is the currency's visible identity: it stays as it is while modifying.
         TextBox2.ReadOnly = True
+        TxtMoneda1.ReadOnly = False
+        TxtMoneda2.ReadOnly = False
         MyBase.Modificar()
         TextBox3.Focus()
     End Sub
     ''' <summary>
     ''' As in TipoCuenta, the caption of cmdGrabar tells an insert ("&amp;Grabar") from a
     ''' modification ("&amp;Grabar Mod."). PRIORIDAD (default currency) and DECIMALES (amounts with
-    ''' decimals) are stored as 1 or 0.
+    ''' decimals) are stored as 1 or 0. The two rates, numbers as the current culture writes them,
+    ''' are then recorded as the currency's rate of today, and shown as Moneda_Cotizacion reads it.
     ''' </summary>
     Protected Overrides Sub Grabar()
         If TextBox2.Text.Length = 0 Then
@@ -69,11 +75,18 @@ Public Class Moneda
         ElseIf TextBox3.Text.Length = 0 Then
             Mensaje("La Descripción no puede quedar en blanco")
             TextBox3.Focus()
+        ElseIf Not IsNumeric(TxtMoneda1.Text) Then
+            Mensaje("La Cotización Compra debe ser un número")
+            TxtMoneda1.Focus()
+        ElseIf Not IsNumeric(TxtMoneda2.Text) Then
+            Mensaje("La Cotización Venta debe ser un número")
+            TxtMoneda2.Focus()
         Else
             If Si.Checked = True Then TextBox4.Text = 1 Else TextBox4.Text = 0
             If CheckBox1.Checked = True Then TextBox6.Text = 1 Else TextBox6.Text = 0
             If cmdGrabar.Text = "&Grabar" Then
-                If sentMoneda.Insertar(0, UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text) <> 0 Then
+                Dim codigo As Integer = sentMoneda.Insertar(0, UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text)
+                If codigo <> 0 AndAlso sentMoneda.Cotizar(codigo, EmpCodigo, CDec(TxtMoneda1.Text), CDec(TxtMoneda2.Text)) Then
                     Mensaje("Registro guardado correctamente")
                 Else
                     Mensaje("Registro no se guardado correctamente")
@@ -81,17 +94,21 @@ Public Class Moneda
                 End If
             End If
             If cmdGrabar.Text = "&Grabar Mod." Then
-                If sentMoneda.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text) Then
+                If sentMoneda.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text) _
+                    AndAlso sentMoneda.Cotizar(CInt(Val(TextBox1.Text)), EmpCodigo, CDec(TxtMoneda1.Text), CDec(TxtMoneda2.Text)) Then
                     Mensaje("Registro Modificado")
                 Else
                     Mensaje("Registro No se Modifico")
                 End If
             End If
             Grabado()
+            Cotizacion(CLng(Val(TextBox1.Text)))
         End If
     End Sub
     Protected Overrides Sub Cancelar()
         TextBox2.ReadOnly = False
+        TxtMoneda1.ReadOnly = True
+        TxtMoneda2.ReadOnly = True
         MyBase.Cancelar()
     End Sub
     Protected Overrides Sub Eliminar()

@@ -131,6 +131,38 @@ Public Class Moneda
         Return True
     End Function
 
+    ''' <summary>
+    ''' Records the buying (FACTORCOBRO) and selling (FACTORVENTA) rate of the currency as its rate
+    ''' of today in COTIZACION: dated today at 0:00, so Funcion.Moneda_Cotizacion finds it for
+    ''' today's date given with or without the time. A rate the currency already has today, at any
+    ''' hour, is replaced. False when nothing was written.
+    ''' </summary>
+    Public Function Cotizar(ByVal codMoneda As Long, ByVal codEmpresa As Long, ByVal compra As Decimal, ByVal venta As Decimal) As Boolean
+        cnn = ser.Abrir()
+        Dim myTrans As SqlTransaction = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "MonedaCotizar")
+        Try
+            sql = "DELETE FROM COTIZACION WHERE CODEMPRESA = @CODEMPRESA AND CODMONEDA = @CODMONEDA " & _
+                  "AND FECHAMOVIMIENTO >= @FECHA AND FECHAMOVIMIENTO < @MANANA " & _
+                  "INSERT INTO COTIZACION (CODEMPRESA, CODMONEDA, FACTORCOBRO, FACTORVENTA, FECHAMOVIMIENTO) " & _
+                  "VALUES (@CODEMPRESA, @CODMONEDA, @FACTORCOBRO, @FACTORVENTA, @FECHA)"
+            cmd = New SqlCommand(sql, cnn, myTrans)
+            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
+            cmd.Parameters.AddWithValue("@CODMONEDA", codMoneda)
+            cmd.Parameters.AddWithValue("@FACTORCOBRO", compra)
+            cmd.Parameters.AddWithValue("@FACTORVENTA", venta)
+            cmd.Parameters.AddWithValue("@FECHA", Today)
+            cmd.Parameters.AddWithValue("@MANANA", Today.AddDays(1))
+            cmd.ExecuteNonQuery()
+            myTrans.Commit()
+        Catch ex As Exception
+            myTrans.Rollback("MonedaCotizar")
+            Return False
+        Finally
+            ser.Cerrar(cnn)
+        End Try
+        Return True
+    End Function
+
     Public Function DsRecorrerCodigo(ByVal codigo_empresa As Integer) As DataSet
         cnn = New SqlConnection
         cnn = ser.Abrir()
