@@ -4,12 +4,15 @@ Imports Xunit
 
 ' CreditosEgresos, the deposit of a cash box's collections: the cheques and the banknote breakdown
 ' (DesgloseBilletes) of the deposit, saved, browsed, modified and deleted through SentCreditos, on
-' a bank, account, currency, notes, received cheque and cash box of company 83 (codes 2301-2303).
+' a bank, account, currency, notes, received cheque and cash box of company 83 (codes 2301-2303);
+' opened as the cash box does, or from the main menu (Movimientos › Depósitos) by admin, who has
+' the right to its module in company 83.
 Public Class CreditosEgresosTests
     Inherits CierraMensajes
 
     Private ReadOnly f As New Funcion.Funcion
     Private ventana As CreditosEgresos
+    Private menu As MDIBancos
 
     Private Sub Sembrar()
         Limpiar()
@@ -27,7 +30,9 @@ Public Class CreditosEgresosTests
             "INSERT INTO COBRADOR (CODCOBRADOR, CODEMPRESA, DESCOBRADOR, USUARIO) VALUES (2301, 83, 'COBRADOR 2301', 1) " & _
             "INSERT INTO COBRADOR (CODCOBRADOR, CODEMPRESA, DESCOBRADOR, USUARIO) VALUES (2302, 83, 'COBRADOR 2302', 2) " & _
             "INSERT INTO CAJA (CODCOBRADOR, CODEMPRESA, NUMCAJA, NUMEROCAJA) VALUES (2301, 83, 2301, 'C2301') " & _
-            "INSERT INTO CAJA (CODCOBRADOR, CODEMPRESA, NUMCAJA, NUMEROCAJA) VALUES (2302, 83, 2302, 'C2302')"))
+            "INSERT INTO CAJA (CODCOBRADOR, CODEMPRESA, NUMCAJA, NUMEROCAJA) VALUES (2302, 83, 2302, 'C2302') " & _
+            "INSERT INTO MODULOUSUARIO (CODUSUARIO, CODEMPRESA, CODMODULO, [SELECT], [INSERT], [UPDATE], [DELETE], [PRINT], VENCIDAS, LIMITECREDITO, [DESC], ANULAR) " & _
+            "VALUES (1, 83, 40, 1, 1, 1, 1, 1, 1, 1, 1, 1)"))
         ' As the cash box that opens the screen: its number and cashier, and a user of its own.
         Principal.EmpCodigo = 83
         Principal.UsuCodigo = 1
@@ -38,6 +43,7 @@ Public Class CreditosEgresosTests
 
     Private Sub Limpiar()
         If ventana IsNot Nothing Then ventana.Dispose()
+        If menu IsNot Nothing Then menu.Dispose()
         Assert.True(f.Insertar("DELETE FROM AUDITORIAMOVIMIENTOS WHERE EMPRESA = 83 " & _
             "DELETE FROM DESGLOSEBILLETEDET WHERE CODBILLETE IN (2301, 2302) " & _
             "DELETE FROM DESGLOSEBILLETEDETALLE WHERE CODMONEDA = 2301 " & _
@@ -54,7 +60,8 @@ Public Class CreditosEgresosTests
             "DELETE FROM ESTADOCHEQUE WHERE CODESTADO = 2301 " & _
             "DELETE FROM CHEQUERECIBIDO WHERE CODEMPRESA = 83 " & _
             "DELETE FROM COBRADOR WHERE CODEMPRESA = 83 " & _
-            "DELETE FROM CAJA WHERE CODEMPRESA = 83"))
+            "DELETE FROM CAJA WHERE CODEMPRESA = 83 " & _
+            "DELETE FROM MODULOUSUARIO WHERE CODEMPRESA = 83"))
     End Sub
 
     Private Sub Abrir(ByVal caja As String, ByVal cajero As String)
@@ -62,6 +69,14 @@ Public Class CreditosEgresosTests
         ventana.numeroCaja = caja
         ventana.descCobrador = cajero
         ventana.Show()
+    End Sub
+
+    ' Movimientos › Depósitos chosen in the main window.
+    Private Sub AbrirDelMenu()
+        If menu Is Nothing Then menu = New MDIBancos
+        menu.Show()
+        ElegirEnElMenu(menu, "DepósitosToolStripMenuItem")
+        ventana = Assert.IsType(Of CreditosEgresos)(Assert.Single(menu.MdiChildren))
     End Sub
 
     Private Function C(ByVal nombre As String) As Control
@@ -171,12 +186,13 @@ Public Class CreditosEgresosTests
     Public Sub Deposito_con_cheque_y_billetes_se_graba_se_recorre_se_modifica_y_se_borra()
         Sembrar()
         Try
-            Abrir("C2301", "COBRADOR 2301")
+            AbrirDelMenu()
             Cabecera("2301")
             Assert.Equal("BANCO 2301", C("Label14").Text)
             Assert.Equal("G2301", C("TextBox5").Text)
-            Assert.Equal("C2301", C("TextBox7").Text)
-            Assert.Equal("COBRADOR 2301", C("Label24").Text)
+            ' Opened from the menu, not from a cash box: the cash box is typed, beside the user.
+            Assert.Equal("admin", C("TextBox18").Text)
+            Escribir("TextBox7", "C2301")
             ' The cheque: its bank and number; the rest comes from the cheques received.
             Escribir("TextBox13", "B2302")
             Escribir("TextBox15", "CH2301")
@@ -202,7 +218,7 @@ Public Class CreditosEgresosTests
             ' its cheque and its notes, which only show while it is not being changed.
             Egreso("2301")
             ventana.Close()
-            Abrir("C2301", "COBRADOR 2301")
+            AbrirDelMenu()
             Pulsar("cmdUltimo")
             Assert.Equal("2301", C("TextBox3").Text)
             Assert.Equal("BANCO 2301", C("Label14").Text)

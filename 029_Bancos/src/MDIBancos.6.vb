@@ -3,7 +3,7 @@ Imports System.Reflection
 ''' <summary>
 ''' The main window's own start and session: it builds its layout, shows who is working (user,
 ''' company, branch) and the version, keeps the clock, frees memory after "Memoria", changes the
-''' company through the sign-in and closes the program.
+''' company through the sign-in and closes the program; and it opens Movimientos › Depósitos.
 ''' </summary>
 Partial Public Class MDIBancos
     Inherits System.Windows.Forms.Form
@@ -78,6 +78,27 @@ Partial Public Class MDIBancos
     ''' </summary>
     Private Sub SalirToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SalirToolStripMenuItem1.Click
         Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Movimientos › Depósitos: the deposit screen, with its eight navigation and edit buttons.
+    ''' No cash box opens it here (numeroCaja stays empty), so its cash box is typed: Nuevo then
+    ''' leaves TextBox7 empty and shows the user in TextBox18, and Grabar refuses it empty
+    ''' ("Ingrese un Cajero").
+    ''' </summary>
+    Private Sub DepósitosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DepósitosToolStripMenuItem.Click
+        Dim depositos As New CreditosEgresos
+        ModuloCodigo = "Depósitos"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            depositos.TextBox7.ReadOnly = False
+            AbreForm(depositos)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", depositos.cmdAnterior, depositos.cmdPrimero, depositos.cmdSiguiente, depositos.cmdUltimo, depositos.cmdEliminar, depositos.cmdBuscar, depositos.cmdNuevo, depositos.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
     End Sub
 
 End Class
