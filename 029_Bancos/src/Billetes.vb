@@ -36,55 +36,28 @@ Public Class Billetes
         End If
     End Sub
 
-    Protected Overrides Sub Nuevo()
-        MyBase.Nuevo()
-        TextBox2.Focus()
-    End Sub
-    Protected Overrides Sub Modificar()
-        ' SentDesglose.Modificar finds the banknote by its code (NUMBILLETE), so the code is not
-        ' changed while modifying.
-        TextBox2.ReadOnly = True
-        MyBase.Modificar()
-        TextBox3.Focus()
-    End Sub
     ''' <summary>
-    ''' As in TipoCuenta, the caption of cmdGrabar tells an insert ("&amp;Grabar") from a
-    ''' modification ("&amp;Grabar Mod."). The currency goes as its CODMONEDA (TextBox4.Tag), the
-    ''' amount as TxtMoneda1 gives it to SQL.
+    ''' SentDesglose.Modificar finds the banknote by its code (NUMBILLETE), as the base expects.
     ''' </summary>
-    Protected Overrides Sub Grabar()
-        If TextBox2.Text.Length = 0 Then
-            Mensaje("El Código no puede quedar en blanco")
-            TextBox2.Focus()
-        ElseIf TextBox3.Text.Length = 0 Then
-            Mensaje("La Descripción no puede quedar en blanco")
-            TextBox3.Focus()
-        ElseIf Val(TextBox4.Tag) = 0 Then
-            Mensaje("Ingrese una Moneda")
-            TextBox4.Focus()
-        Else
-            If cmdGrabar.Text = "&Grabar" Then
-                If sentDesglose.Insertar(TextBox2.Text, TextBox3.Text, TxtMoneda1.TxtMonedaBase, CStr(TextBox4.Tag), UsuCodigo, EmpCodigo) <> 0 Then
-                    Mensaje("Registro guardado correctamente")
-                Else
-                    Mensaje("Registro no se guardado correctamente")
-                    Limpiar()
-                End If
-            End If
-            If cmdGrabar.Text = "&Grabar Mod." Then
-                If sentDesglose.Modificar(TextBox2.Text, TextBox3.Text, TxtMoneda1.TxtMonedaBase, CStr(TextBox4.Tag), UsuCodigo, EmpCodigo) Then
-                    Mensaje("Registro Modificado")
-                Else
-                    Mensaje("Registro No se Modifico")
-                End If
-            End If
-            Grabado()
-        End If
-    End Sub
-    Protected Overrides Sub Cancelar()
-        TextBox2.ReadOnly = False
-        MyBase.Cancelar()
-    End Sub
+    Protected Overrides Function CajasRegistro() As TextBox()
+        Return New TextBox() {TextBox1, TextBox2, TextBox3}
+    End Function
+    Protected Overrides Function Completo() As Boolean
+        If Not MyBase.Completo() Then Return False
+        If Val(TextBox4.Tag) <> 0 Then Return True
+        Mensaje("Ingrese una Moneda")
+        TextBox4.Focus()
+        Return False
+    End Function
+    ''' <summary>
+    ''' The currency goes as its CODMONEDA (TextBox4.Tag), the amount as TxtMoneda1 gives it to SQL.
+    ''' </summary>
+    Protected Overrides Function InsertarRegistro() As Boolean
+        Return sentDesglose.Insertar(TextBox2.Text, TextBox3.Text, TxtMoneda1.TxtMonedaBase, CStr(TextBox4.Tag), UsuCodigo, EmpCodigo) <> 0
+    End Function
+    Protected Overrides Function ModificarRegistro() As Boolean
+        Return sentDesglose.Modificar(TextBox2.Text, TextBox3.Text, TxtMoneda1.TxtMonedaBase, CStr(TextBox4.Tag), UsuCodigo, EmpCodigo)
+    End Function
     Protected Overrides Sub Eliminar()
         If Val(TextBox1.Text) <> 0 Then ConfirmarEliminar("Esta seguro de eliminar el Billete " & TextBox3.Text & "?")
     End Sub

@@ -61,52 +61,24 @@ Public Class Comprobante
         End If
     End Sub
 
-    Protected Overrides Sub Nuevo()
-        MyBase.Nuevo()
-        TextBox2.Focus()
-    End Sub
-    Protected Overrides Sub Modificar()
-        ' SentComprobante.Modificar keeps NUMTIPOCOMPRO as it is, so the code is not edited.
-        TextBox2.ReadOnly = True
-        MyBase.Modificar()
-        TextBox3.Focus()
-    End Sub
     ''' <summary>
-    ''' As in TipoCuenta, the caption of cmdGrabar tells an insert ("&amp;Grabar") from a
-    ''' modification ("&amp;Grabar Mod."). Each module goes as "1" or "0", the ledger account as its
-    ''' CODPLANCUENTA (TxtConta1.Tag, 0 for none) with its description for the audit.
+    ''' SentComprobante.Modificar keeps NUMTIPOCOMPRO as it is, so the code is not edited.
     ''' </summary>
-    Protected Overrides Sub Grabar()
-        If TextBox2.Text.Length = 0 Then
-            Mensaje("El Código no puede quedar en blanco")
-            TextBox2.Focus()
-        ElseIf TextBox3.Text.Length = 0 Then
-            Mensaje("La Descripción no puede quedar en blanco")
-            TextBox3.Focus()
-        Else
-            Dim m() As CheckBox = Modulos()
-            If cmdGrabar.Text = "&Grabar" Then
-                If sentComprobante.Insertar(UsuCodigo, CStr(EmpCodigo), TextBox2.Text, TextBox3.Text, Bandera(m(0)), Bandera(m(1)), Bandera(m(2)), Bandera(m(3)), Bandera(m(4)), Bandera(m(5)), Bandera(m(6)), Bandera(m(7)), Bandera(m(8)), Bandera(m(9)), CStr(Val(TxtConta1.Tag)), RTrim(Label13.Text)) <> 0 Then
-                    Mensaje("Registro guardado correctamente")
-                Else
-                    Mensaje("Registro no se guardado correctamente")
-                    Limpiar()
-                End If
-            End If
-            If cmdGrabar.Text = "&Grabar Mod." Then
-                If sentComprobante.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, TextBox3.Text, Bandera(m(0)), Bandera(m(1)), Bandera(m(2)), Bandera(m(3)), Bandera(m(4)), Bandera(m(5)), Bandera(m(6)), Bandera(m(7)), Bandera(m(8)), Bandera(m(9)), CStr(Val(TxtConta1.Tag)), RTrim(TextBox2.Text), RTrim(Label13.Text), EmpCodigo) Then
-                    Mensaje("Registro Modificado")
-                Else
-                    Mensaje("Registro No se Modifico")
-                End If
-            End If
-            Grabado()
-        End If
-    End Sub
-    Protected Overrides Sub Cancelar()
-        TextBox2.ReadOnly = False
-        MyBase.Cancelar()
-    End Sub
+    Protected Overrides Function CajasRegistro() As TextBox()
+        Return New TextBox() {TextBox1, TextBox2, TextBox3}
+    End Function
+    ''' <summary>
+    ''' Each module goes as "1" or "0", the ledger account as its CODPLANCUENTA (TxtConta1.Tag, 0
+    ''' for none) with its description for the audit.
+    ''' </summary>
+    Protected Overrides Function InsertarRegistro() As Boolean
+        Dim m() As CheckBox = Modulos()
+        Return sentComprobante.Insertar(UsuCodigo, CStr(EmpCodigo), TextBox2.Text, TextBox3.Text, Bandera(m(0)), Bandera(m(1)), Bandera(m(2)), Bandera(m(3)), Bandera(m(4)), Bandera(m(5)), Bandera(m(6)), Bandera(m(7)), Bandera(m(8)), Bandera(m(9)), CStr(Val(TxtConta1.Tag)), RTrim(Label13.Text)) <> 0
+    End Function
+    Protected Overrides Function ModificarRegistro() As Boolean
+        Dim m() As CheckBox = Modulos()
+        Return sentComprobante.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, TextBox3.Text, Bandera(m(0)), Bandera(m(1)), Bandera(m(2)), Bandera(m(3)), Bandera(m(4)), Bandera(m(5)), Bandera(m(6)), Bandera(m(7)), Bandera(m(8)), Bandera(m(9)), CStr(Val(TxtConta1.Tag)), RTrim(TextBox2.Text), RTrim(Label13.Text), EmpCodigo)
+    End Function
     Protected Overrides Sub Eliminar()
         If Val(TextBox1.Text) <> 0 Then ConfirmarEliminar("Esta seguro de eliminar el Tipo de Comprobante " & TextBox3.Text & "?")
     End Sub

@@ -22,6 +22,7 @@ Partial Class Mantenimiento
     Friend WithEvents cmdSiguiente As System.Windows.Forms.Button
     Friend WithEvents cmdUltimo As System.Windows.Forms.Button
     Friend WithEvents cmdBuscar As System.Windows.Forms.Button
+    Friend WithEvents cmdReporte As System.Windows.Forms.Button
     Friend WithEvents TopLeftColor As LaMarvin.Windows.Forms.ColorPicker
     Friend WithEvents BottomRightColor As LaMarvin.Windows.Forms.ColorPicker
     Friend WithEvents WinPopup1 As WinPopup.WinPopup
@@ -45,6 +46,7 @@ Partial Class Mantenimiento
         Me.cmdSiguiente = New System.Windows.Forms.Button
         Me.cmdUltimo = New System.Windows.Forms.Button
         Me.cmdBuscar = New System.Windows.Forms.Button
+        Me.cmdReporte = New System.Windows.Forms.Button
         Me.TopLeftColor = New LaMarvin.Windows.Forms.ColorPicker
         Me.BottomRightColor = New LaMarvin.Windows.Forms.ColorPicker
         Me.WinPopup1 = New WinPopup.WinPopup
@@ -171,6 +173,19 @@ Partial Class Mantenimiento
         Me.cmdBuscar.TabIndex = 9
         Me.cmdBuscar.Text = "Buscar"
         '
+        'cmdReporte
+        '
+        Me.cmdReporte.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdReporte.BackColor = System.Drawing.Color.Transparent
+        Me.cmdReporte.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.cmdReporte.ForeColor = System.Drawing.Color.SteelBlue
+        Me.cmdReporte.Location = New System.Drawing.Point(630, 136)
+        Me.cmdReporte.Name = "cmdReporte"
+        Me.cmdReporte.Size = New System.Drawing.Size(96, 23)
+        Me.cmdReporte.TabIndex = 10
+        Me.cmdReporte.Text = "&Reporte"
+        Me.cmdReporte.Visible = False
+        '
         'TopLeftColor
         '
         Me.TopLeftColor.Color = System.Drawing.Color.SteelBlue
@@ -224,6 +239,7 @@ Partial Class Mantenimiento
         Me.Controls.Add(Me.cmdSiguiente)
         Me.Controls.Add(Me.cmdUltimo)
         Me.Controls.Add(Me.cmdBuscar)
+        Me.Controls.Add(Me.cmdReporte)
         Me.Controls.Add(Me.TopLeftColor)
         Me.Controls.Add(Me.BottomRightColor)
         Me.Controls.Add(Me.WinPopup1)

@@ -4,12 +4,14 @@ Imports System.IO
 Imports System.Drawing.Drawing2D
 
 ''' <summary>
-''' What the maintenance screens Moneda, Billetes, Comprobante and Empresa share: the ten buttons
-''' that browse one record at a time as TipoCuenta does (first, previous, next, last, search) and
-''' edit it (new, modify, save, cancel, delete), the gradient background, the window's settings
-''' in ElriVo.xml under the screen's own name, the pop-up messages and the fonts and colours of
-''' the session. Each screen inherits it and keeps its boxes, its captions and its data calls, in
-''' overrides of the hooks below (empty here, so the form stays one the designer can show).
+''' What the maintenance screens Moneda, Billetes, Comprobante, Empresa, Banco and Sistemas share:
+''' the ten buttons that browse one record at a time as TipoCuenta does (first, previous, next,
+''' last, search) and edit it (new, modify, save, cancel, delete), the report button of those that
+''' list their records, the gradient background, the window's settings in ElriVo.xml under the
+''' screen's own name, the pop-up messages and the fonts and colours of the session. Each screen
+''' inherits it and keeps its boxes, its captions and its data calls, in overrides of the hooks
+''' below (which do nothing for a screen that names no boxes and no data calls, so the form stays
+''' one the designer can show).
 ''' </summary>
 Public Class Mantenimiento
     Protected sentFuncion As New Funcion.Funcion
@@ -130,6 +132,7 @@ Public Class Mantenimiento
         cmdAnterior.Enabled = True
         cmdSiguiente.Enabled = True
         cmdUltimo.Enabled = True
+        cmdReporte.Enabled = True
     End Sub
     Sub DeshabilitarBotones()
         cmdNuevo.Enabled = False
@@ -142,6 +145,7 @@ Public Class Mantenimiento
         cmdAnterior.Enabled = False
         cmdSiguiente.Enabled = False
         cmdUltimo.Enabled = False
+        cmdReporte.Enabled = False
     End Sub
     Sub Mensaje(ByVal mensaje_desplegar As String)
         Principal.Mensaje(mensaje_desplegar, WinPopup1)
@@ -159,21 +163,113 @@ Public Class Mantenimiento
     Protected Overridable Function Recorrer() As DataSet
         Return New DataSet
     End Function
-    ''' <summary>Shows the record of the current row of ds.</summary>
+    ''' <summary>
+    ''' The boxes of the record, as far as the screen names them here: its key (hidden), its code,
+    ''' its description, then any other that Mostrar fills. Nuevo starts at the code; Modificar
+    ''' leaves the code as it is (read-only until Grabar or Cancelar end), as the data classes find
+    ''' the record by it or keep it, and goes on to the description.
+    ''' </summary>
+    Protected Overridable Function CajasRegistro() As TextBox()
+        Return New TextBox() {}
+    End Function
+    Private Function Caja(ByVal indice As Integer) As TextBox
+        Dim cajas() As TextBox = CajasRegistro()
+        If indice < cajas.Length Then Return cajas(indice)
+        Return Nothing
+    End Function
+    ''' <summary>The record of key codigo, its columns in the order of CajasRegistro after the key.</summary>
+    Protected Overridable Function Leer(ByVal codigo As Long) As DataSet
+        Return New DataSet
+    End Function
+    ''' <summary>Shows the record of the current row of ds (its key, the first column).</summary>
     Protected Overridable Sub AsignarDataBinds(ByVal ds As DataSet)
+        Dim filas As CurrencyManager = CType(BindingContext(ds, "Table"), CurrencyManager)
+        If filas.Count > 0 Then Mostrar(CLng(Val(CType(filas.Current, DataRowView)(0))))
+    End Sub
+    ''' <summary>
+    ''' Shows the record of key codigo, as Leer reads it (kept in DsMover), in CajasRegistro; with
+    ''' no such record the boxes stay as they are.
+    ''' </summary>
+    Protected Sub Mostrar(ByVal codigo As Long)
+        DsMover.Dispose()
+        DsMover = Leer(codigo)
+        If DsMover.Tables("Table").Rows.Count = 0 Then Exit Sub
+        Dim fila As DataRow = DsMover.Tables("Table").Rows(0)
+        Dim cajas() As TextBox = CajasRegistro()
+        cajas(0).Text = CStr(codigo)
+        For i As Integer = 1 To cajas.Length - 1
+            cajas(i).Text = fila.Item(i - 1).ToString
+        Next
     End Sub
     Protected Overridable Sub Limpiar()
+        For Each caja As TextBox In CajasRegistro()
+            caja.Text = ""
+        Next
     End Sub
     ''' <summary>Opens the screen's search and shows the record chosen.</summary>
     Protected Overridable Sub Buscar()
     End Sub
-    ''' <summary>Saves the record shown, new or modified as the caption of cmdGrabar tells.</summary>
-    Protected Overridable Sub Grabar()
+    ''' <summary>
+    ''' The search of tabla (BuscadoresGrilla, by its columns of description, key and code) under
+    ''' the caption titulo; the record chosen is shown.
+    ''' </summary>
+    Protected Sub Buscar(ByVal tabla As String, ByVal descripcion As String, ByVal clave As String, ByVal codigo As String, ByVal titulo As String)
+        Buscar_Tabla(tabla, descripcion, clave, codigo, titulo)
+        If Campo_clave_tablas <> 0 Then Mostrar(CLng(Campo_clave_tablas))
     End Sub
+    ''' <summary>
+    ''' Saves the record shown once Completo lets it: InsertarRegistro a new one, ModificarRegistro
+    ''' a modification, as the caption of cmdGrabar tells ("&amp;Grabar", "&amp;Grabar Mod.", as in
+    ''' TipoCuenta); says how it went and ends as Grabado. A new record that was not saved empties
+    ''' the boxes.
+    ''' </summary>
+    Protected Overridable Sub Grabar()
+        If Not Completo() Then Exit Sub
+        If cmdGrabar.Text = "&Grabar" Then
+            If InsertarRegistro() Then
+                Mensaje("Registro guardado correctamente")
+            Else
+                Mensaje("Registro no se guardado correctamente")
+                Limpiar()
+            End If
+        End If
+        If cmdGrabar.Text = "&Grabar Mod." Then
+            If ModificarRegistro() Then
+                Mensaje("Registro Modificado")
+            Else
+                Mensaje("Registro No se Modifico")
+            End If
+        End If
+        Grabado()
+    End Sub
+    ''' <summary>
+    ''' Whether the record may be saved: its code and its description (CajasRegistro) may not be
+    ''' blank; the first one that is says so and takes the focus.
+    ''' </summary>
+    Protected Overridable Function Completo() As Boolean
+        Return Lleno(Caja(1), "El Código no puede quedar en blanco") AndAlso Lleno(Caja(2), "La Descripción no puede quedar en blanco")
+    End Function
+    Protected Function Lleno(ByVal caja As Control, ByVal aviso As String) As Boolean
+        If caja Is Nothing OrElse caja.Text.Length > 0 Then Return True
+        Mensaje(aviso)
+        caja.Focus()
+        Return False
+    End Function
+    ''' <summary>Inserts the record shown; True when it was.</summary>
+    Protected Overridable Function InsertarRegistro() As Boolean
+        Return False
+    End Function
+    ''' <summary>Saves the modification of the record shown; True when it was.</summary>
+    Protected Overridable Function ModificarRegistro() As Boolean
+        Return False
+    End Function
     ''' <summary>Deletes the record shown, once confirmed; True when it was.</summary>
     Protected Overridable Function Borrar() As Boolean
         Return False
     End Function
+    ''' <summary>Shows the listing of the screen's records (cmdReporte, shown by those that have one).</summary>
+    Protected Overridable Sub Informe()
+    End Sub
 
     Protected Overridable Sub texto()
         cmdNuevo.Text = "&Nuevo"
@@ -244,20 +340,27 @@ Public Class Mantenimiento
     Private Sub cmdBuscar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBuscar.Click
         Buscar()
     End Sub
+    Private Sub cmdReporte_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
+        Informe()
+    End Sub
 
     Protected Overridable Sub Nuevo()
         DeshabilitarBotones()
         Limpiar()
+        If Caja(1) IsNot Nothing Then Caja(1).Focus()
     End Sub
     Protected Overridable Sub Modificar()
+        If Caja(1) IsNot Nothing Then Caja(1).ReadOnly = True
         DeshabilitarBotones()
         cmdGrabar.Text = "&Grabar Mod."
+        If Caja(2) IsNot Nothing Then Caja(2).Focus()
     End Sub
     ''' <summary>
     ''' The buttons back as they were, and the record shown read again: a modification keeps it,
     ''' anything else empties the boxes. Grabar ends so too, a new record then shown as the last.
     ''' </summary>
     Protected Overridable Sub Cancelar()
+        If Caja(1) IsNot Nothing Then Caja(1).ReadOnly = False
         HabilitarBotones()
         cmdNuevo.Focus()
         CargarDatos = True

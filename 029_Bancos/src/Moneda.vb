@@ -47,53 +47,21 @@ Public Class Moneda
         End If
     End Sub
 
-    Protected Overrides Sub Nuevo()
-        MyBase.Nuevo()
-        TextBox2.Focus()
-    End Sub
-    Protected Overrides Sub Modificar()
-        ' The code is the currency's visible identity: it stays as it is while modifying.
-        TextBox2.ReadOnly = True
-        MyBase.Modificar()
-        TextBox3.Focus()
-    End Sub
     ''' <summary>
-    ''' As in TipoCuenta, the caption of cmdGrabar tells an insert ("&amp;Grabar") from a
-    ''' modification ("&amp;Grabar Mod."). PRIORIDAD (default currency) and DECIMALES (amounts with
-    ''' decimals) are stored as 1 or 0.
+    ''' The code is the currency's visible identity: it stays as it is while modifying.
     ''' </summary>
-    Protected Overrides Sub Grabar()
-        If TextBox2.Text.Length = 0 Then
-            Mensaje("El Código no puede quedar en blanco")
-            TextBox2.Focus()
-        ElseIf TextBox3.Text.Length = 0 Then
-            Mensaje("La Descripción no puede quedar en blanco")
-            TextBox3.Focus()
-        Else
-            If Si.Checked = True Then TextBox4.Text = 1 Else TextBox4.Text = 0
-            If CheckBox1.Checked = True Then TextBox6.Text = 1 Else TextBox6.Text = 0
-            If cmdGrabar.Text = "&Grabar" Then
-                If sentMoneda.Insertar(0, UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text) <> 0 Then
-                    Mensaje("Registro guardado correctamente")
-                Else
-                    Mensaje("Registro no se guardado correctamente")
-                    Limpiar()
-                End If
-            End If
-            If cmdGrabar.Text = "&Grabar Mod." Then
-                If sentMoneda.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text) Then
-                    Mensaje("Registro Modificado")
-                Else
-                    Mensaje("Registro No se Modifico")
-                End If
-            End If
-            Grabado()
-        End If
-    End Sub
-    Protected Overrides Sub Cancelar()
-        TextBox2.ReadOnly = False
-        MyBase.Cancelar()
-    End Sub
+    Protected Overrides Function CajasRegistro() As TextBox()
+        Return New TextBox() {TextBox1, TextBox2, TextBox3}
+    End Function
+    ''' <summary>
+    ''' PRIORIDAD (default currency) and DECIMALES (amounts with decimals) are stored as 1 or 0.
+    ''' </summary>
+    Protected Overrides Function InsertarRegistro() As Boolean
+        Return sentMoneda.Insertar(0, UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, If(Si.Checked, 1, 0), If(CheckBox1.Checked, 1, 0), TextBox5.Text) <> 0
+    End Function
+    Protected Overrides Function ModificarRegistro() As Boolean
+        Return sentMoneda.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, If(Si.Checked, 1, 0), If(CheckBox1.Checked, 1, 0), TextBox5.Text)
+    End Function
     Protected Overrides Sub Eliminar()
         If Val(TextBox1.Text) <> 0 Then ConfirmarEliminar("Esta seguro de eliminar la Moneda " & TextBox3.Text & "?")
     End Sub
