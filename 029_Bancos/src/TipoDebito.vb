@@ -9,7 +9,6 @@ Imports MetroFramework.Components
 Public Class TipoDebito
     Dim sentTipoDebito As New SentTipoDebito.SentTipoDebito
     Dim sentFuncion As New Funcion.Funcion
-    Dim ann As New Funcion.Sistema
     Dim CargarDatos As Boolean = True
     Dim ds As New DataSet
     Dim DsMover As New DataSet
@@ -64,9 +63,10 @@ Public Class TipoDebito
     End Sub
     ''' <summary>
     ''' Restores the window state and gradient colours from ElriVo.xml beside the executing
-    ''' assembly. The file must exist and contain configuration/Usuario. Each add element needs a
-    ''' key attribute, and the keys read here also need a value attribute, or this throws from the
-    ''' Load handler. Keys that are absent leave the designer defaults in place.
+    ''' assembly, under the screen's name (TipoDebito, TipoDebitoColor1, TipoDebitoColor2). The file
+    ''' must exist and contain configuration/Usuario. Each add element needs a key attribute, and
+    ''' the keys read here also need a value attribute, or this throws from the Load handler. Keys
+    ''' that are absent leave the designer defaults in place.
     ''' </summary>
     Sub Configuraciones()
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
@@ -78,7 +78,7 @@ Public Class TipoDebito
         f.Load(info.FullName)
         For Each Nodo As System.Xml.XmlNode In f.Item("configuration").Item("Usuario")
             If Nodo.Name = "add" Then
-                If Nodo.Attributes.GetNamedItem("key").Value = "TipoDebito" Then
+                If Nodo.Attributes.GetNamedItem("key").Value = Me.Name Then
                     ' "1" means maximised; any other value opens the window normal.
                     If Nodo.Attributes.GetNamedItem("value").Value = "1" Then
                         Me.WindowState = FormWindowState.Maximized
@@ -86,10 +86,10 @@ Public Class TipoDebito
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If Nodo.Attributes.GetNamedItem("key").Value = "TipoDebitoColor1" Then
+                If Nodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color1" Then
                     TopLeftColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
-                If Nodo.Attributes.GetNamedItem("key").Value = "TipoDebitoColor2" Then
+                If Nodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color2" Then
                     BottomRightColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
@@ -109,17 +109,17 @@ Public Class TipoDebito
         f.Load(info.FullName)
         For Each Nodo As System.Xml.XmlNode In f.Item("configuration").Item("Usuario")
             If Nodo.Name = "add" Then
-                If Nodo.Attributes.GetNamedItem("key").Value = "TipoDebito" Then
+                If Nodo.Attributes.GetNamedItem("key").Value = Me.Name Then
                     If Me.WindowState = FormWindowState.Maximized Then
                         Nodo.Attributes.GetNamedItem("value").Value = "1"
                     Else
                         Nodo.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                If Nodo.Attributes.GetNamedItem("key").Value = "TipoDebitoColor1" Then
+                If Nodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color1" Then
                     Nodo.Attributes.GetNamedItem("value").Value = color1
                 End If
-                If Nodo.Attributes.GetNamedItem("key").Value = "TipoDebitoColor2" Then
+                If Nodo.Attributes.GetNamedItem("key").Value = Me.Name & "Color2" Then
                     Nodo.Attributes.GetNamedItem("value").Value = color2
                 End If
             End If
@@ -215,7 +215,7 @@ Public Class TipoDebito
     Public Sub VerificarDatos()
         If CargarDatos = True Then
             ds.Clear()
-            ds = sentTipoDebito.DsRecorrerCodigo(EmpCodigo)
+            ds = Recorrer()
             Call AsignarDataBinds(ds)
             CargarDatos = False
         End If
@@ -357,10 +357,7 @@ Public Class TipoDebito
                     TextBox5.Text = 0
                 End If
                 If cmdGrabar.Text = "&Grabar" Then
-                    ' Val(TxtConta1.Tag) is the internal account key set by TxtConta1_Validated (0
-                    ' after Nuevo's Limpiar), not the account number shown. A non-zero result means
-                    ' the row was inserted.
-                    If sentTipoDebito.Insertar(TextBox2.Text, TextBox3.Text, Val(TxtConta1.Tag), TextBox4.Text, TextBox5.Text, RTrim(Label13.Text), UsuCodigo, EmpCodigo) <> 0 Then
+                    If Insertar() <> 0 Then
                         Mensaje("Registro guardado correctamente")
                     Else
                         Mensaje("Registro no se guardado correctamente")
@@ -369,9 +366,7 @@ Public Class TipoDebito
                 End If
 
                 If cmdGrabar.Text = "&Grabar Mod." Then
-                    ' Updates identify the row by the hidden key in TextBox1. The code in TextBox2
-                    ' is read-only during an edit and is passed only as data.
-                    If sentTipoDebito.Modificar(TextBox1.Text, TextBox3.Text, Val(TxtConta1.Tag), TextBox4.Text, TextBox5.Text, RTrim(TextBox2.Text), RTrim(Label13.Text), UsuCodigo, EmpCodigo) <> 0 Then
+                    If Actualizar() <> 0 Then
                         Mensaje("Registro Modificado")
                     Else
                         Mensaje("Registro No se Modifico")
@@ -422,8 +417,7 @@ Public Class TipoDebito
         ventanaMensaje.lblMensaje.Text = "Esta seguro de eliminar la Descripcion & " + TextBox3.Text + "?"
         ventanaMensaje.ShowDialog()
         If ventanaMensaje.DialogResult = DialogResult.Yes Then
-            ' Unlike Insertar and Modificar, Eliminar reports success as a Boolean.
-            If sentTipoDebito.Eliminar(TextBox1.Text, RTrim(TextBox2.Text), RTrim(TextBox3.Text), RTrim(Label13.Text), UsuCodigo, EmpCodigo) = True Then
+            If Borrar() = True Then
                 Call Limpiar()
                 CargarDatos = True
                 Call VerificarDatos()
@@ -456,7 +450,7 @@ Public Class TipoDebito
         Call AsignarDataBinds(ds)
     End Sub
     Private Sub Buscar()
-        Call Buscar_Tabla("TIPODEBITO", "DESTIPODEBITO", "CODTIPODEBITO", "NUMTIPODEBITO", "Buscar Tipo de Débito", "", "", "", "", "", "", "", "", "", "", "", "")
+        Call Buscar_Tabla(Tabla(), "DES" & Tabla(), "COD" & Tabla(), "NUM" & Tabla(), "Buscar " & Titulo(), "", "", "", "", "", "", "", "", "", "", "", "")
         ' Buscar_Tabla leaves the chosen key in Campo_clave_tablas, and 0 means no record was
         ' chosen. TextBox1 is set by hand because the search path does not bind it.
         If Campo_clave_tablas = 0 Then Exit Sub
@@ -465,63 +459,20 @@ Public Class TipoDebito
     End Sub
     ''' <summary>
     ''' Shows the record at the current position of ds. ds supplies only the internal key
-    ''' (CODTipoDebito); every other field comes from a second query into DsMover for that key. The
-    ''' bindings are added only to copy values into the controls and are then cleared, so later
-    ''' typing never writes back into either data set.
+    ''' (CODTipoDebito), copied into TextBox1 through a binding that is cleared again; the rest is
+    ''' shown as AsignarDataBindsBuscar shows it for that key.
     ''' </summary>
     Private Sub AsignarDataBinds(ByVal ds As DataSet)
         TextBox1.DataBindings.Clear()
-        TextBox2.DataBindings.Clear()
-        TextBox3.DataBindings.Clear()
-        TextBox4.DataBindings.Clear()
-        TextBox5.DataBindings.Clear()
-        Label13.DataBindings.Clear()
-        TxtConta1.DataBindings.Clear()
-        ' This binding must come first, because the query below reads TextBox1.Text to know which
-        ' record to fetch.
-        TextBox1.DataBindings.Add(New Binding("Text", ds, "Table.CODTipoDebito"))
-        DsMover.Dispose()
-        DsMover.Clear()
-        DsMover = sentTipoDebito.DsRecorrerDescripcion(Val(TextBox1.Text), EmpCodigo)
-        TextBox2.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMTipoDebito"))
-        TextBox3.DataBindings.Add(New Binding("Text", DsMover, "Table.DESTipoDebito"))
-        TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.PRIORIDAD"))
-        TextBox5.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPRIMECHEQUE"))
-        TxtConta1.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMPLANCUENTA"))
-        TxtConta1.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODPLANCUENTA"))
-        Label13.DataBindings.Add(New Binding("Text", DsMover, "Table.DESPLANCUENTA"))
-
-        ' Clearing the bindings leaves the copied text in place. TxtConta1 stays bound until its
-        ' Cuenta has been checked below.
+        TextBox1.DataBindings.Add(New Binding("Text", ds, "Table.COD" & Tabla()))
         TextBox1.DataBindings.Clear()
-        TextBox2.DataBindings.Clear()
-        TextBox3.DataBindings.Clear()
-        TextBox4.DataBindings.Clear()
-        TextBox5.DataBindings.Clear()
-
-
-        ' A Cuenta of 0 means the record has no ledger account, so the box is reset; otherwise the
-        ' bound number goes through SetText.
-        If TxtConta1.Cuenta = 0 Then
-            TxtConta1.Reset = True
-        Else
-            TxtConta1.SetText(TxtConta1.Text)
-        End If
-
-        ' Anything but "1", including an empty value when no row came back, selects No for check
-        ' printing.
-        If TextBox5.Text.Trim = "1" Then
-            RadioButton1.Checked = True
-        Else
-            RadioButton2.Checked = True
-        End If
-
-        TxtConta1.DataBindings.Clear()
+        Call AsignarDataBindsBuscar(Val(TextBox1.Text))
     End Sub
     ''' <summary>
-    ''' Same steps as AsignarDataBinds, but the key comes from the search dialog instead of ds. The
-    ''' position in ds does not move, so the next navigation step continues from where it was before
-    ''' the search.
+    ''' Shows the record of key parametro_busqueda, as Leer reads it into DsMover. The bindings are
+    ''' added only to copy values into the controls and are then cleared, so later typing never
+    ''' writes back into the data set. After a search the position in ds does not move, so the next
+    ''' navigation step continues from where it was before the search.
     ''' </summary>
     Private Sub AsignarDataBindsBuscar(ByVal parametro_busqueda As Long)
         TextBox1.DataBindings.Clear()
@@ -532,11 +483,12 @@ Public Class TipoDebito
         TxtConta1.DataBindings.Clear()
         DsMover.Dispose()
         DsMover.Clear()
-        DsMover = sentTipoDebito.DsRecorrerDescripcion(Val(parametro_busqueda), EmpCodigo)
-        TextBox2.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMTipoDebito"))
-        TextBox3.DataBindings.Add(New Binding("Text", DsMover, "Table.DESTipoDebito"))
+        DsMover = Leer(parametro_busqueda)
+        TextBox2.DataBindings.Add(New Binding("Text", DsMover, "Table.NUM" & Tabla()))
+        TextBox3.DataBindings.Add(New Binding("Text", DsMover, "Table.DES" & Tabla()))
         TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.PRIORIDAD"))
-        TextBox5.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPRIMECHEQUE"))
+        ' Only the debit types say whether they print a cheque.
+        If DsMover.Tables("Table").Columns.Contains("IMPRIMECHEQUE") Then TextBox5.DataBindings.Add(New Binding("Text", DsMover, "Table.IMPRIMECHEQUE"))
         TxtConta1.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMPLANCUENTA"))
         TxtConta1.DataBindings.Add(New Binding("Tag", DsMover, "Table.CODPLANCUENTA"))
         Label13.DataBindings.Add(New Binding("Text", DsMover, "Table.DESPLANCUENTA"))
@@ -651,7 +603,7 @@ Public Class TipoDebito
         End Select
     End Sub
     Private Sub TextBox2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Validated
-        Dim Mensaje As String = sentFuncion.crear_validated_codigo(cmdGrabar, TextBox2, TextBox3, "CODTIPODEBITO", "TIPODEBITO", "NUMTIPODEBITO", EmpCodigo)
+        Dim Mensaje As String = sentFuncion.crear_validated_codigo(cmdGrabar, TextBox2, TextBox3, "COD" & Tabla(), Tabla(), "NUM" & Tabla(), EmpCodigo)
         Call Me.Mensaje(Mensaje)
     End Sub
     Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.Validated
@@ -682,23 +634,49 @@ Public Class TipoDebito
         End If
     End Sub
     Private Sub cmdReporte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
-        InformeTipoDebito()
+        Informe()
     End Sub
 
     ''' <summary>
+    ''' The table the screen keeps: its columns COD, NUM and DES followed by this name are the key,
+    ''' the code and the description it browses, searches and checks.
+    ''' </summary>
+    Protected Overridable Function Tabla() As String
+        Return "TIPODEBITO"
+    End Function
+    ''' <summary>What the types are, in the caption of the search.</summary>
+    Protected Overridable Function Titulo() As String
+        Return "Tipo de Débito"
+    End Function
+    ''' <summary>The keys of the company's types, in the order the buttons browse them.</summary>
+    Protected Overridable Function Recorrer() As DataSet
+        Return sentTipoDebito.DsRecorrerCodigo(EmpCodigo)
+    End Function
+    Protected Overridable Function Leer(ByVal codigo As Long) As DataSet
+        Return sentTipoDebito.DsRecorrerDescripcion(codigo, EmpCodigo)
+    End Function
+    ''' <summary>
+    ''' Inserts the type shown; non-zero when it was. Val(TxtConta1.Tag) is the internal account key
+    ''' set by TxtConta1_Validated (0 after Nuevo's Limpiar), not the account number shown.
+    ''' </summary>
+    Protected Overridable Function Insertar() As Long
+        Return sentTipoDebito.Insertar(TextBox2.Text, TextBox3.Text, Val(TxtConta1.Tag), TextBox4.Text, TextBox5.Text, RTrim(Label13.Text), UsuCodigo, EmpCodigo)
+    End Function
+    ''' <summary>
+    ''' Saves the modification of the type shown; non-zero when it was. The row is identified by the
+    ''' hidden key in TextBox1; the code in TextBox2 is read-only during an edit and goes only as data.
+    ''' </summary>
+    Protected Overridable Function Actualizar() As Long
+        Return sentTipoDebito.Modificar(TextBox1.Text, TextBox3.Text, Val(TxtConta1.Tag), TextBox4.Text, TextBox5.Text, RTrim(TextBox2.Text), RTrim(Label13.Text), UsuCodigo, EmpCodigo)
+    End Function
+    Protected Overridable Function Borrar() As Boolean
+        Return sentTipoDebito.Eliminar(TextBox1.Text, RTrim(TextBox2.Text), RTrim(TextBox3.Text), RTrim(Label13.Text), UsuCodigo, EmpCodigo)
+    End Function
+    ''' <summary>
     ''' Shows the list of the company's types, each with whether it is the default.
     ''' </summary>
-    Public Sub InformeTipoDebito()
-        Dim ventana As New VerInformes
-        Dim ruta As String = ann.AppPath(False)
-        ' As InformeLibroBancos (RangoIngEgreso): run from its bin folder, the schema is one level up.
-        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
-        reporte = New Reportes.InfTipoDebito
-        reporte.SetDataSource(New TalnoTec.Informes().InfTipoDebito(ruta & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
-        ventana.MyCrystalReportViewer1.ReportSource = reporte
-        ventana.WindowState = FormWindowState.Maximized
-        ventana.Show()
-        ventana.TextBox1.Focus()
+    Protected Overridable Sub Informe()
+        VerInformes.Mostrar(New Reportes.InfTipoDebito, Function(xsd) New TalnoTec.Informes().InfTipoDebito(xsd, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
     End Sub
     Private Sub TxtConta1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtConta1.KeyDown
         Select Case e.KeyCode
