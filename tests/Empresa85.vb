@@ -57,7 +57,64 @@ Friend NotInheritable Class Empresa85
                  "DELETE FROM USUARIOCAUDALES WHERE CODEMPRESA = 85 DELETE FROM CAJACIERRE WHERE CODEMPRESA = 85 " &
                  "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 85 DELETE FROM BANCO WHERE CODEMPRESA = 85 " &
                  "DELETE FROM COTIZACION WHERE CODEMPRESA = 85 DELETE FROM MONEDA WHERE CODEMPRESA = 85 " &
-                 "DELETE FROM CONFIGURACION WHERE CODEMPRESA = 85")
+                 "DELETE FROM CONFIGURACION WHERE CODEMPRESA = 85 DELETE FROM MODULOUSUARIO WHERE CODEMPRESA = 85")
+    End Sub
+
+    ' Runs prueba on the screen that the main window's menu entry opens for admin signed in to
+    ' company 85, who gets there admin's rights of company 1 on every module (MODULOUSUARIO); the
+    ' company's rows are removed before and after.
+    Public Shared Sub EnElMenu(Of T As Form)(ByVal entrada As String, ByVal prueba As Action(Of T))
+        Sesion()
+        Borrar()
+        Try
+            Ejecutar("INSERT INTO MODULOUSUARIO (CODUSUARIO, CODEMPRESA, CODMODULO, [SELECT], [INSERT], [UPDATE], [DELETE]) " &
+                     "SELECT 1, 85, CODMODULO, 1, 1, 1, 1 FROM MODULOS")
+            Using mdi As New MDIBancos
+                mdi.Show()
+                ElegirEnElMenu(mdi, entrada)
+                prueba(Assert.IsType(Of T)(Assert.Single(mdi.MdiChildren)))
+                mdi.Close()
+            End Using
+        Finally
+            Borrar()
+        End Try
+    End Sub
+
+    ' The user's round on a maintenance screen of the company's records in tabla (its columns
+    ' NUM<tabla> and DES<tabla> are the code and the description): two records typed into the
+    ' screen's boxes (name, text, name, text...) and saved; the second, found through the search,
+    ' gets its description (TextBox3) changed to descripcion and saved; then it is deleted, the user
+    ' answering Yes to pregunta; last, one with a description but no code is refused.
+    Public Shared Sub Mantener(ByVal ventana As Form, ByVal tabla As String, ByVal primero() As String, ByVal segundo() As String, ByVal descripcion As String, ByVal pregunta As String)
+        Dim registro = Function(codigo As String) f.ExecuteScalar("SELECT RTRIM(DES" & tabla & ") FROM " & tabla & " WHERE CODEMPRESA = 85 AND NUM" & tabla & " = '" & codigo & "'")
+        Ingresar(ventana, primero)
+        Assert.Equal("Registro guardado correctamente", Aviso(ventana))
+        Ingresar(ventana, segundo)
+        Assert.Equal(1, Respondiendo(Of BuscadoresGrilla)(Elegir(segundo(1)), Sub() Ventanas.Pulsar(ventana, "cmdBuscar")))
+        Assert.Equal(segundo(1), Caja(ventana, "TextBox2").Text)
+
+        Ventanas.Pulsar(ventana, "cmdModificar")
+        Caja(ventana, "TextBox3").Text = descripcion
+        Ventanas.Pulsar(ventana, "cmdGrabar")
+        Assert.Equal("Registro Modificado", Aviso(ventana))
+        Assert.Equal(descripcion, registro(segundo(1)))
+
+        Assert.Equal({pregunta}, ContestandoSi(Sub() Ventanas.Pulsar(ventana, "cmdEliminar")))
+        Assert.Equal("Registro Eliminado", Aviso(ventana))
+        Assert.Equal("", registro(segundo(1)))
+
+        Ingresar(ventana, {"TextBox3", "SIN CODIGO"})
+        Assert.Equal("El Código no puede quedar en blanco", Aviso(ventana))
+        Assert.Equal(primero(3) & " 1", registro(primero(1)) & " " & f.ExecuteScalar("SELECT COUNT(*) FROM " & tabla & " WHERE CODEMPRESA = 85"))
+    End Sub
+
+    ' Nuevo, the boxes typed (name, text, ...), Grabar.
+    Private Shared Sub Ingresar(ByVal ventana As Form, ByVal cajas() As String)
+        Ventanas.Pulsar(ventana, "cmdNuevo")
+        For i As Integer = 0 To cajas.Length - 1 Step 2
+            Caja(ventana, cajas(i)).Text = cajas(i + 1)
+        Next
+        Ventanas.Pulsar(ventana, "cmdGrabar")
     End Sub
 
     ' A control of the form by its name.

@@ -49,4 +49,9 @@ Namespace Reportes
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
     End Class
 
+    ''' <summary>The banks (Banco).</summary>
+    Public Class InfBanco
+        Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
+    End Class
+
 End Namespace
