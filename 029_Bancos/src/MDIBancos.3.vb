@@ -356,4 +356,18 @@ Partial Public Class MDIBancos
             End If
         End If
     End Sub
+
+    Private Sub TipoDeCréditoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TipoDeCréditoToolStripMenuItem.Click
+        Dim f As New TipoCredito
+        ModuloCodigo = "Tipo de Crédito"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", vbCritical, "Control de Acceso")
+        Else
+
+            AbreForm(f)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", f.cmdAnterior, f.cmdPrimero, f.cmdSiguiente, f.cmdUltimo, f.cmdEliminar, f.cmdBuscar, f.cmdNuevo, f.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", vbInformation, "Error")
+            End If
+        End If
+    End Sub
 End Class

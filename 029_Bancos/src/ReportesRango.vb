@@ -49,6 +49,11 @@ Namespace Reportes
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
     End Class
 
+    ''' <summary>The deposit types (TipoCredito).</summary>
+    Public Class InfTipoCredito
+        Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
+    End Class
+
     ''' <summary>The banks (Banco).</summary>
     Public Class InfBanco
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
