@@ -370,4 +370,18 @@ Partial Public Class MDIBancos
             End If
         End If
     End Sub
+
+    Private Sub ConfiguraciónDelSistemaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfiguraciónDelSistemaToolStripMenuItem.Click
+        Dim f As New Sistemas
+        ModuloCodigo = "Configuración del Sistema"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", vbCritical, "Control de Acceso")
+        Else
+
+            AbreForm(f)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", f.cmdAnterior, f.cmdPrimero, f.cmdSiguiente, f.cmdUltimo, f.cmdEliminar, f.cmdBuscar, f.cmdNuevo, f.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", vbInformation, "Error")
+            End If
+        End If
+    End Sub
 End Class

@@ -59,4 +59,9 @@ Namespace Reportes
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
     End Class
 
+    ''' <summary>The systems (Sistemas).</summary>
+    Public Class InfSistemas
+        Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
+    End Class
+
 End Namespace
