@@ -48,69 +48,55 @@ Public Class Moneda
         End If
     End Sub
 
+    ''' <summary>
+    ''' The code is the currency's visible identity: it stays as it is while modifying.
+    ''' </summary>
+    Protected Overrides Function CajasRegistro() As TextBox()
+        Return New TextBox() {TextBox1, TextBox2, TextBox3}
+    End Function
     Protected Overrides Sub Nuevo()
         MyBase.Nuevo()
-        TxtMoneda1.ReadOnly = False
-        TxtMoneda2.ReadOnly = False
-        TextBox2.Focus()
+        Cotizable(True)
     End Sub
     Protected Overrides Sub Modificar()
-        ' The code is the currency's visible identity: it stays as it is while modifying.
-        TextBox2.ReadOnly = True
-        TxtMoneda1.ReadOnly = False
-        TxtMoneda2.ReadOnly = False
         MyBase.Modificar()
-        TextBox3.Focus()
-    End Sub
-    ''' <summary>
-    ''' As in TipoCuenta, the caption of cmdGrabar tells an insert ("&amp;Grabar") from a
-    ''' modification ("&amp;Grabar Mod."). PRIORIDAD (default currency) and DECIMALES (amounts with
-    ''' decimals) are stored as 1 or 0. The two rates, numbers as the current culture writes them,
-    ''' are then recorded as the currency's rate of today, and shown as Moneda_Cotizacion reads it.
-    ''' </summary>
-    Protected Overrides Sub Grabar()
-        If TextBox2.Text.Length = 0 Then
-            Mensaje("El Código no puede quedar en blanco")
-            TextBox2.Focus()
-        ElseIf TextBox3.Text.Length = 0 Then
-            Mensaje("La Descripción no puede quedar en blanco")
-            TextBox3.Focus()
-        ElseIf Not IsNumeric(TxtMoneda1.Text) Then
-            Mensaje("La Cotización Compra debe ser un número")
-            TxtMoneda1.Focus()
-        ElseIf Not IsNumeric(TxtMoneda2.Text) Then
-            Mensaje("La Cotización Venta debe ser un número")
-            TxtMoneda2.Focus()
-        Else
-            If Si.Checked = True Then TextBox4.Text = 1 Else TextBox4.Text = 0
-            If CheckBox1.Checked = True Then TextBox6.Text = 1 Else TextBox6.Text = 0
-            If cmdGrabar.Text = "&Grabar" Then
-                Dim codigo As Integer = sentMoneda.Insertar(0, UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text)
-                If codigo <> 0 AndAlso sentMoneda.Cotizar(codigo, EmpCodigo, CDec(TxtMoneda1.Text), CDec(TxtMoneda2.Text)) Then
-                    Mensaje("Registro guardado correctamente")
-                Else
-                    Mensaje("Registro no se guardado correctamente")
-                    Limpiar()
-                End If
-            End If
-            If cmdGrabar.Text = "&Grabar Mod." Then
-                If sentMoneda.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, CInt(TextBox4.Text), CInt(TextBox6.Text), TextBox5.Text) _
-                    AndAlso sentMoneda.Cotizar(CInt(Val(TextBox1.Text)), EmpCodigo, CDec(TxtMoneda1.Text), CDec(TxtMoneda2.Text)) Then
-                    Mensaje("Registro Modificado")
-                Else
-                    Mensaje("Registro No se Modifico")
-                End If
-            End If
-            Grabado()
-            Cotizacion(CLng(Val(TextBox1.Text)))
-        End If
+        Cotizable(True)
     End Sub
     Protected Overrides Sub Cancelar()
-        TextBox2.ReadOnly = False
-        TxtMoneda1.ReadOnly = True
-        TxtMoneda2.ReadOnly = True
+        Cotizable(False)
         MyBase.Cancelar()
     End Sub
+    Private Sub Cotizable(ByVal si As Boolean)
+        TxtMoneda1.ReadOnly = Not si
+        TxtMoneda2.ReadOnly = Not si
+    End Sub
+    ''' <summary>
+    ''' Besides code and description, the two rates must be numbers as the current culture writes
+    ''' them.
+    ''' </summary>
+    Protected Overrides Function Completo() As Boolean
+        Return MyBase.Completo() AndAlso Numero(TxtMoneda1, "La Cotización Compra debe ser un número") AndAlso Numero(TxtMoneda2, "La Cotización Venta debe ser un número")
+    End Function
+    Private Function Numero(ByVal caja As Control, ByVal aviso As String) As Boolean
+        If IsNumeric(caja.Text) Then Return True
+        Mensaje(aviso)
+        caja.Focus()
+        Return False
+    End Function
+    ''' <summary>
+    ''' PRIORIDAD (default currency) and DECIMALES (amounts with decimals) are stored as 1 or 0; the
+    ''' two rates are then recorded as the currency's rate of today.
+    ''' </summary>
+    Protected Overrides Function InsertarRegistro() As Boolean
+        Dim codigo As Integer = sentMoneda.Insertar(0, UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, If(Si.Checked, 1, 0), If(CheckBox1.Checked, 1, 0), TextBox5.Text)
+        Return codigo <> 0 AndAlso sentMoneda.Cotizar(codigo, EmpCodigo, CDec(TxtMoneda1.Text), CDec(TxtMoneda2.Text))
+    End Function
+    ''' <summary>As InsertarRegistro; the rate boxes then show what Moneda_Cotizacion reads.</summary>
+    Protected Overrides Function ModificarRegistro() As Boolean
+        ModificarRegistro = sentMoneda.Modificar(CInt(Val(TextBox1.Text)), UsuCodigo, EmpCodigo, TextBox2.Text, TextBox3.Text, If(Si.Checked, 1, 0), If(CheckBox1.Checked, 1, 0), TextBox5.Text) _
+            AndAlso sentMoneda.Cotizar(CInt(Val(TextBox1.Text)), EmpCodigo, CDec(TxtMoneda1.Text), CDec(TxtMoneda2.Text))
+        Cotizacion(CLng(Val(TextBox1.Text)))
+    End Function
     Protected Overrides Sub Eliminar()
         If Val(TextBox1.Text) <> 0 Then ConfirmarEliminar("Esta seguro de eliminar la Moneda " & TextBox3.Text & "?")
     End Sub

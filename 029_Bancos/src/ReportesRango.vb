@@ -49,4 +49,19 @@ Namespace Reportes
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
     End Class
 
+    ''' <summary>The deposit types (TipoCredito).</summary>
+    Public Class InfTipoCredito
+        Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
+    End Class
+
+    ''' <summary>The banks (Banco).</summary>
+    Public Class InfBanco
+        Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
+    End Class
+
+    ''' <summary>The systems (Sistemas).</summary>
+    Public Class InfSistemas
+        Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
+    End Class
+
 End Namespace
