@@ -312,10 +312,9 @@ Public Class Chequera
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@NumCuenta", If(Codigo_Busqueda, ""))
             cmd.Parameters.AddWithValue("@CodBanco", Codigo_Banco)
-            ' The reader is returned open on an open connection. The caller must close it, because
-            ' this method never closes the connection. A later call on the same instance replaces
-            ' cnn, cmd and dr.
-            dr = cmd.ExecuteReader
+            ' The reader is returned open; closing it, as the caller must, closes its connection.
+            ' A later call on the same instance replaces cnn, cmd and dr.
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
 
         Finally
