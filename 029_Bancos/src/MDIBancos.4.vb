@@ -95,5 +95,23 @@ Partial Public Class MDIBancos
 
     End Sub
 
+    ''' <summary>
+    ''' Abre ventana de Chequeras
+    ''' </summary>
+    Private Sub ChequeraToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChequeraToolStripMenuItem.Click
+        Dim chequera As New Chequera
+        ModuloCodigo = "Chequera"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(chequera)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", chequera.cmdAnterior, chequera.cmdPrimero, chequera.cmdSiguiente, chequera.cmdUltimo, chequera.cmdEliminar, chequera.cmdBuscar, chequera.cmdNuevo, chequera.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+
+        End If
+    End Sub
+
 
 End Class

@@ -34,6 +34,11 @@ Namespace Reportes
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
     End Class
 
+    ''' <summary>The chequebooks (Chequera).</summary>
+    Public Class InfChequera
+        Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass
+    End Class
+
     ''' <summary>The cheque types (TipoCheque).</summary>
     Public Class InfTipoCheque
         Inherits Global.CrystalDecisions.CrystalReports.Engine.ReportClass

@@ -9,4 +9,21 @@ Public Class VerInformes
         If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Shows informe, as the report on show (reporte), maximized in a new report window, with the
+    ''' data that datos computes from the report schema it is given: DsBalance.xsd beside the
+    ''' program, or one folder up when it runs from a "bin" folder (as InformeLibroBancos does).
+    ''' </summary>
+    Public Shared Sub Mostrar(ByVal informe As CrystalDecisions.CrystalReports.Engine.ReportDocument, ByVal datos As Func(Of String, DataSet))
+        Dim ruta As String = New Funcion.Sistema().AppPath(False)
+        If ruta.EndsWith("bin") Then ruta = ruta.Substring(0, ruta.Length - 4)
+        reporte = informe
+        reporte.SetDataSource(datos(ruta & "\DsBalance.xsd"))
+        Dim ventana As New VerInformes
+        ventana.MyCrystalReportViewer1.ReportSource = reporte
+        ventana.WindowState = FormWindowState.Maximized
+        ventana.Show()
+        ventana.TextBox1.Focus()
+    End Sub
+
 End Class
