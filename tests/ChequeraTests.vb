@@ -1,9 +1,10 @@
 Imports System.Windows.Forms
 Imports Xunit
 
-' Movimientos › Chequera, opened from the menu by admin in company 1, on the accounts CTA3701 and
-' CTA3702 of bank B37 and the cheque type D37: the chequebooks of both accounts saved, one
-' modified, the other deleted, an account left empty refused.
+' Movimientos › Chequera and › Formato de Cheque, opened from the menu by admin in company 1, on
+' the accounts CTA3701 and CTA3702 of bank B37 and the cheque types D37 and F37: the chequebooks
+' of both accounts saved, one modified, the other deleted, an account left empty refused; and the
+' layout set for a chequebook line is the one the cheque print reads.
 Public Class ChequeraTests
     Inherits CierraMensajes
     Implements IDisposable
@@ -15,7 +16,8 @@ Public Class ChequeraTests
         Assert.True(f.Insertar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (3700, 'B37', 'BANCO TREINTA Y SIETE', 1) " &
                                "INSERT INTO CUENTABANCARIA (NUMCUENTA, DESCRIPCION, CODBANCO, CODMONEDA, CODEMPRESA) VALUES ('CTA3701', 'CUENTA UNO', 3700, 1, 1) " &
                                "INSERT INTO CUENTABANCARIA (NUMCUENTA, DESCRIPCION, CODBANCO, CODMONEDA, CODEMPRESA) VALUES ('CTA3702', 'CUENTA DOS', 3700, 1, 1) " &
-                               "INSERT INTO TIPOCHEQUE (CODTIPOCHEQUE, NUMTIPOCHEQUE, DESTIPOCHEQUE, CODEMPRESA) VALUES (3700, 'D37', 'AL DIA', 1)"))
+                               "INSERT INTO TIPOCHEQUE (CODTIPOCHEQUE, NUMTIPOCHEQUE, DESTIPOCHEQUE, CODEMPRESA) VALUES (3700, 'D37', 'AL DIA', 1) " &
+                               "INSERT INTO TIPOCHEQUE (CODTIPOCHEQUE, NUMTIPOCHEQUE, DESTIPOCHEQUE, CODEMPRESA) VALUES (3701, 'F37', 'DIFERIDO', 1)"))
         Principal.EmpCodigo = 1
         Principal.UsuCodigo = 1
     End Sub
@@ -27,7 +29,7 @@ Public Class ChequeraTests
 
     Private Sub Limpiar()
         f.Insertar("DELETE FROM CHEQUERA WHERE CODBANCO = 3700 DELETE FROM CUENTABANCARIA WHERE CODBANCO = 3700 " &
-                   "DELETE FROM BANCO WHERE CODBANCO = 3700 DELETE FROM TIPOCHEQUE WHERE CODTIPOCHEQUE = 3700 " &
+                   "DELETE FROM BANCO WHERE CODBANCO = 3700 DELETE FROM TIPOCHEQUE WHERE CODTIPOCHEQUE IN (3700, 3701) " &
                    "DELETE FROM AUDITORIATABLAS WHERE TABLA = 'Chequera' AND NUMCODIGO LIKE ' Cuenta = CTA37%'")
     End Sub
 
@@ -90,6 +92,28 @@ Public Class ChequeraTests
             Assert.Equal("2001-2050 2010", Rango("CTA3702"))
             mdi.Close()
         End Using
+        Assert.Empty(Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub Formato_de_Cheque_graba_el_formato_que_lee_la_impresion_del_cheque()
+        Assert.True(f.Insertar("INSERT INTO CHEQUERA (NUMCUENTA, CODBANCO, CODTIPOCHEQUE, RANGO1, RANGO2, ULTIMONUMERO, NOMREPORT, CODUSUARIO, CODEMPRESA) VALUES ('CTA3701', 3700, 3700, 1, 50, 0, '', 1, 1) " &
+                               "INSERT INTO CHEQUERA (NUMCUENTA, CODBANCO, CODTIPOCHEQUE, RANGO1, RANGO2, ULTIMONUMERO, NOMREPORT, CODUSUARIO, CODEMPRESA) VALUES ('CTA3701', 3700, 3701, 101, 150, 100, '', 1, 1)"))
+        Using mdi As New MDIBancos
+            Dim ventana = Abrir(Of FormatoCheque)(mdi, "FormatoDeChequeToolStripMenuItem")
+            Escribir(ventana, "TextBox1", "B37")
+            Escribir(ventana, "TextBox2", "CTA3701")
+            Pulsar(ventana, "cmdModificar")
+            Dim diferido = Control(Of DataGridView)(ventana, "dgChequera").Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells("NUMTIPOCHEQUE").Value) = "F37")
+            Linea(ventana, diferido.Index, "NOMREPORT", "Generico")
+            Pulsar(ventana, "cmdGrabar")
+            Assert.Equal("Registro Modificado", Aviso(ventana))
+            mdi.Close()
+        End Using
+        ' debitos' query for the layout of the cheque of an account, bank and cheque type.
+        Dim formato = Function(tipo As Integer) f.Descripcion_Tabla("NOMREPORT", "CHEQUERA", "NUMCUENTA", "CTA3701", "1  and CODBANCO = 3700  and CODTIPOCHEQUE = " & tipo)
+        Assert.Equal("Generico", formato(3701))
+        Assert.Equal("", formato(3700))
         Assert.Empty(Mensajes)
     End Sub
 End Class

@@ -113,5 +113,27 @@ Partial Public Class MDIBancos
         End If
     End Sub
 
+    ''' <summary>
+    ''' Abre ventana de Formato de Cheque
+    ''' </summary>
+    Private Sub FormatoDeChequeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FormatoDeChequeToolStripMenuItem.Click
+        Dim formato As New FormatoCheque
+        ' The screen has no Nuevo nor Eliminar (a layout is only modified): new local buttons fill
+        ' their slots, as for the screens without buttons.
+        Dim btnEliminar As New Button
+        Dim btnNuevo As New Button
+        ModuloCodigo = "Formato de Cheque"
+
+        If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(formato)
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", formato.cmdAnterior, formato.cmdPrimero, formato.cmdSiguiente, formato.cmdUltimo, btnEliminar, formato.cmdBuscar, btnNuevo, formato.cmdModificar, EmpCodigo) Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+
+        End If
+    End Sub
+
 
 End Class
