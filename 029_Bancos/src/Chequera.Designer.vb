@@ -28,7 +28,6 @@ Partial Class Chequera
     Friend WithEvents RANGO2 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents ULTIMONUMERO As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents NOMREPORT As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents cmdReporte As System.Windows.Forms.Button
     'Requerido por el Diseñador de Windows Forms
     Private components As System.ComponentModel.IContainer
 
@@ -54,7 +53,6 @@ Partial Class Chequera
         Me.RANGO2 = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.ULTIMONUMERO = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.NOMREPORT = New System.Windows.Forms.DataGridViewTextBoxColumn
-        Me.cmdReporte = New System.Windows.Forms.Button
         CType(Me.dgChequera, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -206,15 +204,8 @@ Partial Class Chequera
         '
         'cmdReporte
         '
-        Me.cmdReporte.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdReporte.BackColor = System.Drawing.Color.Transparent
-        Me.cmdReporte.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdReporte.ForeColor = System.Drawing.Color.SteelBlue
         Me.cmdReporte.Location = New System.Drawing.Point(535, 136)
-        Me.cmdReporte.Name = "cmdReporte"
-        Me.cmdReporte.Size = New System.Drawing.Size(96, 23)
-        Me.cmdReporte.TabIndex = 10
-        Me.cmdReporte.Text = "Reporte"
+        Me.cmdReporte.Visible = True
         '
         'Chequera
         '
@@ -229,7 +220,6 @@ Partial Class Chequera
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.dgChequera)
-        Me.Controls.Add(Me.cmdReporte)
         Me.Name = "Chequera"
         Me.Text = "Chequera"
         CType(Me.dgChequera, System.ComponentModel.ISupportInitialize).EndInit()

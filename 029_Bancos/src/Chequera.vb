@@ -28,7 +28,6 @@ Public Class Chequera
         Label1.Text = "Banco*"
         Label2.Text = "Cuenta*"
         Label3.Text = "Tipo Comprobante"
-        cmdReporte.Text = "&Reporte"
         Tool.SetToolTip(cmdReporte, "Lista las chequeras")
     End Sub
     ''' <summary>The search of the company's chequebooks, by account and bank.</summary>
@@ -66,7 +65,6 @@ Public Class Chequera
         dgChequera.ReadOnly = Not si
         dgChequera.AllowUserToDeleteRows = si
         DESTIPOCHEQUE.ReadOnly = True
-        cmdReporte.Enabled = Not si
         If si Then LineaNueva()
     End Sub
     ' A line with nothing typed in it.
@@ -269,7 +267,7 @@ Public Class Chequera
     End Sub
 
     ''' <summary>Lists the company's chequebooks (InfChequera), with their account, bank and range.</summary>
-    Private Sub cmdReporte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
+    Protected Overrides Sub Informe()
         VerInformes.Mostrar(New Reportes.InfChequera, Function(esquema) New TalnoTec.Informes().InfChequera(esquema, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion))
     End Sub
 
