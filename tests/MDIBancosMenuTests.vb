@@ -2,9 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ' MDIBancos' menu under Xvfb, as the signed-in user works it: an entry joined to its screen opens
-' it (Archivos › Tablas › Tipo de Cuenta), and not for a user without the right to its module;
-' Bancos › Cambiar de Empresa closes the open screens and asks the sign-in again, here for company
-' 88 (branch and user 2801, who has no module rights), whose session and labels follow.
+' it (Archivos › Tablas › Tipo de Cuenta), and no entry opens its screen for a user without the
+' right to its module; Bancos › Cambiar de Empresa closes the open screens and asks the sign-in
+' again, here for company 88 (branch and user 2801, who has no module rights), whose session and
+' labels follow.
 Public Class MDIBancosMenuTests
     Inherits CierraMensajes
     Implements IDisposable
@@ -49,12 +50,19 @@ Public Class MDIBancosMenuTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub Un_usuario_sin_derecho_al_modulo_no_entra()
+    <Theory>
+    <InlineData("TipoDeCuentaToolStripMenuItem")>
+    <InlineData("BancoToolStripMenuItem")>
+    <InlineData("TipoDeCréditoToolStripMenuItem")>
+    <InlineData("ChequeraToolStripMenuItem")>
+    <InlineData("FormatoDeChequeToolStripMenuItem")>
+    <InlineData("ConfiguraciónDelSistemaToolStripMenuItem")>
+    <InlineData("DepósitosToolStripMenuItem")>
+    Public Sub Un_usuario_sin_derecho_al_modulo_no_entra(ByVal entrada As String)
         Principal.UsuCodigo = 2801
         Using ventana As New MDIBancos
             ventana.Show()
-            ElegirEnElMenu(ventana, "TipoDeCuentaToolStripMenuItem")
+            ElegirEnElMenu(ventana, entrada)
             Assert.Equal({"Acceso Denegado"}, Mensajes)
             Assert.Empty(ventana.MdiChildren)
             ventana.Close()
