@@ -50,6 +50,15 @@ Friend Module Ventanas
         Protegido(Control(Of Control)(ventana, nombre), "OnKeyPress", New KeyPressEventArgs(letra))
     End Sub
 
+    ' Types texto key by key as the keyboard does (WM_CHAR): each key goes through the box's
+    ' KeyPress handlers, and the box takes those they do not swallow.
+    Sub Teclear(ByVal ventana As Control, ByVal nombre As String, ByVal texto As String)
+        Dim caja = Control(Of Control)(ventana, nombre)
+        For Each letra In texto
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(caja, New Object() {Message.Create(caja.Handle, &H102, New IntPtr(AscW(letra)), IntPtr.Zero)})
+        Next
+    End Sub
+
     ' The last message of the form's pop-up (its Mensaje).
     Function Aviso(ByVal ventana As Control) As String
         Return Control(Of WinPopup.WinPopup)(ventana, "WinPopup1").WinPopupMensaje

@@ -185,11 +185,13 @@ Public Class debitosTests
             Assert.Equal("2", f.CONTADOR("CODAFECTADA", "ORDENPAGOCHEQUE", "CODDEBITO = " & cod))
             Assert.Equal(2, Lineas(ventana).Rows.Count)
 
+            ' The payee typed key by key, through the box's own KeyPress handler.
             Pulsar(ventana, "cmdModificar")
-            Escribir(ventana, "TextBox12", "OTRO BENEFICIARIO", "TextBox17")
+            Caja(ventana, "TextBox12").Text = ""
+            Teclear(ventana, "TextBox12", "JOSÉ PEÑA & CÍA. 123")
             Pulsar(ventana, "cmdGrabar")
             Assert.Equal("Registro Modificado", Aviso(ventana))
-            Assert.Equal("OTRO BENEFICIARIO", f.ExecuteScalar("SELECT NOMBREBENE FROM DEBITOS WHERE CODDEBITO = " & cod))
+            Assert.Equal("JOSÉ PEÑA & CÍA. 123", f.ExecuteScalar("SELECT NOMBREBENE FROM DEBITOS WHERE CODDEBITO = " & cod))
             ' The lines are saved again as the grid holds them: both.
             Assert.Equal("2", f.CONTADOR("CODAFECTADA", "ORDENPAGOCHEQUE", "CODDEBITO = " & cod))
 

@@ -33,9 +33,11 @@ Public Module Principal
     Public TAMANO2 As Single = 8
     Public TAMANO3 As Single = 8
     Public TAMANO4 As Single = 8
-    ' The keys the code boxes let through (any other is swallowed): digits and the signs of codes,
-    ' amounts and rates, Backspace, Enter (moves on) and "*" (opens the search).
-    Public StringCadena As String = "0123456789.,-" & vbBack & vbCr & "*"
+    ' The keys the text boxes let through (any other is swallowed): letters, accented letters and
+    ' ñ, digits, space and the punctuation of names, codes and amounts, Backspace, Enter (moves
+    ' on) and "*" (opens the search). Not the single quote: the screens build their SQL from
+    ' what these boxes hold.
+    Public StringCadena As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZÁÉÍÓÚÜÑabcdefghijklmnopqrstuvwxyzáéíóúüñ0123456789 .,-/&()" & vbBack & vbCr & "*"
     Public CANDECIMALESIMPORTE As Integer = 2
     Public CANDECIMALESCANTIDAD As Integer = 2
     ' Dates as the Fecha boxes take them: the third character is the separator.
