@@ -81,6 +81,7 @@ Public Class debitosTests
             "DELETE FROM COMPRAS WHERE CODEMPRESA = 81 " & _
             "DELETE FROM ORDENPAGO WHERE CODEMPRESA = 81 " & _
             "DELETE FROM PAGORETENFACTURA WHERE CODCOMPRA BETWEEN 2101 AND 2103 " & _
+            "DELETE FROM FACTURAPAGAR WHERE CODEMPRESA = 81 " & _
             "DELETE FROM DETPC WHERE CODEMPRESA = 81 " & _
             "DELETE FROM MOVIASIENTOMOVI WHERE CODEMPRESA = 81 " & _
             "DELETE FROM CHEQUEEMITIDO WHERE CODEMPRESA = 81"))
@@ -200,6 +201,28 @@ Public Class debitosTests
             Assert.Equal("Registro Eliminado", Aviso(ventana))
             Assert.Equal("0", f.CONTADOR("CODDEBITO", "DEBITOS", "CODEMPRESA = 81"))
             Assert.Equal("0", f.CONTADOR("CODAFECTADA", "ORDENPAGOCHEQUE", "CODEMPRESA = 81"))
+            Assert.Empty(Mensajes)
+        Finally
+            ventana.Close()
+            Limpiar()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OP_carga_las_ordenes_del_proveedor_elegido_en_su_busqueda()
+        Sembrar()
+        ' What orders 2101 and 2102 have due by the cheque's date; 2103 falls due later.
+        Assert.True(f.Insertar("INSERT INTO FACTURAPAGAR (CODCOMPRA, CODEMPRESA, FECHAVCTO, SALDOCUOTA) VALUES (2101, 81, '10/12/2026', 1500000) " & _
+            "INSERT INTO FACTURAPAGAR (CODCOMPRA, CODEMPRESA, FECHAVCTO, SALDOCUOTA) VALUES (2102, 81, '15/12/2026', 250000) " & _
+            "INSERT INTO FACTURAPAGAR (CODCOMPRA, CODEMPRESA, FECHAVCTO, SALDOCUOTA) VALUES (2103, 81, '20/01/2027', 300000)"))
+        Dim ventana As New debitos
+        Try
+            ventana.Show()
+            Cabecera(ventana)
+            Assert.Equal(1, Respondiendo(Of BuscarProducto)(Elegir("P2101"), Sub() Tecla(ventana, "TextBox17", "*"c)))
+            Pulsar(ventana, "cmdCargarOrdenes")
+            Assert.Equal({"2101", "2102"}, Lineas(ventana).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("NRORDEN"))))
+            Assert.Equal("1750000.00", CType(Caja(ventana, "TxtMoneda1"), TxtMoneda.TxtMoneda).TxtMonedaBase)
             Assert.Empty(Mensajes)
         Finally
             ventana.Close()

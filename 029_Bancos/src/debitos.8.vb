@@ -110,7 +110,9 @@ Partial Public Class debitos
     End Sub
 
     Private Sub cmdCargarOrdenes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCargarOrdenes.Click        
-        ' Orders are loaded only while editing and when TextBox12.Tag holds a non-zero value.
+        ' Orders are loaded only while editing and for a chosen supplier: the key that its search
+        ' and its check keep in TextBox17.Tag, which cargarOrdenes reads from TextBox12.Tag.
+        TextBox12.Tag = TextBox17.Tag
         If cmdGrabar.Enabled And Val(TextBox12.Tag) <> 0 Then
             Call cargarOrdenes()
         End If
