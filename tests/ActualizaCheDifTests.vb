@@ -3,7 +3,8 @@ Imports Xunit
 
 ' The post-dated cheques due in a range (026_SentActualizaCheDif), as ActualizaCheDif's Procesar
 ' asks for them, on an account of its own (bank 1351); and the screen (Utilidades › Actualización
-' Cheques Diferidos) that sets them back to not debited, on company 79 (bank 3001).
+' Cheques Diferidos) that lists them (Mostrar) and sets them back to not debited (Procesar), on
+' company 79 (banks 3001 and 3002).
 Public Class ActualizaCheDifTests
     Inherits CierraMensajes
 
@@ -48,8 +49,10 @@ Public Class ActualizaCheDifTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Procesar_deja_sin_debitar_los_diferidos_de_la_cuenta_que_vencen_en_el_rango()
+    ' Runs prueba on the screen, open on company 79: banks 3001 and 3002, each with an account;
+    ' cheques 3001 and 3002 of account 3001-01 fall due in January, 3003 in March, and 3004 of
+    ' 3002-01 in January. The company is cleared afterwards.
+    Private Sub EnLaPantalla(ByVal prueba As Action(Of ActualizaCheDif))
         Dim borrar = "DELETE FROM DEBITOS WHERE CODEMPRESA = 79 DELETE FROM TIPOCHEQUE WHERE CODEMPRESA = 79 DELETE FROM TIPODEBITO WHERE CODEMPRESA = 79 " &
                      "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 79 DELETE FROM BANCO WHERE CODEMPRESA = 79"
         Assert.True(f.Insertar(borrar))
@@ -57,30 +60,60 @@ Public Class ActualizaCheDifTests
         Principal.UsuCodigo = 1
         Dim ventana As New ActualizaCheDif
         Try
-            Assert.True(f.Insertar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (3001, 'B3001', 'BANCO 3001', 79) " &
+            Assert.True(f.Insertar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (3001, '3001', 'BANCO 3001', 79) " &
+                "INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (3002, '3002', 'BANCO 3002', 79) " &
                 "INSERT INTO CUENTABANCARIA (NUMCUENTA, DESCRIPCION, CODBANCO, CODMONEDA, CODEMPRESA) VALUES ('3001-01', 'CUENTA 3001', 3001, 1, 79) " &
+                "INSERT INTO CUENTABANCARIA (NUMCUENTA, DESCRIPCION, CODBANCO, CODMONEDA, CODEMPRESA) VALUES ('3002-01', 'CUENTA 3002', 3002, 1, 79) " &
                 "INSERT INTO TIPODEBITO (CODTIPODEBITO, NUMTIPODEBITO, DESTIPODEBITO, IMPRIMECHEQUE, CODEMPRESA) VALUES (3001, 'CH', 'CHEQUE', 1, 79) " &
                 "INSERT INTO TIPOCHEQUE (CODTIPOCHEQUE, NUMTIPOCHEQUE, DESTIPOCHEQUE, CODEMPRESA) VALUES (3001, 'DIF', 'DIFERIDO', 79)"))
-            ' 3001 and 3002 fall due in January, 3003 in March.
-            For Each c In {"3001 10/01/2027", "3002 31/01/2027", "3003 10/03/2027"}.Select(Function(s) s.Split(" "c))
+            For Each c In {"3001 10/01/2027 3001", "3002 31/01/2027 3001", "3003 10/03/2027 3001", "3004 15/01/2027 3002"}.Select(Function(s) s.Split(" "c))
                 Assert.True(f.Insertar("INSERT INTO DEBITOS (CODDEBITO, CODEMPRESA, CODBANCO, NUMCUENTA, NUMBOLETA, FECHA, FECHAVENCIMIENTO, IMPORTE, COTIZACION1, NOMBREBENE, " &
-                    "CODTIPODEBITO, CODTIPOCHEQUE, DEBITADO, ANULADO) VALUES (" & c(0) & ", 79, 3001, '3001-01', " & c(0) & ", '15/12/2026', '" & c(1) & "', 1000, 1, 'PROVEEDOR', 3001, 3001, 1, 0)"))
+                    "CODTIPODEBITO, CODTIPOCHEQUE, DEBITADO, ANULADO) VALUES (" & c(0) & ", 79, " & c(2) & ", '" & c(2) & "-01', " & c(0) & ", '15/12/2026', '" & c(1) & "', 1000, 1, 'PROVEEDOR', 3001, 3001, 1, 0)"))
             Next
             ventana.Show()
-            Escribir(ventana, "TextBox1", "B3001")
-            Assert.Equal("BANCO 3001", Control(Of Label)(ventana, "Label18").Text)
-            Escribir(ventana, "TextBox2", "3001-01")
-            Assert.Equal("CUENTA 3001", Control(Of Label)(ventana, "Label30").Text)
-            Escribir(ventana, "Fecha1", "01/01/2027")
-            Escribir(ventana, "Fecha2", "31/01/2027")
-            Pulsar(ventana, "CmdProcesa")
-            Assert.Equal("El Proceso se realizo con Exito", Aviso(ventana))
-            Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM DEBITOS WHERE CODEMPRESA = 79 AND DEBITADO = 1 AND CODDEBITO IN (3001, 3002)"))
-            Assert.Equal("1", f.ExecuteScalar("SELECT DEBITADO FROM DEBITOS WHERE CODDEBITO = 3003"))
+            prueba(ventana)
             Assert.Empty(Mensajes)
         Finally
             ventana.Close()
             Assert.True(f.Insertar(borrar))
         End Try
+    End Sub
+
+    ' The bank, the account and January as due dates, typed.
+    Private Sub Enero(ByVal ventana As ActualizaCheDif, ByVal banco As String, ByVal cuenta As String)
+        Escribir(ventana, "TextBox1", banco)
+        Escribir(ventana, "TextBox2", cuenta)
+        Escribir(ventana, "Fecha1", "01/01/2027")
+        Escribir(ventana, "Fecha2", "31/01/2027")
+    End Sub
+
+    Private Function Debitados() As String
+        Return f.ExecuteScalar("SELECT COUNT(*) FROM DEBITOS WHERE CODEMPRESA = 79 AND DEBITADO = 1")
+    End Function
+
+    <Fact>
+    Public Sub Procesar_deja_sin_debitar_los_diferidos_de_la_cuenta_que_vencen_en_el_rango()
+        EnLaPantalla(Sub(ventana)
+                         Enero(ventana, "3001", "3001-01")
+                         Assert.Equal("BANCO 3001", Control(Of Label)(ventana, "Label18").Text)
+                         Assert.Equal("CUENTA 3001", Control(Of Label)(ventana, "Label30").Text)
+                         Pulsar(ventana, "CmdProcesa")
+                         Assert.Equal("El Proceso se realizo con Exito", Aviso(ventana))
+                         Assert.Equal("0", f.ExecuteScalar("SELECT COUNT(*) FROM DEBITOS WHERE CODEMPRESA = 79 AND DEBITADO = 1 AND CODDEBITO IN (3001, 3002)"))
+                         ' 3003 (March) and 3004 (the other bank's) stay debited.
+                         Assert.Equal("2", Debitados())
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Mostrar_lista_los_diferidos_que_Procesar_actualizaria()
+        EnLaPantalla(Sub(ventana)
+                         ' Shown as MDIBancos shows it to admin, who has the module's report right.
+                         Assert.True(f.Otorgarpermisos_reportes("ActualizaCheDif", "BANCOS", 1, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", Control(Of Button)(ventana, "cmdActualiza"), 79))
+                         Enero(ventana, "3001", "3001-01")
+                         Pulsar(ventana, "cmdActualiza")
+                         Assert.Equal({"3001", "3002"}, Filas(Informe()).Select(Function(r) CStr(r("Campo1"))).OrderBy(Function(n) n))
+                         Assert.Equal("4", Debitados())
+                     End Sub)
     End Sub
 End Class

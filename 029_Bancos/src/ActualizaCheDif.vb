@@ -559,8 +559,20 @@ Public Class ActualizaCheDif
         ' Esta ultima condicion es para el Setup instalador de VS, no mas
         Printer += "\DsBalance.xsd"
 
-        Dim rpt As New VerInformes
-
+        ' The screen's condition is Procesar's: the cheques that Actualiza selects for the bank
+        ' (999, every bank), the account and the due-date range. 0 is no debit's code.
+        condiciones = " AND D.CODDEBITO IN (0"
+        For Each cheque As DataRow In SentActualizaCheDif.Actualiza(If(TextBox1.Tag = 0, TextBox1.Text, TextBox1.Tag), TextBox2.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, UsuCodigo, EmpCodigo).Tables("Table").Rows
+            condiciones &= ", " & cheque("CODDEBITO")
+        Next
+        condiciones &= ")"
+        reporte = New Reportes.InfObliPendientes
+        reporte.SetDataSource(ObjReportes.InfObliPendientes(Printer, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, TextBox1.Text, TextBox2.Text, Label30.Text, _
+            Fecha1.FechaCadena, Fecha2.FechaCadena, condiciones, moneda_informe, "", "", "1", CANDECIMALESIMPORTE))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
     End Sub
 
     ''' <summary>
