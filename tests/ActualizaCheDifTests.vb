@@ -116,4 +116,18 @@ Public Class ActualizaCheDifTests
                          Assert.Equal("4", Debitados())
                      End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Con_999_despues_de_Limpiar_se_procesan_todos_los_bancos()
+        EnLaPantalla(Sub(ventana)
+                         Escribir(ventana, "TextBox1", "3001")
+                         Pulsar(ventana, "cmdLimpiar")
+                         Enero(ventana, "999", "")
+                         Pulsar(ventana, "CmdProcesa")
+                         Assert.Equal("El Proceso se realizo con Exito", Aviso(ventana))
+                         ' Only 3003, due in March, stays debited.
+                         Assert.Equal("1", Debitados())
+                         Assert.Equal("1", f.ExecuteScalar("SELECT DEBITADO FROM DEBITOS WHERE CODDEBITO = 3003"))
+                     End Sub)
+    End Sub
 End Class

@@ -225,12 +225,13 @@ Public Class ActualizaCheDif
     End Sub
 
     ''' <summary>
-    ''' Resetting Campo_clave_tablas keeps an earlier lookup result from being reused. Hasta
-    ''' defaults to today.
+    ''' Resetting Campo_clave_tablas and the bank key in TextBox1.Tag keeps an earlier lookup
+    ''' result from being reused (999, all banks, is not looked up). Hasta defaults to today.
     ''' </summary>
     Public Sub Limpiar()
 
         TextBox1.Text = "" 'Banco
+        TextBox1.Tag = 0
         TextBox2.Text = "" 'Nro. de Cuenta
         Fecha1.ResetText()
         Fecha2.ResetText()
