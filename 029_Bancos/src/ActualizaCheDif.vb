@@ -225,12 +225,13 @@ Public Class ActualizaCheDif
     End Sub
 
     ''' <summary>
-    ''' Resetting Campo_clave_tablas keeps an earlier lookup result from being reused. Hasta
-    ''' defaults to today.
+    ''' Resetting Campo_clave_tablas and the bank key in TextBox1.Tag keeps an earlier lookup
+    ''' result from being reused (999, all banks, is not looked up). Hasta defaults to today.
     ''' </summary>
     Public Sub Limpiar()
 
         TextBox1.Text = "" 'Banco
+        TextBox1.Tag = 0
         TextBox2.Text = "" 'Nro. de Cuenta
         Fecha1.ResetText()
         Fecha2.ResetText()
@@ -559,8 +560,20 @@ Public Class ActualizaCheDif
         ' Esta ultima condicion es para el Setup instalador de VS, no mas
         Printer += "\DsBalance.xsd"
 
-        Dim rpt As New VerInformes
-
+        ' The screen's condition is Procesar's: the cheques that Actualiza selects for the bank
+        ' (999, every bank), the account and the due-date range. 0 is no debit's code.
+        condiciones = " AND D.CODDEBITO IN (0"
+        For Each cheque As DataRow In SentActualizaCheDif.Actualiza(If(TextBox1.Tag = 0, TextBox1.Text, TextBox1.Tag), TextBox2.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, UsuCodigo, EmpCodigo).Tables("Table").Rows
+            condiciones &= ", " & cheque("CODDEBITO")
+        Next
+        condiciones &= ")"
+        reporte = New Reportes.InfObliPendientes
+        reporte.SetDataSource(ObjReportes.InfObliPendientes(Printer, EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, TextBox1.Text, TextBox2.Text, Label30.Text, _
+            Fecha1.FechaCadena, Fecha2.FechaCadena, condiciones, moneda_informe, "", "", "1", CANDECIMALESIMPORTE))
+        frm.MyCrystalReportViewer1.ReportSource = reporte
+        frm.WindowState = FormWindowState.Maximized
+        frm.Show()
+        frm.TextBox1.Focus()
     End Sub
 
     ''' <summary>
