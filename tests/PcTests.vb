@@ -4,7 +4,7 @@ Imports System.Xml
 Imports Xunit
 
 ' A form's settings in ElriVo.xml beside the program: read on opening, written back on closing;
-' Configuración PC's printers are those of the print system.
+' Configuración PC's printers are those of the print system, and its key takes an IP address.
 Public Class PcTests
     Private ReadOnly archivo As String = Path.Combine(Path.GetDirectoryName(GetType(Pc).Assembly.Location), "ElriVo.xml")
 
@@ -29,6 +29,10 @@ Public Class PcTests
             ventana.Show()
             ' Its printer list is the print system's: CUPS's PDF printer.
             Assert.Contains("PDF", CType(ventana.Controls.Find("ComboBox1", True)(0), ComboBox).Items.Cast(Of String)())
+            ' The workstation's key is typed as the sign-in gives it: its IP address, dots included.
+            Pulsar(ventana, "cmdNuevo")
+            Teclear(ventana, "TextBox1", "10.0.26.9")
+            Assert.Equal("10.0.26.9", Caja(ventana, "TextBox1").Text)
             ventana.WindowState = FormWindowState.Normal
             ventana.Close()
             Assert.Equal("0", Valor("Pc"))

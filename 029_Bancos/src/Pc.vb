@@ -610,8 +610,9 @@ Public Class Pc
         Dim KeyAscii As Short = Asc(e.KeyChar)
 
         Dim filtro As Object
-        ' Letters, accented vowels, digits, "/&#@", backspace, Enter and space.
-        filtro = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789" & vbBack & Chr(13) & " "
+        ' Letters, accented vowels, digits, "/&#@", the dots of an IP address (the key that the
+        ' sign-in gives the workstation), backspace, Enter and space.
+        filtro = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789." & vbBack & Chr(13) & " "
 
         If InStr(filtro, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
