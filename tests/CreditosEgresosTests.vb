@@ -51,6 +51,7 @@ Public Class CreditosEgresosTests
             "DELETE FROM CREDITOSCHEQUE WHERE CODBANCO = 2302 " & _
             "DELETE FROM DEPOSITORECIBIDO WHERE CODEMPRESA = 83 " & _
             "DELETE FROM CREDITOS WHERE CODEMPRESA = 83 " & _
+            "DELETE FROM EGRESO WHERE CODEMPRESA = 83 " & _
             "DELETE FROM MONEDA WHERE CODMONEDA = 2301 " & _
             "DELETE FROM BANCO WHERE CODEMPRESA = 83 " & _
             "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 83 " & _
@@ -176,12 +177,6 @@ Public Class CreditosEgresosTests
         Escribir("TxtMoneda5", "1")
     End Sub
 
-    ' As the cash module does once the deposit's egreso is out of the box: CREDITOS.CODEGRESO,
-    ' by which this screen lists its deposits. This program does not write it.
-    Private Sub Egreso(ByVal numero As String)
-        Assert.True(f.Insertar("UPDATE CREDITOS SET CODEGRESO = " & numero & " WHERE CODEMPRESA = 83 AND NUMDEPOSITO = " & numero))
-    End Sub
-
     <Fact>
     Public Sub Deposito_con_cheque_y_billetes_se_graba_se_recorre_se_modifica_y_se_borra()
         Sembrar()
@@ -213,13 +208,19 @@ Public Class CreditosEgresosTests
             Assert.Equal("500000.00 150000.00 C2301 2301-01", Valor("SELECT CAST(IMPORTE AS VARCHAR) + ' ' + CAST(EFECTIVO AS VARCHAR) + ' ' + NUMCEDULA + ' ' + NUMCUENTA FROM CREDITOS WHERE CODCREDITO = " & codigo))
             Assert.Equal("CH2301", Valor("SELECT NUMCHEQUE FROM CREDITOSCHEQUE WHERE CODBANCO = 2302 AND CODCREDITO = " & codigo))
             Assert.Equal("150000.00", Valor("SELECT CAST(SUM(DD.IMPORTE * DD.CANTIDAD) AS VARCHAR) FROM DESGLOSEBILLETEDET DD, DESGLOSEBILLETE D WHERE DD.CODDESGLOSE = D.CODDESGLOSE AND D.CODCREDITO = " & codigo))
+            ' Its cash egreso: the cheques and the cash, of the company's type, no cash box given.
+            Dim egreso = "SELECT CAST(E.IMPORTE AS VARCHAR) + ' ' + CAST(E.CODTIPOEGRESO AS VARCHAR) + ' ' + ISNULL(CAST(E.NUMCAJA AS VARCHAR), '-') FROM EGRESO E, CREDITOS C WHERE E.CODEGRESO = C.CODEGRESO AND C.CODCREDITO = " & codigo
+            Assert.Equal("650000.00 2301 -", Valor(egreso))
 
-            ' Browsed, once it is a deposit of the cash box's egreso, on the screen opened again: with
-            ' its cheque and its notes, which only show while it is not being changed.
-            Egreso("2301")
+            ' Browsed and found on the screen opened again: with its cheque and its notes, which
+            ' only show while it is not being changed.
             ventana.Close()
             AbrirDelMenu()
-            Pulsar("cmdUltimo")
+            Pulsar("cmdPrimero")
+            Assert.Equal("2301", C("TextBox3").Text)
+            Dim listadas As New List(Of String)
+            Assert.Equal(1, Respondiendo(Of BuscadoresGrilla)(Elegir("2301", listadas), Sub() Pulsar("cmdBuscar")))
+            Assert.Equal({"2301"}, listadas)
             Assert.Equal("2301", C("TextBox3").Text)
             Assert.Equal("BANCO 2301", C("Label14").Text)
             Assert.Equal("500.000,", C("TxtMoneda2").Text)
@@ -243,6 +244,7 @@ Public Class CreditosEgresosTests
             Pulsar("cmdGrabar")
             Assert.Equal("Registro Modificado", Popup())
             Assert.Equal("SEGUNDA CUENTA 200000.00", Valor("SELECT DETALLE + ' ' + CAST(EFECTIVO AS VARCHAR) FROM CREDITOS WHERE CODCREDITO = " & codigo))
+            Assert.Equal("700000.00 2301 -", Valor(egreso))
             Assert.Equal("1", f.CONTADOR("CODDESGLOSE", "DESGLOSEBILLETE", "CODCREDITO = " & codigo))
             Assert.Equal("2301 2", Valor("SELECT CAST(DD.CODBILLETE AS VARCHAR) + ' ' + CAST(DD.CANTIDAD AS VARCHAR) FROM DESGLOSEBILLETEDET DD, DESGLOSEBILLETE D WHERE DD.CODDESGLOSE = D.CODDESGLOSE AND D.CODCREDITO = " & codigo))
             Assert.Equal("1", f.CONTADOR("CODCREDITO", "CREDITOSCHEQUE", "CODCREDITO = " & codigo))
@@ -285,7 +287,7 @@ Public Class CreditosEgresosTests
     End Sub
 
     ' A deposit saved by CreditosEgresos.Grabar (through SentCreditos.Insertar), with a cheque and
-    ' notes, of the given cash box.
+    ' notes, of the given cash box, and its cash egreso.
     Private Function Depositar(ByVal numero As String, ByVal caja As String) As String
         Dim cheques As New DataTable("CHEQUES")
         cheques.Columns.Add("CODBANCO")
@@ -296,8 +298,7 @@ Public Class CreditosEgresosTests
             billetes.Columns.Add(columna)
         Next
         billetes.Rows.Add("1", "0", "2301", "2301", "CIEN MIL", "100.000", "1", "100.000")
-        Assert.True(New SentCreditos.SentCreditos().Insertar("2301-01", "", 2301, 2301, 2301, CLng(numero), "16/12/2026", caja, "500000", "100000", "1", "1", 1, 83, "DEPOSITO " & numero, 1, cheques, billetes))
-        Egreso(numero)
+        Assert.True(New SentCreditos.SentCreditos().Insertar("2301-01", "", 2301, 2301, 2301, CLng(numero), "16/12/2026", caja, "500000", "100000", "1", "1", 1, 83, "DEPOSITO " & numero, 1, cheques, billetes, caja, "COBRADOR", False, ""))
         Return Valor("SELECT CODCREDITO FROM CREDITOS WHERE CODEMPRESA = 83 AND NUMDEPOSITO = " & numero)
     End Function
 

@@ -28,6 +28,7 @@ Public Class SentCreditosTests
             "DELETE FROM DESGLOSEBILLETE WHERE CODCREDITO IN (SELECT CODCREDITO FROM CREDITOS WHERE CODBANCO = 1311) " & _
             "DELETE FROM CREDITOSCHEQUE WHERE CODBANCO = 1311 " & _
             "DELETE FROM CREDITOS WHERE CODBANCO = 1311 " & _
+            "DELETE FROM EGRESO WHERE CODEGRESO = 1311 " & _
             "DELETE FROM BANCO WHERE CODBANCO = 1311 " & _
             "DELETE FROM CUENTABANCARIA WHERE CODBANCO = 1311 " & _
             "DELETE FROM TIPOCREDITO WHERE CODTIPOCREDITO = 1311 " & _
@@ -141,12 +142,14 @@ Public Class SentCreditosTests
             Assert.True(Depositar(8003, "500", "50000", Cheques("CH1311"), Billetes({1311L, "50.000", 1L, "50.000"})))
             Assert.True(Depositar(8004, "0", "70000", Cheques(), Billetes()))
             Dim cod = Codigo(8003)
-            Assert.True(f.Insertar("UPDATE CREDITOS SET CODEGRESO = 1311 WHERE CODCREDITO = " & cod))
+            Assert.True(f.Insertar("UPDATE CREDITOS SET CODEGRESO = 1311 WHERE CODCREDITO = " & cod & " INSERT INTO EGRESO (CODEGRESO, IMPORTE) VALUES (1311, 0)"))
             Dim egresos = creditos.DsRecorrerCodigoGeneraEgreso(1).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("CODCREDITO"))).ToList()
             Assert.Contains(cod, egresos)
             Assert.DoesNotContain(Codigo(8004), egresos)
 
-            Assert.True(creditos.ModificarDeposito(CLng(cod), "", "1311-01", 1, 1311, 1311, 8003, "18/12/2026", "", "500", "60000", "1", "1", 1, 1, "DE LA COBRANZA", 1))
+            Assert.True(creditos.ModificarDeposito(CLng(cod), "", "1311-01", 1, 1311, 1311, 8003, "18/12/2026", "", "500", "60000", "1", "1", 1, 1, "DE LA COBRANZA", 1, 1311, False))
+            ' Its cash egreso takes the deposit's new date and amount.
+            Assert.Equal("18/12/2026 60500.00", f.ExecuteScalar("SELECT CONVERT(VARCHAR(10), FECHA, 103) + ' ' + CAST(IMPORTE AS VARCHAR) FROM EGRESO WHERE CODEGRESO = 1311"))
             Dim fila = creditos.DsRecorrerDescripcion(cod, 1).Tables(0).Rows(0)
             Assert.Equal("18/12/2026", fila("FECHA"))
             Assert.Equal("DE LA COBRANZA", fila("DETALLE"))

@@ -1,9 +1,9 @@
 -- Bancos.sql: the database of the Bancos program, in T-SQL as SQL Server takes it.
 --
--- A CREATE TABLE for every table that the SQL of the program touches (104 tables, in alphabetical
+-- A CREATE TABLE for every table that the SQL of the program touches (105 tables, in alphabetical
 -- order), then the few rows a first start needs: company 1 with its main branch, the user
 -- admin/admin with every permission on the Bancos modules of the menu, the system BANCOS,
--- the currencies, the exchange rate and the accounting period.
+-- the currencies, the exchange rate, the accounting period and the deposits' egreso type.
 --
 -- The SQL Server stand-in (stubs/SqlServer) runs this file once, when it creates a new
 -- database; it splits the file into batches on the lines that hold only GO.
@@ -582,6 +582,24 @@ CREATE TABLE DETPC (
     RANGO1         NUMERIC(18,0) NULL,
     RANGO2         NUMERIC(18,0) NULL,
     ULTIMO         NUMERIC(18,0) NULL
+)
+GO
+
+-- The cash module's egreso (money out of a cash box), only as the deposits write it: the
+-- deposit's cash egreso, whose number CREDITOS.CODEGRESO keeps (SentCreditos).
+CREATE TABLE EGRESO (
+    CODEGRESO     NUMERIC(18,0) NOT NULL,
+    CODEMPRESA    NUMERIC(18,0) NULL,
+    CODMONEDA     NUMERIC(18,0) NULL,
+    CODSUCURSAL   NUMERIC(18,0) NULL,
+    CODTIPOEGRESO NUMERIC(18,0) NULL,
+    CODUSUARIO    NUMERIC(18,0) NULL,
+    DETALLE       VARCHAR(250)  NULL,
+    FECGRA        DATETIME      NULL,
+    FECHA         DATETIME      NULL,
+    IMPORTE       NUMERIC(18,2) NULL,
+    NUMCAJA       NUMERIC(18,0) NULL,
+    CONSTRAINT PK_EGRESO PRIMARY KEY (CODEGRESO)
 )
 GO
 
@@ -1543,4 +1561,10 @@ GO
 -- Accounting period of company 1.
 INSERT INTO CONPARAMETRO (CODEMPRESA, INICIO, FIN, CUENTARESULTADO, NOMCONTADOR, RUCCONTADOR, FORMULARIONRO, NROORDEN2)
 VALUES (1, '20260101', '20261231', 0, 'CONTADOR', '1000000-0', '1', '1')
+GO
+
+-- The egreso type that every deposit's cash egreso takes (CreditosEgresos refuses a deposit
+-- without it, and no screen of this program makes egreso types).
+INSERT INTO TIPOEGRESO (CODEMPRESA, CODTIPOEGRESO, DESTIPOEGRESO)
+VALUES (1, 1, 'DEPOSITO DE RECAUDACIONES')
 GO

@@ -96,7 +96,7 @@ Partial Public Class CreditosEgresos
                                         TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, _
                                         TxtMoneda4.TxtMonedaBase, TxtMoneda5.TxtMonedaBase, _
                                         UsuCodigo, EmpCodigo, TextBox10.Text, _
-                                        SucCodigo, dtCheque, dtBilletes) Then
+                                        SucCodigo, dtCheque, dtBilletes, lblNumeroCaja.Text, lblDescobrador.Text, genera, saldo) Then
 
                 Mensaje("Registro guardado correctamente", WinPopup1)
             Else
@@ -118,7 +118,7 @@ Partial Public Class CreditosEgresos
                                            TextBox4.Text, TextBox7.Text, _
                                            TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, _
                                            TxtMoneda4.TxtMonedaBase, TxtMoneda5.TxtMonedaBase, UsuCodigo, _
-                                           EmpCodigo, TextBox10.Text, SucCodigo) Then
+                                           EmpCodigo, TextBox10.Text, SucCodigo, ID_Transaccion, genera) Then
                     Mensaje("Registro Modificado", WinPopup1)
 
                 Else
@@ -147,7 +147,8 @@ Partial Public Class CreditosEgresos
                                            TextBox4.Text, TextBox7.Text, _
                                            TxtMoneda2.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, _
                                            TxtMoneda4.TxtMonedaBase, TxtMoneda5.TxtMonedaBase, UsuCodigo, _
-                                           EmpCodigo, TextBox10.Text, SucCodigo, dtCheque, dtBilletes) Then
+                                           EmpCodigo, TextBox10.Text, SucCodigo, dtCheque, dtBilletes, ID_Transaccion, genera, _
+                                           mensajeEgreso, numCaja, codTipoEgreso) Then
                     Mensaje("Registro Modificado", WinPopup1)
 
                 Else

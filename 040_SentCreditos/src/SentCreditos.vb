@@ -28,7 +28,15 @@ Public Class SentCreditos
 
     Private dtBilletes As New DataTable("BILLETES")
 
-    Public Function Insertar(ByVal numcuenta As String, ByVal FechaVenta As String, ByVal CodMoneda As Long, ByVal CodBanco As Long, ByVal CodTipoCredito As Long, ByVal numdeposito As Long, ByVal FECHA As String, ByVal numcedula As String, ByVal Importe As String, ByVal efectivo As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codusuario As Integer, ByVal codempresa As Integer, ByVal detalle As String, ByVal codsucursal As Long, ByVal dtDetalle As DataTable, ByVal dtBilletes As DataTable) As Boolean
+    ' The date and amount (cheques and cash) of a deposit's cash egreso, as the deposit now holds them.
+    Private Const FechaEImporteDelEgreso As String = " FECHA = C.FECHA, IMPORTE = C.IMPORTE + C.EFECTIVO FROM CREDITOS C WHERE EGRESO.CODEGRESO = @CODEGRESO AND C.CODCREDITO = @CODCREDITO"
+
+    ''' <summary>
+    ''' Saves a deposit with its cheques and banknotes. Given the cash box (numerocaja), it also
+    ''' records the deposit's cash egreso (EGRESO, type 'DEPOSITO DE RECAUDACIONES') and keeps its
+    ''' number in CREDITOS.CODEGRESO, in the same transaction.
+    ''' </summary>
+    Public Function Insertar(ByVal numcuenta As String, ByVal FechaVenta As String, ByVal CodMoneda As Long, ByVal CodBanco As Long, ByVal CodTipoCredito As Long, ByVal numdeposito As Long, ByVal FECHA As String, ByVal numcedula As String, ByVal Importe As String, ByVal efectivo As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codusuario As Integer, ByVal codempresa As Integer, ByVal detalle As String, ByVal codsucursal As Long, ByVal dtDetalle As DataTable, ByVal dtBilletes As DataTable, Optional ByVal numerocaja As String = Nothing, Optional ByVal descobrador As String = Nothing, Optional ByVal genera As Boolean = False, Optional ByVal saldo As String = "") As Boolean
         Dim codcredito As Long
         Dim i As Integer
         cnn = New SqlConnection
@@ -76,6 +84,26 @@ Public Class SentCreditos
 
             Comando.CommandText = sql
             Comando.ExecuteNonQuery()
+
+            'EGRESO DE LA CAJA POR EL DEPOSITO
+            If Not numerocaja Is Nothing Then
+                Dim textoEgreso As String = "EGRESO GENERADO DEL DEPOSITO NRO. " & numdeposito & " DE LA CAJA " & numerocaja & " POR EL CAJERO " & descobrador
+                If saldo <> "" Then textoEgreso = textoEgreso & " " & saldo
+                Comando.Parameters.AddWithValue("@CODCREDITO", codcredito)
+                Comando.Parameters.AddWithValue("@CODEMPRESA", codempresa)
+                Comando.Parameters.AddWithValue("@CODSUCURSAL", codsucursal)
+                Comando.Parameters.AddWithValue("@CODUSUARIO", codusuario)
+                Comando.Parameters.AddWithValue("@NUMEROCAJA", numerocaja)
+                Comando.Parameters.AddWithValue("@DESTIPOEGRESO", "DEPOSITO DE RECAUDACIONES")
+                Comando.Parameters.AddWithValue("@TEXTOEGRESO", textoEgreso)
+                Comando.CommandText = "DECLARE @CODEGRESO NUMERIC(18) SET @CODEGRESO = (SELECT ISNULL(MAX(CODEGRESO),0) + 1 FROM EGRESO) " & _
+                    " INSERT INTO EGRESO (CODEGRESO, CODEMPRESA, CODSUCURSAL, CODTIPOEGRESO, NUMCAJA, FECHA, CODMONEDA, IMPORTE, DETALLE, CODUSUARIO, FECGRA) " & _
+                    " SELECT @CODEGRESO, @CODEMPRESA, @CODSUCURSAL, (SELECT MAX(CODTIPOEGRESO) FROM TIPOEGRESO WHERE DESTIPOEGRESO = @DESTIPOEGRESO AND CODEMPRESA = @CODEMPRESA), " & _
+                    " (SELECT MAX(NUMCAJA) FROM CAJA WHERE NUMEROCAJA = @NUMEROCAJA AND CODEMPRESA = @CODEMPRESA), FECHA, CODMONEDA, IMPORTE + EFECTIVO, @TEXTOEGRESO, @CODUSUARIO, GETDATE() " & _
+                    " FROM CREDITOS WHERE CODCREDITO = @CODCREDITO " & _
+                    " UPDATE CREDITOS SET CODEGRESO = @CODEGRESO WHERE CODCREDITO = @CODCREDITO"
+                Comando.ExecuteNonQuery()
+            End If
 
             'GUARDA CHEQUES QUE FORMAN PARTE DEL CREDITO
             For i = 0 To dtDetalle.Rows.Count - 1
@@ -188,7 +216,11 @@ Public Class SentCreditos
             conexion.Cerrar(cnn)
         End Try
     End Function
-    Public Function Modificar(ByVal CodCredito As Long, ByVal FechaVenta As String, ByVal numcuenta As String, ByVal codmoneda As Long, ByVal codbanco As Long, ByVal codtipocredito As Long, ByVal numdeposito As Long, ByVal fecha As String, ByVal numcedula As String, ByVal importe As String, ByVal efectivo As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codusuario As Long, ByVal codempresa As Long, ByVal detalle As String, ByVal codsucursal As Long, ByVal dtDetalle As DataTable, ByVal dtBilletes As DataTable) As Boolean
+    ''' <summary>
+    ''' Modifies a deposit, its cheques and banknotes. Given its cash egreso (ID_Transaccion), it
+    ''' also updates that egreso's text, cash box, type, date and amount, in the same transaction.
+    ''' </summary>
+    Public Function Modificar(ByVal CodCredito As Long, ByVal FechaVenta As String, ByVal numcuenta As String, ByVal codmoneda As Long, ByVal codbanco As Long, ByVal codtipocredito As Long, ByVal numdeposito As Long, ByVal fecha As String, ByVal numcedula As String, ByVal importe As String, ByVal efectivo As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codusuario As Long, ByVal codempresa As Long, ByVal detalle As String, ByVal codsucursal As Long, ByVal dtDetalle As DataTable, ByVal dtBilletes As DataTable, Optional ByVal ID_Transaccion As Int64 = 0, Optional ByVal genera As Boolean = False, Optional ByVal mensajeEgreso As String = "", Optional ByVal numCaja As String = "", Optional ByVal codTipoEgreso As String = "") As Boolean
         cnn = New SqlConnection
         Dim conexion As New ABD
         cnn = conexion.Abrir
@@ -232,6 +264,17 @@ Public Class SentCreditos
             sql = sql & " DELETE FROM CREDITOSCHEQUE WHERE CODCREDITO = " & CodCredito & " "
             Comando.CommandText = sql
             Comando.ExecuteNonQuery()
+
+            'EGRESO DE LA CAJA POR EL DEPOSITO
+            If ID_Transaccion <> 0 Then
+                Comando.Parameters.AddWithValue("@CODCREDITO", CodCredito)
+                Comando.Parameters.AddWithValue("@CODEGRESO", ID_Transaccion)
+                Comando.Parameters.AddWithValue("@TEXTOEGRESO", If(mensajeEgreso, ""))
+                Comando.Parameters.AddWithValue("@NUMCAJA", If(String.IsNullOrEmpty(numCaja), DBNull.Value, CObj(numCaja)))
+                Comando.Parameters.AddWithValue("@CODTIPOEGRESO", If(String.IsNullOrEmpty(codTipoEgreso), DBNull.Value, CObj(codTipoEgreso)))
+                Comando.CommandText = "UPDATE EGRESO SET DETALLE = @TEXTOEGRESO, NUMCAJA = @NUMCAJA, CODTIPOEGRESO = @CODTIPOEGRESO," & FechaEImporteDelEgreso
+                Comando.ExecuteNonQuery()
+            End If
 
             'GUARDA CHEQUES QUE FORMAN PARTE DEL CREDITO
             For i = 0 To dtDetalle.Rows.Count - 1
@@ -314,10 +357,11 @@ Public Class SentCreditos
     End Function
     ''' <summary>
     ''' Modificar for a deposit that is part of a collection (DEPOSITORECIBIDO): only the CREDITOS
-    ''' row changes; its cheques (CREDITOSCHEQUE) and banknote breakdown (DESGLOSEBILLETE*) stay as
-    ''' the collection left them. One audit row, in the same transaction.
+    ''' row changes, and the date and amount of its cash egreso ID_Transaccion; its cheques
+    ''' (CREDITOSCHEQUE) and banknote breakdown (DESGLOSEBILLETE*) stay as the collection left them.
+    ''' One audit row, in the same transaction.
     ''' </summary>
-    Public Function ModificarDeposito(ByVal CodCredito As Long, ByVal FechaVenta As String, ByVal numcuenta As String, ByVal codmoneda As Long, ByVal codbanco As Long, ByVal codtipocredito As Long, ByVal numdeposito As Long, ByVal fecha As String, ByVal numcedula As String, ByVal importe As String, ByVal efectivo As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codusuario As Long, ByVal codempresa As Long, ByVal detalle As String, ByVal codsucursal As Long) As Boolean
+    Public Function ModificarDeposito(ByVal CodCredito As Long, ByVal FechaVenta As String, ByVal numcuenta As String, ByVal codmoneda As Long, ByVal codbanco As Long, ByVal codtipocredito As Long, ByVal numdeposito As Long, ByVal fecha As String, ByVal numcedula As String, ByVal importe As String, ByVal efectivo As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codusuario As Long, ByVal codempresa As Long, ByVal detalle As String, ByVal codsucursal As Long, ByVal ID_Transaccion As Int64, ByVal genera As Boolean) As Boolean
         cnn = New SqlConnection
         Dim conexion As New ABD
         cnn = conexion.Abrir
@@ -358,6 +402,8 @@ Public Class SentCreditos
                 sql = sql & "FECHAVENTA = NULL "
             End If
             sql = sql & "WHERE CODCREDITO = @CODCREDITO AND CODEMPRESA = @CODEMPRESA"
+            Comando.Parameters.AddWithValue("@CODEGRESO", ID_Transaccion)
+            sql = sql & " UPDATE EGRESO SET" & FechaEImporteDelEgreso
 
             Comando.CommandText = sql
             Comando.ExecuteNonQuery()
