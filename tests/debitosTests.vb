@@ -208,6 +208,26 @@ Public Class debitosTests
         End Try
     End Sub
 
+    ' Typed the es-PY way, "." separates the thousands.
+    <Fact>
+    Public Sub Un_importe_tecleado_con_punto_de_miles_se_graba_entero()
+        Sembrar()
+        Dim ventana As New debitos
+        Try
+            ventana.Show()
+            Cabecera(ventana)
+            Escribir(ventana, "TxtMoneda1", "300.000", "TextBox12")
+            Pulsar(ventana, "cmdGrabar")
+            Assert.Equal("Registro guardado correctamente", Aviso(ventana))
+            Assert.Equal(300000D, CDec(f.ExecuteScalar("SELECT IMPORTE FROM DEBITOS WHERE CODDEBITO = " & Codigo("501"))))
+            Pulsar(ventana, "cmdPrimero")
+            Assert.Equal("300.000,00", Caja(ventana, "TxtMoneda1").Text)
+        Finally
+            ventana.Close()
+            Limpiar()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub OP_carga_las_ordenes_del_proveedor_elegido_en_su_busqueda()
         Sembrar()

@@ -4,7 +4,8 @@
 '    decimals as TxtMonedaDecimales says. With no decimals the text still ends in the decimal
 '    separator ("1.500,"): TalnoTec's cheque reports (Informes.17/18) drop that last character
 '    before printing the figure. The value may come from SQL ("1500.0000"), from the current
-'    culture ("1500,5", a bound column) or be a number or the box's own formatted text.
+'    culture ("1500,5", a bound column; "300.000", typed) or be a number or the box's own
+'    formatted text.
 '  - TxtMonedaBase: the same amount in the form the data classes put into SQL: no thousands
 '    separator, "." for decimals ("1500" or "1500.50"; "0" for an empty box). It follows every
 '    change of Text (Ajustes.3 reads it right after setting Text).
@@ -112,9 +113,11 @@ Public Class TxtMoneda
         Dim formato As NumberFormatInfo = CultureInfo.CurrentCulture.NumberFormat
         Dim estilo As NumberStyles = NumberStyles.Number
         ' Without the culture's decimal separator, a single "." is SQL's decimal point
-        ' ("1500.0000"), not a thousands separator.
+        ' ("1500.00", "7300.0000": the database gives 2 or 4 decimals, or none), unless three
+        ' digits follow it: then it separates the thousands, as typed in es-PY ("300.000").
+        Dim punto As Integer = texto.IndexOf(".")
         If texto.IndexOf(formato.NumberDecimalSeparator) < 0 AndAlso formato.NumberGroupSeparator = "." _
-            AndAlso texto.IndexOf(".") >= 0 AndAlso texto.IndexOf(".") = texto.LastIndexOf(".") Then
+            AndAlso punto >= 0 AndAlso punto = texto.LastIndexOf(".") AndAlso texto.Length - punto - 1 <> 3 Then
             Return Decimal.TryParse(texto, estilo, CultureInfo.InvariantCulture, importe)
         End If
         Return Decimal.TryParse(texto, estilo, formato, importe)
