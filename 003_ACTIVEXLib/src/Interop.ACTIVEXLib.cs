@@ -214,7 +214,26 @@ namespace ACTIVEXLib
         [System.Diagnostics.DebuggerStepThrough()]
         public void Dispose()
         {
-            this.Finalize();
+            System.Threading.Monitor.Enter(this);
+            try
+            {
+                if ((m_ConnectionPoint != null))
+                {
+                    int tmpCount = m_aEventSinkHelpers.Count;
+                    for (int index = 0; (index < tmpCount); index = (index + 1))
+                    {
+                        _IawsdcEvents_SinkHelper tmp_SinkHelper = ((_IawsdcEvents_SinkHelper)(m_aEventSinkHelpers[index]));
+                        m_ConnectionPoint.Unadvise(tmp_SinkHelper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(this);
+            }
             System.GC.SuppressFinalize(this);
         }
     }
