@@ -60,6 +60,21 @@ Public Class CierreCajaTests
         End Try
     End Sub
 
+    ' Company 2's closings carry over its own undeclared balance, as company 1's do.
+    <Fact>
+    Public Sub Cierre_de_otra_empresa_arrastra_su_saldo_no_declarado()
+        Limpiar()
+        Try
+            Assert.True(cierre.RealizarCierre(1371, 1, 1, 2, "15/12/2026", Saldos({"1", "1", "1", "1.500.000"}, {"2", "7.300", "7.300", "250,50"})))
+            Assert.True(cierre.RealizarCierre(1371, 1, 1, 2, "16/12/2026", Saldos({"1", "1", "1", "2.000.000"})))
+            Assert.Equal(250.5D, Saldo("16/12/2026", 2, "SALDOINICIAL"))
+            Assert.Equal(0D, Saldo("16/12/2026", 2, "SALDOCIERRE"))
+            Assert.Empty(Mensajes)
+        Finally
+            Limpiar()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Cierre_con_un_saldo_que_no_es_numero_no_queda()
         Limpiar()

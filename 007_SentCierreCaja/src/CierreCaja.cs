@@ -89,8 +89,8 @@ namespace SentCierreCaja
 				sql = "";
 				// Carry-over: currencies with a nonzero closing balance in the previous closing
 				// that were not declared now get a row with that balance as opening and 0 as
-				// closing. The company is fixed at 1 here rather than codEmpresa.
-				sql = "SELECT CS.CODMONEDA, CS.COTIZACION1, CS.COTIZACION2, CS.SALDOCIERRE " + " AS SALDOINICIAL " + "FROM CAJACIERRE C, CAJASALDO CS " + "WHERE(C.NUMCIERRE = CS.NUMCIERRE) " + "AND C.CODEMPRESA = 1 AND C.NUMCIERRE = ((SELECT MAX(NUMCIERRE) FROM CAJACIERRE) - 1) " + "AND CS.CODMONEDA NOT IN(SELECT CODMONEDA FROM CAJASALDO WHERE NUMCIERRE = C.NUMCIERRE + 1) " + "AND CS.SALDOCIERRE <> 0 ";
+				// closing. The company is codEmpresa.
+				sql = "SELECT CS.CODMONEDA, CS.COTIZACION1, CS.COTIZACION2, CS.SALDOCIERRE " + " AS SALDOINICIAL " + "FROM CAJACIERRE C, CAJASALDO CS " + "WHERE(C.NUMCIERRE = CS.NUMCIERRE) " + "AND C.CODEMPRESA = " + codEmpresa + " AND C.NUMCIERRE = ((SELECT MAX(NUMCIERRE) FROM CAJACIERRE) - 1) " + "AND CS.CODMONEDA NOT IN(SELECT CODMONEDA FROM CAJASALDO WHERE NUMCIERRE = C.NUMCIERRE + 1) " + "AND CS.SALDOCIERRE <> 0 ";
 				cmd.CommandText = sql;
 				// The reader is on the same connection as cmd, so it must be closed before the
 				// batched inserts run.
@@ -119,6 +119,7 @@ namespace SentCierreCaja
 				catch (Exception ex)
 				{
 					Interaction.MsgBox(ex.ToString());
+					throw;
 				}
 				finally
 				{
@@ -148,6 +149,10 @@ namespace SentCierreCaja
 				}
 				Interaction.MsgBox(ex.Message);
 				functionReturnValue = false;
+			}
+			finally
+			{
+				ser.Cerrar(ref cnn);
 			}
 
 			return functionReturnValue;
@@ -301,8 +306,8 @@ namespace SentCierreCaja
 			return functionReturnValue;
 		}
 		/// <summary>
-		/// The reader is returned still open on its connection, and the caller must close both. On
-		/// error it returns null.
+		/// The reader is returned still open on its connection; closing the reader also closes the
+		/// connection. On error it returns null.
 		/// </summary>
 		public System.Data.SqlClient.SqlDataReader RecorrerCotizacion(int codigo_empresa)
 		{
@@ -320,13 +325,14 @@ namespace SentCierreCaja
 				cnn = ser.Abrir();
 				cmd.Connection = cnn;
 				cmd.CommandText = sql;
-				dr = cmd.ExecuteReader();
+				dr = cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection);
 				functionReturnValue = dr;
 				return functionReturnValue;
 			}
 			catch (Exception ex)
 			{
 				Interaction.MsgBox(ex.ToString());
+				ser.Cerrar(ref cnn);
 			}
 			finally
 			{
