@@ -88,7 +88,7 @@ namespace Microsoft.Office.Interop.Excel {
             try  {
                 // The count is read before removal. The loop breaks right after RemoveAt, so the
                 // old bound is never used to index the shorter list.
-                int aSize = m_aEventSinkHelpers.Count;
+                int aSize = null == m_aEventSinkHelpers ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < aSize; i++) {
                     OLEObjectEvents_SinkHelper aSinkHelper = (OLEObjectEvents_SinkHelper) m_aEventSinkHelpers[i];  
                     // Matching uses delegate equality and stops at the first match. If no sink
@@ -142,7 +142,7 @@ namespace Microsoft.Office.Interop.Excel {
         public void  remove_GotFocus(OLEObjectEvents_GotFocusEventHandler handler) {
             Monitor.Enter(this);
             try  {
-                int aSize = m_aEventSinkHelpers.Count;
+                int aSize = null == m_aEventSinkHelpers ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < aSize; i++) {
                     OLEObjectEvents_SinkHelper aSinkHelper = (OLEObjectEvents_SinkHelper) m_aEventSinkHelpers[i];  
                     // A sink created for LostFocus has a null GotFocus delegate, so it never
