@@ -65,7 +65,7 @@ namespace Microsoft.Office.Interop.Excel
             System.Threading.Monitor.Enter(this);
             try
             {
-                int iMax = m_aEventSinkHelpers.Count;
+                int iMax = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
                 for (int i = 0; i < iMax; i++)
                 {
@@ -133,7 +133,7 @@ namespace Microsoft.Office.Interop.Excel
             System.Threading.Monitor.Enter(this);
             try
             {
-                int iMax = m_aEventSinkHelpers.Count;
+                int iMax = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
                 for (int i = 0; i < iMax; i++)
                 {
