@@ -108,9 +108,9 @@ namespace OSE
             try
             {
                 int tmp;
-                // This reads m_aEventSinkHelpers without checking for null. It is null before the
-                // first add and again after the last sink is removed.
-                tmp = m_aEventSinkHelpers.Count;
+                // m_aEventSinkHelpers is null before the first add and again after the last sink is
+                // removed; then there is nothing to remove.
+                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int tmp0;
                 tmp0 = 0;
                 // With an empty list the loop is skipped, so removing a handler that was never
@@ -278,7 +278,7 @@ namespace OSE
             try
             {
                 int tmp;
-                tmp = m_aEventSinkHelpers.Count;
+                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int tmp0;
                 tmp0 = 0;
                 if ((0 < tmp))
@@ -352,7 +352,7 @@ namespace OSE
             try
             {
                 int tmp;
-                tmp = m_aEventSinkHelpers.Count;
+                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int tmp0;
                 tmp0 = 0;
                 if ((0 < tmp))
@@ -495,7 +495,7 @@ namespace OSE
             try
             {
                 int tmp;
-                tmp = m_aEventSinkHelpers.Count;
+                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int tmp0;
                 tmp0 = 0;
                 if ((0 < tmp))
@@ -564,7 +564,7 @@ namespace OSE
             try
             {
                 int tmp;
-                tmp = m_aEventSinkHelpers.Count;
+                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int tmp0;
                 tmp0 = 0;
                 if ((0 < tmp))
@@ -706,7 +706,7 @@ namespace OSE
             try
             {
                 int tmp;
-                tmp = m_aEventSinkHelpers.Count;
+                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int tmp0;
                 tmp0 = 0;
                 if ((0 < tmp))
@@ -775,7 +775,7 @@ namespace OSE
             try
             {
                 int tmp;
-                tmp = m_aEventSinkHelpers.Count;
+                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 int tmp0;
                 tmp0 = 0;
                 if ((0 < tmp))
