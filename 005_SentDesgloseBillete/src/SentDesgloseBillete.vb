@@ -173,7 +173,7 @@ Public Class SentDesgloseBillete
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@codigo", Codigo_Busqueda)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
@@ -198,7 +198,7 @@ Public Class SentDesgloseBillete
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@codigo", Codigo_Busqueda)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try

@@ -337,7 +337,7 @@ Partial Public Class Informes
               Codigo_De_Empresa & "  "
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try

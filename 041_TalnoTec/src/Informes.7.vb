@@ -128,7 +128,7 @@ Partial Public Class Informes
                           "  Order by Cuenta "
 
         cmd = New SqlCommand(str1, cnn)
-        dar = cmd.ExecuteReader()
+        dar = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         Return dar
     End Function
     ''' <summary>
