@@ -1650,6 +1650,8 @@ Public Class Funcion
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
 
