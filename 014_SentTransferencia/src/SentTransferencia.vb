@@ -735,7 +735,7 @@ Public Class SentTransferencia
         " MAX(OP.IMPORTE) " & _
         " - ISNULL((SELECT SUM(IMPORTEPAGO) FROM ORDENPAGOCHEQUE WHERE NROORDEN = OP.NROORDEN),0) AS IMPORTE " & _
         " FROM ORDENPAGO OP " & _
-        " WHERE OP.CODEMPRESA =  1 " & _
+        " WHERE OP.CODEMPRESA = " & codEmpresa & " " & _
         " AND OP.CODPROVEEDOR  = " & codProveedor & _
         " AND OP.CODMONEDA = " & codMoneda & " " & _
         "  AND OP.CODCOMPRA IS NULL " & _
