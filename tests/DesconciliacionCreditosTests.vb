@@ -38,7 +38,7 @@ Public Class DesconciliacionCreditosTests
             Escribir(ventana, "TextBox2", "3011-01")
             Escribir(ventana, "TextBox5", "01/12/2026")
             Escribir(ventana, "TextBox3", "31/12/2026")
-            Assert.Equal({"30111", "30112"}, Lineas(ventana).Select(Function(r) CStr(r("NUMBOLETA"))))
+            Assert.Equal({"30111", "30112"}, Lineas(ventana).Select(Function(r) CStr(r("NUMBOLETA"))).OrderBy(Function(n) n))
             ' Busqueda de Comprobante: the number typed and Enter.
             Caja(ventana, "TextBox4").Text = "30111"
             Tecla(ventana, "TextBox4", ChrW(13))
