@@ -1,7 +1,7 @@
 Imports Xunit
 
 ' The geography listings of TalnoTec.Informes (countries, departments, cities, zones), the
-' filtered versions of Informes.vb and the plain ones of Informes.10.vb, over two chains of company
+' filtered versions of Informes.vb and the plain ones of Informes.TablasGenerales.vb, over two chains of company
 ' 95: PARAGUAY > CENTRAL > LUQUE > ZONA NORTE and ARGENTINA > BUENOS AIRES > LA PLATA > ZONA SUR.
 Public Class InformesGeografiaTests
     Inherits InformesPrueba

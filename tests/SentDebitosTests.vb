@@ -44,7 +44,7 @@ Public Class SentDebitosTests
             "DELETE FROM PAGORETENFACTURA WHERE CODCOMPRA = 1301"))
     End Sub
 
-    ' The payment-order lines as debitos.3.vb's MakeDataset fills them: the amounts as the boxes
+    ' The payment-order lines as debitos.Registro.vb's MakeDataset fills them: the amounts as the boxes
     ' show them.
     Private Shared Function Ordenes(ByVal ParamArray importes() As String) As DataTable
         Dim dt As New DataTable("detOrdenPago")
@@ -57,7 +57,7 @@ Public Class SentDebitosTests
         Return dt
     End Function
 
-    ' debitos.3.vb's Grabar: a cheque of the account 1301-01 in guaraníes, printed (IMPRIMECHEQUE 1).
+    ' debitos.Registro.vb's Grabar: a cheque of the account 1301-01 in guaraníes, printed (IMPRIMECHEQUE 1).
     Private Function Cheque(ByVal numero As String, ByVal importe As String, ByVal vence As String, ByVal detalle As DataTable) As Boolean
         Return debitos.Insertar(1301, "1301-01", numero, 1301, "15/12/2026", importe, "1234567", "JUAN", "PEREZ", "", "", "PROVEEDOR UNO", _
                                 "1", "1", 1, 1, 1301, vence, 1, detalle, "1", 1, 1)
