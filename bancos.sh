@@ -6,7 +6,7 @@ cd "$(dirname "$0")"
 export LANG=es_PY.UTF-8 MONO_IOMAP=all
 bash stubs/SqlServer/iniciar.sh 1433 bancos > /dev/null || exit 1
 bash impresora.sh || exit 1
-programa=029_Bancos/src/bin/Debug/Bancos.exe
+programa=Bancos/src/bin/Debug/Bancos.exe
 if [ -n "${DISPLAY:-}" ]; then
     exec mono "$programa"
 fi

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Xunit
 
-' The post-dated cheques due in a range (026_SentActualizaCheDif), as ActualizaCheDif's Procesar
+' The post-dated cheques due in a range (SentActualizaCheDif), as ActualizaCheDif's Procesar
 ' asks for them, on an account of its own (bank 1351); and the screen (Utilidades › Actualización
 ' Cheques Diferidos) that lists them (Mostrar) and sets them back to not debited (Procesar), on
 ' company 79 (banks 3001 and 3002).

@@ -4,7 +4,7 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' The program's data helpers through the SQL Server stand-in, on the schema and first rows of
-' 029_Bancos/src/Bancos.sql.
+' Bancos/src/Bancos.sql.
 Public Class BaseDeDatosTests
     Private ReadOnly f As New Funcion.Funcion
 

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Closing a cash desk (007_SentCierreCaja, which nothing in the program calls yet) for a date, with
+' Closing a cash desk (SentCierreCaja, which nothing in the program calls yet) for a date, with
 ' its balances per currency as es-PY text, and the checks whether a closing exists; cash desk 1371.
 Public Class CierreCajaTests
     Inherits CierraMensajes

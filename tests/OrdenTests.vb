@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-' Imported bank statements (011_SentOTFennobex.Orden) as PlanillaOrdenTrabajoExcel2 calls them,
+' Imported bank statements (SentOTFennobex.Orden) as PlanillaOrdenTrabajoExcel2 calls them,
 ' read from a sheet that the test writes through the Excel stand-in, on an account of their own
 ' (bank 1361).
 Public Class OrdenTests

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' One cheque reconciled and unreconciled at a time (038_SentConciCheque), as ConciCheque and
+' One cheque reconciled and unreconciled at a time (SentConciCheque), as ConciCheque and
 ' DesConciCheque call it, on an account of its own (bank 1331).
 Public Class SentConciChequeTests
     Inherits CierraMensajes

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' One deposit reconciled and unreconciled at a time (030_SentConciCreditos), as ConciCreditos and
+' One deposit reconciled and unreconciled at a time (SentConciCreditos), as ConciCreditos and
 ' DesConciCreditos call it, with the amounts as their boxes show them, on an account of its own
 ' (bank 1341).
 Public Class SentConciCreditosTests

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Deposits (040_SentCreditos) as CreditosEgresos, Creditos, ConciliacionCreditos and
+' Deposits (SentCreditos) as CreditosEgresos, Creditos, ConciliacionCreditos and
 ' DesconciliacionCreditos call them, on a bank, account, received cheque and banknotes of their
 ' own (codes 1311).
 Public Class SentCreditosTests

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Cheques (036_SentDebitos) as the cheque form (debitos) and ConciliacionAutomatica call them, on
+' Cheques (SentDebitos) as the cheque form (debitos) and ConciliacionAutomatica call them, on
 ' a bank, account, cheque book and payment order of their own (codes 1301).
 Public Class SentDebitosTests
     Inherits CierraMensajes

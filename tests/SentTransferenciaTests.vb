@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Transfers and a cheque's life (014_SentTransferencia) as Transferencias and CambioUbiCheque call
+' Transfers and a cheque's life (SentTransferencia) as Transferencias and CambioUbiCheque call
 ' them, between two accounts of their own (banks 1321 and 1322).
 Public Class SentTransferenciaTests
     Inherits CierraMensajes

@@ -113,7 +113,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Function
     End Class
 
-    ' A report class compiled with its layout (032_Cheques): it names the embedded .rpt.
+    ' A report class compiled with its layout (Cheques): it names the embedded .rpt.
     Public Class ReportClass
         Inherits ReportDocument
 
@@ -180,7 +180,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Property
     End Class
 
-    ' The bands of a report, top to bottom; 032_Cheques' layouts read five of them by position.
+    ' The bands of a report, top to bottom; Cheques' layouts read five of them by position.
     Public Class ReportDefinition
         Private lista As New Sections()
 

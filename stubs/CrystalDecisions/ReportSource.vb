@@ -1,5 +1,5 @@
 ' Stand-in for Crystal Reports' CrystalDecisions.ReportSource (not served by any registry here):
-' the interface that 032_Cheques' Cached* report wrappers implement.
+' the interface that Cheques' Cached* report wrappers implement.
 
 Namespace CrystalDecisions.ReportSource
 

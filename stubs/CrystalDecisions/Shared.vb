@@ -11,7 +11,7 @@ Namespace CrystalDecisions.[Shared]
         Public rightMargin As Integer
     End Structure
 
-    ' Named by the report wrappers of 032_Cheques only in their toolbox-bitmap attribute.
+    ' Named by the report wrappers of Cheques only in their toolbox-bitmap attribute.
     Public Class ExportOptions
     End Class
 

@@ -1,4 +1,4 @@
-' Stand-in for Excel, the host program that 029_Bancos drives through
+' Stand-in for Excel, the host program that Bancos drives through
 ' CreateObject("Excel.Application") (PlanillaServicioFennobex, ExportarDatosPlanilla) and through
 ' the Microsoft.Office.Interop.Excel types that ExportarDatosPlanilla declares. There is no Excel
 ' here (and no COM under Mono): Microsoft.VisualBasic's CreateObject finds the class below by its

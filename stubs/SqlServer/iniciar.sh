@@ -1,6 +1,6 @@
 #!/bin/bash
 # Starts what the program needs when it is not running: the local PostgreSQL (Debian's cluster,
-# with the role bancos), the database NAME (created and loaded with 029_Bancos/src/Bancos.sql
+# with the role bancos), the database NAME (created and loaded with Bancos/src/Bancos.sql
 # through the stand-in when new) and the SQL Server stand-in on 127.0.0.1:PORT.
 #   iniciar.sh PORT NAME [nueva]   prints the stand-in's PID when this call started it;
 #                                  with "nueva" the database is dropped and made anew first
@@ -24,7 +24,7 @@ if [ -z "$(psql -h 127.0.0.1 -U bancos -d postgres -tAc "SELECT 1 FROM pg_databa
     createdb -h 127.0.0.1 -U bancos "$base"
 fi
 exe="$aqui/bin/Debug/SqlServer.exe"
-mono "$exe" --base "$base" --cargar "$raiz/029_Bancos/src/Bancos.sql" >&2
+mono "$exe" --base "$base" --cargar "$raiz/Bancos/src/Bancos.sql" >&2
 if ! (exec 3<>"/dev/tcp/127.0.0.1/$puerto") 2>/dev/null; then
     nohup mono "$exe" --puerto "$puerto" --base "$base" > "/tmp/sqlserver-$puerto.log" 2>&1 &
     echo $!

@@ -1,5 +1,5 @@
 ' Stand-in for the in-house ledger-account box TextConta.TxtConta (its library is not in the tree).
-' Written from its callers (029_Bancos CuentaBancaria, TipoDebito, Debitos.2), with only the
+' Written from its callers (Bancos CuentaBancaria, TipoDebito, debitos.Pantalla), with only the
 ' members they use. The account is typed as digits; Mask gives the digits of each level: "#" is
 ' a digit, "&" (shown as ".") or any other character separates two levels, so with
 ' "#&##&##&##&###" the account 10101001 shows as "1.01.01.001". Cuenta is the account as the

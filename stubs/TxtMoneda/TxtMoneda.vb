@@ -1,5 +1,5 @@
 ' Stand-in for the in-house amount box TxtMoneda.TxtMoneda (its library is not in the tree).
-' Written from its callers in 029_Bancos and 041_TalnoTec, with only the members they use:
+' Written from its callers in Bancos and TalnoTec, with only the members they use:
 '  - TextoSQL(valor): shows an amount with "." for thousands, "," for decimals and as many
 '    decimals as TxtMonedaDecimales says. With no decimals the text still ends in the decimal
 '    separator ("1.500,"): TalnoTec's cheque reports (Informes.17/18) drop that last character

@@ -1,5 +1,5 @@
 ' Stand-in for the in-house pop-up message control WinPopup.WinPopup (its library is not in the
-' tree). Written from its callers (every form's Mensaje sub in 029_Bancos), with only the members
+' tree). Written from its callers (every form's Mensaje sub in Bancos), with only the members
 ' they use: the form sets the title and the message and turns WinPopupAutoShow on, and the box
 ' shows them in its corner of the form. With WinPopupAutoHide it goes away by itself after a few
 ' seconds; with WinPopupGosth it first fades out, one step every WinPopupGosthSpeed milliseconds.
