@@ -60,13 +60,12 @@ namespace OSE
         
         private void Init()
         {
-            UCOMIConnectionPoint tmp;
-            tmp = null;
+            UCOMIConnectionPoint connectionPoint;
             System.Guid _IOWSPostDataResponse_NativeIID = new System.Guid(new byte[] {154, 222, 234, 189, 101, 194, 208, 17, 188, 237, 0, 160, 201, 10, 181, 15});
             // FindConnectionPoint asks the source object for the outgoing interface with this IID.
             // The provider receives only the events of that one interface.
-            m_ConnectionPointContainer.FindConnectionPoint(ref _IOWSPostDataResponse_NativeIID, out tmp);
-            m_ConnectionPoint = ((UCOMIConnectionPoint)(tmp));
+            m_ConnectionPointContainer.FindConnectionPoint(ref _IOWSPostDataResponse_NativeIID, out connectionPoint);
+            m_ConnectionPoint = connectionPoint;
             // The list is recreated here, so every Init starts with no tracked sinks.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
@@ -83,18 +82,18 @@ namespace OSE
                 {
                     Init();
                 }
-                _IOWSPostDataResponse_SinkHelper tmp;
-                tmp = new _IOWSPostDataResponse_SinkHelper();
-                int tmp0;
-                tmp0 = 0;
+                _IOWSPostDataResponse_SinkHelper sinkHelper;
+                sinkHelper = new _IOWSPostDataResponse_SinkHelper();
+                int cookie;
+                cookie = 0;
                 // Every handler gets its own sink object and its own Advise cookie. Two handlers
                 // therefore mean two separate callbacks from the COM server.
-                m_ConnectionPoint.Advise(((object)(tmp)), out tmp0);
-                tmp.m_dwCookie = tmp0;
+                m_ConnectionPoint.Advise(sinkHelper, out cookie);
+                sinkHelper.m_dwCookie = cookie;
                 // The delegate is stored after Advise returns. A callback that arrives in between
                 // finds a null delegate, and Response ignores it.
-                tmp.m_ResponseDelegate = value;
-                m_aEventSinkHelpers.Add(((object)(tmp)));
+                sinkHelper.m_ResponseDelegate = value;
+                m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -107,36 +106,34 @@ namespace OSE
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp;
+                int count;
                 // m_aEventSinkHelpers is null before the first add and again after the last sink is
                 // removed; then there is nothing to remove.
-                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
-                int tmp0;
-                tmp0 = 0;
+                count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                int index;
+                index = 0;
                 // With an empty list the loop is skipped, so removing a handler that was never
                 // added does nothing.
-                if ((0 < tmp))
+                if ((0 < count))
                 {
                     do 
                     {
-                        _IOWSPostDataResponse_SinkHelper tmp1;
-                        tmp1 = ((_IOWSPostDataResponse_SinkHelper)(m_aEventSinkHelpers[tmp0]));
+                        _IOWSPostDataResponse_SinkHelper sinkHelper;
+                        sinkHelper = ((_IOWSPostDataResponse_SinkHelper)(m_aEventSinkHelpers[index]));
                         // Only the first sink whose delegate equals the given one is removed. If
                         // the same handler was added twice, each remove call detaches one of the
                         // two advises.
-                        if ((((tmp1.m_ResponseDelegate != null) 
-                                    && (((System.Delegate)(tmp1.m_ResponseDelegate)).Equals(value) != false)) 
-                                    != false))
+                        if (sinkHelper.m_ResponseDelegate != null && sinkHelper.m_ResponseDelegate.Equals(value))
                         {
-                            m_aEventSinkHelpers.RemoveAt(tmp0);
+                            m_aEventSinkHelpers.RemoveAt(index);
                             // Unadvise uses the cookie that Advise returned when this sink was
                             // added. The entry leaves the list first, so it is never matched again
                             // even if Unadvise throws.
-                            m_ConnectionPoint.Unadvise(tmp1.m_dwCookie);
+                            m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                             // The count was taken before RemoveAt. A value above 1 means other
                             // sinks are still advised, so the shared connection point must stay
                             // alive.
-                            if ((1 < tmp))
+                            if ((1 < count))
                             {
                                 break;
                             }
@@ -149,9 +146,9 @@ namespace OSE
                             m_aEventSinkHelpers = null;
                             break;
                         }
-                        tmp0 = (tmp0 + 1);
+                        index = (index + 1);
                     }
-                    while ((tmp0 < tmp));
+                    while ((index < count));
                 }
             }
             finally
@@ -236,11 +233,10 @@ namespace OSE
         
         private void Init()
         {
-            UCOMIConnectionPoint tmp;
-            tmp = null;
+            UCOMIConnectionPoint connectionPoint;
             System.Guid _IOSEDiscussionEvents_NativeIID = new System.Guid(new byte[] {210, 222, 234, 189, 101, 194, 208, 17, 188, 237, 0, 160, 201, 10, 181, 15});
-            m_ConnectionPointContainer.FindConnectionPoint(ref _IOSEDiscussionEvents_NativeIID, out tmp);
-            m_ConnectionPoint = ((UCOMIConnectionPoint)(tmp));
+            m_ConnectionPointContainer.FindConnectionPoint(ref _IOSEDiscussionEvents_NativeIID, out connectionPoint);
+            m_ConnectionPoint = connectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -255,16 +251,16 @@ namespace OSE
                 {
                     Init();
                 }
-                _IOSEDiscussionEvents_SinkHelper tmp;
-                tmp = new _IOSEDiscussionEvents_SinkHelper();
-                int tmp0;
-                tmp0 = 0;
+                _IOSEDiscussionEvents_SinkHelper sinkHelper;
+                sinkHelper = new _IOSEDiscussionEvents_SinkHelper();
+                int cookie;
+                cookie = 0;
                 // A separate sink is advised for each handler. Each DiscussionDelete handler
                 // therefore receives the server callback independently.
-                m_ConnectionPoint.Advise(((object)(tmp)), out tmp0);
-                tmp.m_dwCookie = tmp0;
-                tmp.m_DiscussionDeleteDelegate = value;
-                m_aEventSinkHelpers.Add(((object)(tmp)));
+                m_ConnectionPoint.Advise(sinkHelper, out cookie);
+                sinkHelper.m_dwCookie = cookie;
+                sinkHelper.m_DiscussionDeleteDelegate = value;
+                m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -277,30 +273,28 @@ namespace OSE
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp;
-                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
-                int tmp0;
-                tmp0 = 0;
-                if ((0 < tmp))
+                int count;
+                count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                int index;
+                index = 0;
+                if ((0 < count))
                 {
                     do 
                     {
-                        _IOSEDiscussionEvents_SinkHelper tmp1;
-                        tmp1 = ((_IOSEDiscussionEvents_SinkHelper)(m_aEventSinkHelpers[tmp0]));
+                        _IOSEDiscussionEvents_SinkHelper sinkHelper;
+                        sinkHelper = ((_IOSEDiscussionEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                         // Sinks are per handler and per event. This matches only a sink that
                         // carries a DiscussionDelete delegate, so sinks made for DiscussionChange
                         // are skipped.
-                        if ((((tmp1.m_DiscussionDeleteDelegate != null) 
-                                    && (((System.Delegate)(tmp1.m_DiscussionDeleteDelegate)).Equals(value) != false)) 
-                                    != false))
+                        if (sinkHelper.m_DiscussionDeleteDelegate != null && sinkHelper.m_DiscussionDeleteDelegate.Equals(value))
                         {
-                            // The sink is removed from the list before Unadvise. Index tmp0 is not
+                            // The sink is removed from the list before Unadvise. Index index is not
                             // reused, because the loop always breaks after a match.
-                            m_aEventSinkHelpers.RemoveAt(tmp0);
-                            m_ConnectionPoint.Unadvise(tmp1.m_dwCookie);
+                            m_aEventSinkHelpers.RemoveAt(index);
+                            m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                             // Only when this was the sole sink is the connection point released
                             // and the list nulled. The next add then goes through Init again.
-                            if ((1 < tmp))
+                            if ((1 < count))
                             {
                                 break;
                             }
@@ -309,9 +303,9 @@ namespace OSE
                             m_aEventSinkHelpers = null;
                             break;
                         }
-                        tmp0 = (tmp0 + 1);
+                        index = (index + 1);
                     }
-                    while ((tmp0 < tmp));
+                    while ((index < count));
                 }
             }
             finally
@@ -329,16 +323,16 @@ namespace OSE
                 {
                     Init();
                 }
-                _IOSEDiscussionEvents_SinkHelper tmp;
-                tmp = new _IOSEDiscussionEvents_SinkHelper();
-                int tmp0;
-                tmp0 = 0;
+                _IOSEDiscussionEvents_SinkHelper sinkHelper;
+                sinkHelper = new _IOSEDiscussionEvents_SinkHelper();
+                int cookie;
+                cookie = 0;
                 // Advise happens before the delegate is stored, so a callback in that window calls
                 // nothing.
-                m_ConnectionPoint.Advise(((object)(tmp)), out tmp0);
-                tmp.m_dwCookie = tmp0;
-                tmp.m_DiscussionChangeDelegate = value;
-                m_aEventSinkHelpers.Add(((object)(tmp)));
+                m_ConnectionPoint.Advise(sinkHelper, out cookie);
+                sinkHelper.m_dwCookie = cookie;
+                sinkHelper.m_DiscussionChangeDelegate = value;
+                m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -351,27 +345,25 @@ namespace OSE
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp;
-                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
-                int tmp0;
-                tmp0 = 0;
-                if ((0 < tmp))
+                int count;
+                count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                int index;
+                index = 0;
+                if ((0 < count))
                 {
                     do 
                     {
-                        _IOSEDiscussionEvents_SinkHelper tmp1;
-                        tmp1 = ((_IOSEDiscussionEvents_SinkHelper)(m_aEventSinkHelpers[tmp0]));
+                        _IOSEDiscussionEvents_SinkHelper sinkHelper;
+                        sinkHelper = ((_IOSEDiscussionEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                         // Only sinks created by add_DiscussionChange carry this delegate, so
                         // DiscussionDelete sinks never match here.
-                        if ((((tmp1.m_DiscussionChangeDelegate != null) 
-                                    && (((System.Delegate)(tmp1.m_DiscussionChangeDelegate)).Equals(value) != false)) 
-                                    != false))
+                        if (sinkHelper.m_DiscussionChangeDelegate != null && sinkHelper.m_DiscussionChangeDelegate.Equals(value))
                         {
-                            m_aEventSinkHelpers.RemoveAt(tmp0);
-                            // The count in tmp is from before removal. A value above 1 means sinks
+                            m_aEventSinkHelpers.RemoveAt(index);
+                            // The count in count is from before removal. A value above 1 means sinks
                             // for this or the other event remain advised.
-                            m_ConnectionPoint.Unadvise(tmp1.m_dwCookie);
-                            if ((1 < tmp))
+                            m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                            if ((1 < count))
                             {
                                 break;
                             }
@@ -380,9 +372,9 @@ namespace OSE
                             m_aEventSinkHelpers = null;
                             break;
                         }
-                        tmp0 = (tmp0 + 1);
+                        index = (index + 1);
                     }
-                    while ((tmp0 < tmp));
+                    while ((index < count));
                 }
             }
             finally
@@ -456,11 +448,10 @@ namespace OSE
         
         private void Init()
         {
-            UCOMIConnectionPoint tmp;
-            tmp = null;
+            UCOMIConnectionPoint connectionPoint;
             System.Guid _IOSEGlobalEvents_NativeIID = new System.Guid(new byte[] {216, 222, 234, 189, 101, 194, 208, 17, 188, 237, 0, 160, 201, 10, 181, 15});
-            m_ConnectionPointContainer.FindConnectionPoint(ref _IOSEGlobalEvents_NativeIID, out tmp);
-            m_ConnectionPoint = ((UCOMIConnectionPoint)(tmp));
+            m_ConnectionPointContainer.FindConnectionPoint(ref _IOSEGlobalEvents_NativeIID, out connectionPoint);
+            m_ConnectionPoint = connectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -473,15 +464,15 @@ namespace OSE
                 {
                     Init();
                 }
-                _IOSEGlobalEvents_SinkHelper tmp;
-                tmp = new _IOSEGlobalEvents_SinkHelper();
-                int tmp0;
-                tmp0 = 0;
+                _IOSEGlobalEvents_SinkHelper sinkHelper;
+                sinkHelper = new _IOSEGlobalEvents_SinkHelper();
+                int cookie;
+                cookie = 0;
                 // Each added handler holds its own Advise cookie in its own sink.
-                m_ConnectionPoint.Advise(((object)(tmp)), out tmp0);
-                tmp.m_dwCookie = tmp0;
-                tmp.m_DiscussionsEnumerateDelegate = value;
-                m_aEventSinkHelpers.Add(((object)(tmp)));
+                m_ConnectionPoint.Advise(sinkHelper, out cookie);
+                sinkHelper.m_dwCookie = cookie;
+                sinkHelper.m_DiscussionsEnumerateDelegate = value;
+                m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -494,27 +485,25 @@ namespace OSE
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp;
-                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
-                int tmp0;
-                tmp0 = 0;
-                if ((0 < tmp))
+                int count;
+                count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                int index;
+                index = 0;
+                if ((0 < count))
                 {
                     do 
                     {
-                        _IOSEGlobalEvents_SinkHelper tmp1;
-                        tmp1 = ((_IOSEGlobalEvents_SinkHelper)(m_aEventSinkHelpers[tmp0]));
+                        _IOSEGlobalEvents_SinkHelper sinkHelper;
+                        sinkHelper = ((_IOSEGlobalEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                         // Sinks made by add_SubscriptionAdd have a null enumerate delegate and are
                         // passed over.
-                        if ((((tmp1.m_DiscussionsEnumerateDelegate != null) 
-                                    && (((System.Delegate)(tmp1.m_DiscussionsEnumerateDelegate)).Equals(value) != false)) 
-                                    != false))
+                        if (sinkHelper.m_DiscussionsEnumerateDelegate != null && sinkHelper.m_DiscussionsEnumerateDelegate.Equals(value))
                         {
-                            m_aEventSinkHelpers.RemoveAt(tmp0);
+                            m_aEventSinkHelpers.RemoveAt(index);
                             // Releasing the connection point below happens only once no other
                             // sink, for either global event, remains in the list.
-                            m_ConnectionPoint.Unadvise(tmp1.m_dwCookie);
-                            if ((1 < tmp))
+                            m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                            if ((1 < count))
                             {
                                 break;
                             }
@@ -523,9 +512,9 @@ namespace OSE
                             m_aEventSinkHelpers = null;
                             break;
                         }
-                        tmp0 = (tmp0 + 1);
+                        index = (index + 1);
                     }
-                    while ((tmp0 < tmp));
+                    while ((index < count));
                 }
             }
             finally
@@ -543,14 +532,14 @@ namespace OSE
                 {
                     Init();
                 }
-                _IOSEGlobalEvents_SinkHelper tmp;
-                tmp = new _IOSEGlobalEvents_SinkHelper();
-                int tmp0;
-                tmp0 = 0;
-                m_ConnectionPoint.Advise(((object)(tmp)), out tmp0);
-                tmp.m_dwCookie = tmp0;
-                tmp.m_SubscriptionAddDelegate = value;
-                m_aEventSinkHelpers.Add(((object)(tmp)));
+                _IOSEGlobalEvents_SinkHelper sinkHelper;
+                sinkHelper = new _IOSEGlobalEvents_SinkHelper();
+                int cookie;
+                cookie = 0;
+                m_ConnectionPoint.Advise(sinkHelper, out cookie);
+                sinkHelper.m_dwCookie = cookie;
+                sinkHelper.m_SubscriptionAddDelegate = value;
+                m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -563,25 +552,23 @@ namespace OSE
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp;
-                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
-                int tmp0;
-                tmp0 = 0;
-                if ((0 < tmp))
+                int count;
+                count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                int index;
+                index = 0;
+                if ((0 < count))
                 {
                     do 
                     {
-                        _IOSEGlobalEvents_SinkHelper tmp1;
-                        tmp1 = ((_IOSEGlobalEvents_SinkHelper)(m_aEventSinkHelpers[tmp0]));
+                        _IOSEGlobalEvents_SinkHelper sinkHelper;
+                        sinkHelper = ((_IOSEGlobalEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                         // Matches only sinks that carry a SubscriptionAdd delegate. At most one is
                         // removed per call.
-                        if ((((tmp1.m_SubscriptionAddDelegate != null) 
-                                    && (((System.Delegate)(tmp1.m_SubscriptionAddDelegate)).Equals(value) != false)) 
-                                    != false))
+                        if (sinkHelper.m_SubscriptionAddDelegate != null && sinkHelper.m_SubscriptionAddDelegate.Equals(value))
                         {
-                            m_aEventSinkHelpers.RemoveAt(tmp0);
-                            m_ConnectionPoint.Unadvise(tmp1.m_dwCookie);
-                            if ((1 < tmp))
+                            m_aEventSinkHelpers.RemoveAt(index);
+                            m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                            if ((1 < count))
                             {
                                 break;
                             }
@@ -590,9 +577,9 @@ namespace OSE
                             m_aEventSinkHelpers = null;
                             break;
                         }
-                        tmp0 = (tmp0 + 1);
+                        index = (index + 1);
                     }
-                    while ((tmp0 < tmp));
+                    while ((index < count));
                 }
             }
             finally
@@ -666,11 +653,10 @@ namespace OSE
         
         private void Init()
         {
-            UCOMIConnectionPoint tmp;
-            tmp = null;
+            UCOMIConnectionPoint connectionPoint;
             System.Guid _IOSEDiscussionsEvents_NativeIID = new System.Guid(new byte[] {212, 222, 234, 189, 101, 194, 208, 17, 188, 237, 0, 160, 201, 10, 181, 15});
-            m_ConnectionPointContainer.FindConnectionPoint(ref _IOSEDiscussionsEvents_NativeIID, out tmp);
-            m_ConnectionPoint = ((UCOMIConnectionPoint)(tmp));
+            m_ConnectionPointContainer.FindConnectionPoint(ref _IOSEDiscussionsEvents_NativeIID, out connectionPoint);
+            m_ConnectionPoint = connectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -683,16 +669,16 @@ namespace OSE
                 {
                     Init();
                 }
-                _IOSEDiscussionsEvents_SinkHelper tmp;
-                tmp = new _IOSEDiscussionsEvents_SinkHelper();
-                int tmp0;
-                tmp0 = 0;
+                _IOSEDiscussionsEvents_SinkHelper sinkHelper;
+                sinkHelper = new _IOSEDiscussionsEvents_SinkHelper();
+                int cookie;
+                cookie = 0;
                 // Like the other providers, one Advise per handler. The cookie is kept on the sink
                 // for later removal.
-                m_ConnectionPoint.Advise(((object)(tmp)), out tmp0);
-                tmp.m_dwCookie = tmp0;
-                tmp.m_DiscussionsEnumerateDelegate = value;
-                m_aEventSinkHelpers.Add(((object)(tmp)));
+                m_ConnectionPoint.Advise(sinkHelper, out cookie);
+                sinkHelper.m_dwCookie = cookie;
+                sinkHelper.m_DiscussionsEnumerateDelegate = value;
+                m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -705,27 +691,25 @@ namespace OSE
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp;
-                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
-                int tmp0;
-                tmp0 = 0;
-                if ((0 < tmp))
+                int count;
+                count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                int index;
+                index = 0;
+                if ((0 < count))
                 {
                     do 
                     {
-                        _IOSEDiscussionsEvents_SinkHelper tmp1;
-                        tmp1 = ((_IOSEDiscussionsEvents_SinkHelper)(m_aEventSinkHelpers[tmp0]));
+                        _IOSEDiscussionsEvents_SinkHelper sinkHelper;
+                        sinkHelper = ((_IOSEDiscussionsEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                         // Sinks made by add_DiscussionAdd have a null enumerate delegate and never
                         // match.
-                        if ((((tmp1.m_DiscussionsEnumerateDelegate != null) 
-                                    && (((System.Delegate)(tmp1.m_DiscussionsEnumerateDelegate)).Equals(value) != false)) 
-                                    != false))
+                        if (sinkHelper.m_DiscussionsEnumerateDelegate != null && sinkHelper.m_DiscussionsEnumerateDelegate.Equals(value))
                         {
-                            m_aEventSinkHelpers.RemoveAt(tmp0);
+                            m_aEventSinkHelpers.RemoveAt(index);
                             // Unadvise stops the server from calling this sink. Its entry has
                             // already left the list.
-                            m_ConnectionPoint.Unadvise(tmp1.m_dwCookie);
-                            if ((1 < tmp))
+                            m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                            if ((1 < count))
                             {
                                 break;
                             }
@@ -734,9 +718,9 @@ namespace OSE
                             m_aEventSinkHelpers = null;
                             break;
                         }
-                        tmp0 = (tmp0 + 1);
+                        index = (index + 1);
                     }
-                    while ((tmp0 < tmp));
+                    while ((index < count));
                 }
             }
             finally
@@ -754,14 +738,14 @@ namespace OSE
                 {
                     Init();
                 }
-                _IOSEDiscussionsEvents_SinkHelper tmp;
-                tmp = new _IOSEDiscussionsEvents_SinkHelper();
-                int tmp0;
-                tmp0 = 0;
-                m_ConnectionPoint.Advise(((object)(tmp)), out tmp0);
-                tmp.m_dwCookie = tmp0;
-                tmp.m_DiscussionAddDelegate = value;
-                m_aEventSinkHelpers.Add(((object)(tmp)));
+                _IOSEDiscussionsEvents_SinkHelper sinkHelper;
+                sinkHelper = new _IOSEDiscussionsEvents_SinkHelper();
+                int cookie;
+                cookie = 0;
+                m_ConnectionPoint.Advise(sinkHelper, out cookie);
+                sinkHelper.m_dwCookie = cookie;
+                sinkHelper.m_DiscussionAddDelegate = value;
+                m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -774,24 +758,22 @@ namespace OSE
             System.Threading.Monitor.Enter(this);
             try
             {
-                int tmp;
-                tmp = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
-                int tmp0;
-                tmp0 = 0;
-                if ((0 < tmp))
+                int count;
+                count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                int index;
+                index = 0;
+                if ((0 < count))
                 {
                     do 
                     {
-                        _IOSEDiscussionsEvents_SinkHelper tmp1;
-                        tmp1 = ((_IOSEDiscussionsEvents_SinkHelper)(m_aEventSinkHelpers[tmp0]));
+                        _IOSEDiscussionsEvents_SinkHelper sinkHelper;
+                        sinkHelper = ((_IOSEDiscussionsEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                         // Matches only sinks carrying a DiscussionAdd delegate.
-                        if ((((tmp1.m_DiscussionAddDelegate != null) 
-                                    && (((System.Delegate)(tmp1.m_DiscussionAddDelegate)).Equals(value) != false)) 
-                                    != false))
+                        if (sinkHelper.m_DiscussionAddDelegate != null && sinkHelper.m_DiscussionAddDelegate.Equals(value))
                         {
-                            m_aEventSinkHelpers.RemoveAt(tmp0);
-                            m_ConnectionPoint.Unadvise(tmp1.m_dwCookie);
-                            if ((1 < tmp))
+                            m_aEventSinkHelpers.RemoveAt(index);
+                            m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                            if ((1 < count))
                             {
                                 break;
                             }
@@ -800,9 +782,9 @@ namespace OSE
                             m_aEventSinkHelpers = null;
                             break;
                         }
-                        tmp0 = (tmp0 + 1);
+                        index = (index + 1);
                     }
-                    while ((tmp0 < tmp));
+                    while ((index < count));
                 }
             }
             finally
