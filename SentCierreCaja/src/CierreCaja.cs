@@ -48,43 +48,39 @@ namespace SentCierreCaja
 				cmd.CommandText = sql;
 				cmd.Parameters.AddWithValue("@FECHACIERRE", (object)fechaCierre ?? DBNull.Value);
 				cmd.ExecuteNonQuery();
+				var loopTo = dtSaldo.Rows.Count - 1;
+				for (i = 0; i <= loopTo; i++)
 				{
-					var withBlock = this;
-					var loopTo = dtSaldo.Rows.Count - 1;
-					withBlock.i = 0;
-					for (withBlock.i = 0; i <= loopTo; i++)
-					{
-						cotizacion1 = Conversions.ToString(dtSaldo.Rows[i]["Cotizacion1"]);
-						// Amounts arrive in es-PY text form, with '.' for thousands and ',' for
-						// decimals. Dropping the dots and then turning the comma into a dot gives
-						// SQL a plain decimal, e.g. "1.234,50" becomes "1234.50". Swapping these
-						// two steps would strip the decimal point.
-						cotizacion1 = cotizacion1.Replace(".", "");
-						cotizacion1 = cotizacion1.Replace(",", ".");
-						cotizacion2 = Conversions.ToString(dtSaldo.Rows[i]["Cotizacion2"]);
-						cotizacion2 = cotizacion2.Replace(".", "");
-						cotizacion2 = cotizacion2.Replace(",", ".");
-						importe = Conversions.ToString(dtSaldo.Rows[i]["Importe"]);
-						importe = importe.Replace(".", "");
-						importe = importe.Replace(",", ".");
-						sql = "";
-						// Opening balance comes from the closing numbered one below the global
-						// maximum NUMCIERRE, which at this point is the row just inserted. That is
-						// the previous closing only when no other cash box closed in between,
-						// since the subquery filters on neither NUMCAJA nor CODEMPRESA. A missing
-						// currency there yields 0.
-						sql = "DECLARE @SALDOINICIAL NUMERIC(18,5) " + "SET @SALDOINICIAL = ISNULL((SELECT CS.SALDOCIERRE " + " AS SALDOINICIAL " + "FROM CAJACIERRE C, CAJASALDO CS " + "WHERE C.NUMCIERRE = CS.NUMCIERRE " + "AND C.CODEMPRESA = " + codEmpresa + " AND C.NUMCIERRE = ((SELECT MAX(NUMCIERRE) FROM CAJACIERRE) - 1) " + "AND CS.CODMONEDA = @CODMONEDA ), 0) " + "INSERT INTO CAJASALDO(NUMCIERRE,CODMONEDA, COTIZACION1, COTIZACION2, " + "SALDOINICIAL, SALDOCIERRE) " + "VALUES(" + numCierre + ", @CODMONEDA, @COTIZACION1, @COTIZACION2, " + "@SALDOINICIAL, @IMPORTE) ";
-						cmd.CommandText = sql;
-						// Parameters are cleared on every row because the same command is reused.
-						// This also removes @FECHACIERRE, which is no longer needed after the
-						// header insert.
-						cmd.Parameters.Clear();
-						cmd.Parameters.AddWithValue("@CODMONEDA", dtSaldo.Rows[i]["CodMoneda"] ?? DBNull.Value);
-						cmd.Parameters.AddWithValue("@COTIZACION1", cotizacion1);
-						cmd.Parameters.AddWithValue("@COTIZACION2", cotizacion2);
-						cmd.Parameters.AddWithValue("@IMPORTE", importe);
-						cmd.ExecuteNonQuery();
-					}
+					cotizacion1 = Conversions.ToString(dtSaldo.Rows[i]["Cotizacion1"]);
+					// Amounts arrive in es-PY text form, with '.' for thousands and ',' for
+					// decimals. Dropping the dots and then turning the comma into a dot gives
+					// SQL a plain decimal, e.g. "1.234,50" becomes "1234.50". Swapping these
+					// two steps would strip the decimal point.
+					cotizacion1 = cotizacion1.Replace(".", "");
+					cotizacion1 = cotizacion1.Replace(",", ".");
+					cotizacion2 = Conversions.ToString(dtSaldo.Rows[i]["Cotizacion2"]);
+					cotizacion2 = cotizacion2.Replace(".", "");
+					cotizacion2 = cotizacion2.Replace(",", ".");
+					importe = Conversions.ToString(dtSaldo.Rows[i]["Importe"]);
+					importe = importe.Replace(".", "");
+					importe = importe.Replace(",", ".");
+					sql = "";
+					// Opening balance comes from the closing numbered one below the global
+					// maximum NUMCIERRE, which at this point is the row just inserted. That is
+					// the previous closing only when no other cash box closed in between,
+					// since the subquery filters on neither NUMCAJA nor CODEMPRESA. A missing
+					// currency there yields 0.
+					sql = "DECLARE @SALDOINICIAL NUMERIC(18,5) " + "SET @SALDOINICIAL = ISNULL((SELECT CS.SALDOCIERRE " + " AS SALDOINICIAL " + "FROM CAJACIERRE C, CAJASALDO CS " + "WHERE C.NUMCIERRE = CS.NUMCIERRE " + "AND C.CODEMPRESA = " + codEmpresa + " AND C.NUMCIERRE = ((SELECT MAX(NUMCIERRE) FROM CAJACIERRE) - 1) " + "AND CS.CODMONEDA = @CODMONEDA ), 0) " + "INSERT INTO CAJASALDO(NUMCIERRE,CODMONEDA, COTIZACION1, COTIZACION2, " + "SALDOINICIAL, SALDOCIERRE) " + "VALUES(" + numCierre + ", @CODMONEDA, @COTIZACION1, @COTIZACION2, " + "@SALDOINICIAL, @IMPORTE) ";
+					cmd.CommandText = sql;
+					// Parameters are cleared on every row because the same command is reused.
+					// This also removes @FECHACIERRE, which is no longer needed after the
+					// header insert.
+					cmd.Parameters.Clear();
+					cmd.Parameters.AddWithValue("@CODMONEDA", dtSaldo.Rows[i]["CodMoneda"] ?? DBNull.Value);
+					cmd.Parameters.AddWithValue("@COTIZACION1", cotizacion1);
+					cmd.Parameters.AddWithValue("@COTIZACION2", cotizacion2);
+					cmd.Parameters.AddWithValue("@IMPORTE", importe);
+					cmd.ExecuteNonQuery();
 				}
 				sql = "";
 				// Carry-over: currencies with a nonzero closing balance in the previous closing
