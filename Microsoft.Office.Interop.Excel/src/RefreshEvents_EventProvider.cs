@@ -25,11 +25,11 @@ namespace Microsoft.Office.Interop.Excel
 		/// </summary>
 		private void Init()
 		{
-            UCOMIConnectionPoint tmp = null;
+            UCOMIConnectionPoint connectionPoint;
             Guid g = new Guid(new byte[] { 27, 68, 2, 0, 0, 0, 0, 0, 192, 0, 0, 0, 0, 0, 0, 70 });
             // Throws if the container has no connection point for this interface ID.
-            m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
-            m_ConnectionPoint = tmp;
+            m_ConnectionPointContainer.FindConnectionPoint(ref g, out connectionPoint);
+            m_ConnectionPoint = connectionPoint;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 	
