@@ -192,9 +192,9 @@ Partial Public Class Fecha
         Get
             If IsDate(Me.Text) Then
                 Dim Fe As String = ""
-                ' Assumes dd/mm/yyyy at fixed positions: year at 6, month at 3, day at 0, so
-                ' dd/mm/yyyy becomes yyyymmdd 00:00:00.
-                Fe += Me.Text.Substring(6, 4) & Me.Text.Substring(3, 2) & Me.Text.Substring(0, 2) + " 00:00:00"
+                ' Reads the date in the current culture and writes it
+                ' as yyyymmdd 00:00:00.
+                Fe += CDate(Me.Text).ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) + " 00:00:00"
                 Return Fe
             Else
                 Return ""
