@@ -155,10 +155,13 @@ Public Class EstadoCivil
 
         ' Codes come back in NumCivil order, not in code order.
         sql = "SELECT codCivil FROM EstadoCivil WHERE CodEmpresa = " & Codigo_De_Empresa.ToString & " ORDER BY NumCivil"
-        da = New SqlDataAdapter(sql, cnn)
-        ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da = New SqlDataAdapter(sql, cnn)
+            ds = New DataSet
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return (ds)
     End Function
 
@@ -173,10 +176,13 @@ Public Class EstadoCivil
         sql = "SELECT RTRIM(E.NUMCivil) AS NUMCivil, RTRIM(E.DESCivil) AS DESCivil " & _
                " FROM EstadoCivil E WHERE  E.CODCivil = " & Codigo_De_EstadoCivil.ToString & " "
 
-        da = New SqlDataAdapter(sql, cnn)
-        ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da = New SqlDataAdapter(sql, cnn)
+            ds = New DataSet
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return (ds)
     End Function
 End Class
