@@ -57,7 +57,7 @@ Public Class Orden
 
         ' The new operation code is the current maximum plus one. For example, a maximum of 41
         ' gives 42. The header and every detail row carry this code.
-        Dim operacion = objFuncion.Maximo("CODOPERACION", "IMPORTARDATOS") + 1
+        Dim operacion As Long
         ser.Abrir(sqlc)
         ' The header and all detail rows are written in one transaction, so a failing row leaves
         ' nothing stored. The name is passed again to Rollback below.
@@ -65,6 +65,8 @@ Public Class Orden
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
+            cmd.CommandText = "SELECT ISNULL(MAX(CODOPERACION), 0) + 1 FROM IMPORTARDATOS"
+            operacion = CLng(cmd.ExecuteScalar())
             'INSERCION DE LA TABLA IMPORTARDATOS
             sql = ""
             sql = "INSERT INTO IMPORTARDATOS(CODOPERACION,CODBANCO,NUMCUENTA,NUMOPERACION,FECHA, FECGRA, CODUSUARIO, codempresa ) " & _
@@ -87,14 +89,14 @@ Public Class Orden
                 comprobantenro = comprobantenro.Replace(" ", "")
 
                 tipo_mov = RTrim(dtDetalle.Rows(i).Item("tipo_mov"))
-                importeC = dtDetalle.Rows(i).Item("importeC")
+                importeC = dtDetalle.Rows(i).Item("importeC").ToString()
                 ' Dots are removed before the comma becomes the decimal point. In the other order
                 ' the new point would be stripped too. For example, "1.234,56" becomes "1234,56"
                 ' and then "1234.56".
                 importeC = importeC.Replace(".", "")
                 importeC = importeC.Replace(",", ".")
 
-                importeD = dtDetalle.Rows(i).Item("importeD")
+                importeD = dtDetalle.Rows(i).Item("importeD").ToString()
                 importeD = importeD.Replace(".", "")
                 importeD = importeD.Replace(",", ".")
                 ' An empty or blank amount is stored as 0, so a movement has a credit or a debit
@@ -105,10 +107,11 @@ Public Class Orden
                 sql = ""
                 sql = " INSERT INTO IMPORTARDATOSDETALLE(CODOPERACION,FECHA_MOV,COMPROBANTENRO,TIPO_MOV, " & _
                     "    IMPORTEC,IMPORTED,LINEANUMERO) " & _
-                    "     VALUES(" & operacion & ",'" & fecha_mov & "',@comprobantenro,@tipo_mov , " & _
+                    "     VALUES(" & operacion & ",@fecha_mov,@comprobantenro,@tipo_mov , " & _
                     "@importeC ,@importeD," & i + 1 & " )"
                 cmd.CommandText = sql
                 cmd.Parameters.Clear()
+                cmd.Parameters.AddWithValue("@fecha_mov", fecha_mov)
                 cmd.Parameters.AddWithValue("@comprobantenro", comprobantenro)
                 cmd.Parameters.AddWithValue("@tipo_mov", tipo_mov)
                 cmd.Parameters.AddWithValue("@importeC", importeC)
@@ -175,11 +178,11 @@ Public Class Orden
                 ' removal.
                 comprobantenro = detalle.Rows(i).Item("comprobante")
                 tipo_mov = RTrim(detalle.Rows(i).Item("tipo_mov"))
-                importeC = detalle.Rows(i).Item("importeC")
+                importeC = detalle.Rows(i).Item("importeC").ToString()
                 importeC = importeC.Replace(".", "")
                 importeC = importeC.Replace(",", ".")
 
-                importeD = detalle.Rows(i).Item("importeD")
+                importeD = detalle.Rows(i).Item("importeD").ToString()
                 importeD = importeD.Replace(".", "")
                 importeD = importeD.Replace(",", ".")
                 If RTrim(importeC) = "" Then importeC = 0
@@ -188,11 +191,12 @@ Public Class Orden
                 sql = ""
                 sql = " INSERT INTO IMPORTARDATOSDETALLE(CODOPERACION,FECHA_MOV,COMPROBANTENRO,TIPO_MOV, " & _
                 "    IMPORTEC,IMPORTED,LINEANUMERO) " & _
-                "     VALUES(@codigo,'" & fecha_mov & "',@comprobantenro,@tipo_mov , " & _
+                "     VALUES(@codigo,@fecha_mov,@comprobantenro,@tipo_mov , " & _
                 "@importeC ,@importeD," & i + 1 & " )"
                 cmd.CommandText = sql
                 cmd.Parameters.Clear()
                 cmd.Parameters.AddWithValue("@codigo", If(codigo, ""))
+                cmd.Parameters.AddWithValue("@fecha_mov", fecha_mov)
                 cmd.Parameters.AddWithValue("@comprobantenro", comprobantenro)
                 cmd.Parameters.AddWithValue("@tipo_mov", tipo_mov)
                 cmd.Parameters.AddWithValue("@importeC", importeC)
