@@ -38,12 +38,11 @@ Public Class Auditoria
         End If
 
         sql = ""
-        sql = "DECLARE @CODIGO AS NUMERIC(25) " _
-            & "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIATABLAS) " _
-            & "INSERT INTO AUDITORIATABLAS(CODIGO, EMPRESA, TABLA, NUMCODIGO, DESCRIPCION, " _
+        sql = "INSERT INTO AUDITORIATABLAS(CODIGO, EMPRESA, TABLA, NUMCODIGO, DESCRIPCION, " _
             & "USUARIO, NIVEL, INSERTAR, MODIFICAR, ELIMINAR) " _
-            & "VALUES(@CODIGO, " & codEmpresa & ", @AUD_TABLA, @AUD_NUMCODIGO, @AUD_DESCRIPCION, " _
-            & "@AUD_USUARIO, @AUD_NIVEL, " & insertar & ", " & modificar & ", " & eliminar & ")"
+            & "SELECT ISNULL(MAX(CODIGO), 0) + 1, " & codEmpresa & ", @AUD_TABLA, @AUD_NUMCODIGO, @AUD_DESCRIPCION, " _
+            & "@AUD_USUARIO, @AUD_NIVEL, " & insertar & ", " & modificar & ", " & eliminar & " " _
+            & "FROM AUDITORIATABLAS"
 
         cmd.CommandText = sql
         AgregarParametro(cmd, "@AUD_TABLA", tabla)
@@ -78,16 +77,15 @@ Public Class Auditoria
         End If
 
         sql = ""
-        sql = "DECLARE @CODIGO AS NUMERIC(25) " _
-            & "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIAMOVIMIENTOS) " _
-            & "INSERT INTO AUDITORIAMOVIMIENTOS(CODIGO, EMPRESA, MOVIMIENTO, SUCURSAL, COMPROBANTE, NUMERO, " _
+        sql = "INSERT INTO AUDITORIAMOVIMIENTOS(CODIGO, EMPRESA, MOVIMIENTO, SUCURSAL, COMPROBANTE, NUMERO, " _
             & "MONEDA, COTIZACION1, COTIZACION2, FECHAMOVIMIENTO, FECHAPROCESO, OBSERVACION, " _
             & "IMPORTE, DETALLE, " _
             & "USUARIO, NIVEL, INSERTAR, MODIFICAR, ELIMINAR) " _
-            & "VALUES(@CODIGO, " & codEmpresa & ", @AUD_MOVIMIENTO, @AUD_SUCURSAL, @AUD_COMPROBANTE" & _
+            & "SELECT ISNULL(MAX(CODIGO), 0) + 1, " & codEmpresa & ", @AUD_MOVIMIENTO, @AUD_SUCURSAL, @AUD_COMPROBANTE" & _
             ", @AUD_NUMERO, @AUD_MONEDA, @AUD_COTIZACION1" & _
             ", @AUD_COTIZACION2, @AUD_FECHAMOVIMIENTO, @AUD_FECHAPROCESO, @AUD_OBSERVACION, " & _
-                "@AUD_IMPORTE, @AUD_DETALLE, @AUD_USUARIO, @AUD_NIVEL, " & insertar & ", " & modificar & ", " & eliminar & ")"
+                "@AUD_IMPORTE, @AUD_DETALLE, @AUD_USUARIO, @AUD_NIVEL, " & insertar & ", " & modificar & ", " & eliminar & " " & _
+                "FROM AUDITORIAMOVIMIENTOS"
 
         cmd.CommandText = sql
         AgregarParametro(cmd, "@AUD_MOVIMIENTO", movimiento)
@@ -121,7 +119,7 @@ Public Class Auditoria
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -147,7 +145,7 @@ Public Class Auditoria
             da.Fill(ds)
 
         Catch ex As Exception
-
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -175,7 +173,7 @@ Public Class Auditoria
             da.Fill(ds)
 
         Catch ex As Exception
-
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -308,6 +306,7 @@ Public Class Auditoria
 
     Function DsRecorrerDescripcionTablas(ByVal fecha As String, ByVal codEmpresa As Long) As DataTable
         dtDetalle.Rows.Clear()
+        dtDetalle.Columns.Clear()
 
         ser.Abrir(sqlc)
 
@@ -338,7 +337,7 @@ Public Class Auditoria
             da.Fill(dtDetalle)
 
         Catch ex As Exception
-
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -378,6 +377,7 @@ Public Class Auditoria
 
     Function DsRecorrerDescripcionMovimientos(ByVal fecha As String, ByVal codEmpresa As Long) As DataTable
         dtDetalle.Rows.Clear()
+        dtDetalle.Columns.Clear()
 
         ser.Abrir(sqlc)
 
@@ -411,7 +411,7 @@ Public Class Auditoria
             da.Fill(dtDetalle)
 
         Catch ex As Exception
-
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -461,7 +461,7 @@ Public Class Auditoria
             da.Fill(dtMonitoreo)
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
