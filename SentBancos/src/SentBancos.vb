@@ -33,7 +33,7 @@ Public Class SentBancos
         ' The new code is the current maximum plus one: a highest CODBANCO of 7 gives 8. It is
         ' read before the transaction begins.
         Dim Codigo As Long = sentFuncion.Maximo("CODBANCO", "BANCO") + 1
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
 
@@ -100,7 +100,7 @@ Public Class SentBancos
         cnn = abd.Abrir
         Dim cmd As System.Data.SqlClient.SqlCommand
         cmd = cnn.CreateCommand
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted, "BANCOEliminar")
@@ -124,7 +124,7 @@ Public Class SentBancos
             Return True
         Catch e As Exception
             Try
-                myTrans.Rollback("BancoEliminar")
+                myTrans.Rollback("BANCOEliminar")
             Catch ex As System.Data.SqlClient.SqlException
                 If (Not myTrans.Connection Is Nothing) Then
 
@@ -142,7 +142,7 @@ Public Class SentBancos
         cnn = abd.Abrir
         Dim cmd As System.Data.SqlClient.SqlCommand
         cmd = cnn.CreateCommand
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted, "BancoModificar")
@@ -225,8 +225,11 @@ Public Class SentBancos
         ' The search value is bound as text against CODBANCO. Nothing becomes an empty string.
         da.SelectCommand.Parameters.AddWithValue("@CODBANCO", If(codigo_de_busqueda, ""))
         ds = New System.Data.DataSet
-        da.Fill(ds)
-        abd.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            abd.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 
