@@ -22,17 +22,17 @@ Public Class SentCuentaBancaria
     Private fecha, b As Date
 
     Public Function Insertar(ByVal numcuenta As String, ByVal CodTipoCuenta As Long, ByVal CodPlanCuenta As String, ByVal CodMoneda As Long, ByVal CodBanco As Long, ByVal descripcion As String, ByVal FECHAAPERTURA As Date, ByVal SaldoMinimo As Long, ByVal tipocuenta As String, ByVal plancuenta As String, ByVal codusuario As Integer, ByVal codempresa As Integer) As Boolean
+        ' A plan code that parses to zero is replaced by the bare word NULL, which the SQL below
+        ' concatenates unquoted, so the account is stored with no ledger account.
+        If CDbl(CodPlanCuenta) = 0 Then
+            CodPlanCuenta = "NULL"
+        End If
         cnn = New SqlConnection
         Dim conexionBD As New BD.ABD
         cnn = conexionBD.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
         b = Date.Parse(CStr(Now), formato)
         strFecha = CStr(b)
-        ' A plan code that parses to zero is replaced by the bare word NULL, which the SQL below
-        ' concatenates unquoted, so the account is stored with no ledger account.
-        If CDbl(CodPlanCuenta) = 0 Then
-            CodPlanCuenta = "NULL"
-        End If
         
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CuentaBancariaInsertar")
         cmd.Connection = cnn
@@ -41,11 +41,12 @@ Public Class SentCuentaBancaria
             sql = ""
             sql = "INSERT INTO CuentaBancaria " _
                 & "(numcuenta, codtipocuenta, codplancuenta, codmoneda, codbanco, descripcion, fechaapertura, saldominimo, codusuario, codempresa,  fecgra) " _
-                & " VALUES ( @numcuenta , " & CodTipoCuenta & ", " & CodPlanCuenta & ", " & CodMoneda & " , " & CodBanco & ", @descripcion, '" & FECHAAPERTURA & "', " & SaldoMinimo _
+                & " VALUES ( @numcuenta , " & CodTipoCuenta & ", " & CodPlanCuenta & ", " & CodMoneda & " , " & CodBanco & ", @descripcion, @fechaapertura, " & SaldoMinimo _
                 & ",  " & codusuario & " , " & codempresa & ", GETDATE ())"
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@numcuenta", If(numcuenta, ""))
             cmd.Parameters.AddWithValue("@descripcion", If(descripcion, ""))
+            cmd.Parameters.AddWithValue("@fechaapertura", FECHAAPERTURA)
             cmd.ExecuteNonQuery()
             ' Parameters are cleared because the audit call reuses this command, so the audit row
             ' runs on the same connection and transaction and commits or rolls back with the
@@ -61,7 +62,7 @@ Public Class SentCuentaBancaria
             Try
                 ' The rollback name must match the one given to BeginTransaction.
                 myTrans.Rollback("CuentaBancariaInsertar")
-            Catch ex2 As System.Data.SqlClient.SqlException
+            Catch ex2 As Exception
                 ' If the rollback fails while the transaction still has its connection, the call
                 ' returns False with no message; the message is shown only when the connection is
                 ' already gone.
@@ -119,6 +120,11 @@ Public Class SentCuentaBancaria
     End Function
 
     Public Function Modificar(ByVal numcuenta As String, ByVal codtipocuenta As Long, ByVal codplancuenta As String, ByVal codmoneda As Long, ByVal codbanco1 As Long, ByVal Descripcion As String, ByVal Fechaapertura As Date, ByVal saldominimo As Long, ByVal tipocuenta As String, ByVal plancuenta As String, ByVal codusuario As Long, ByVal codempresa As Long) As Boolean
+        ' A plan code that parses to zero becomes the bare word NULL, which clears the account's
+        ' ledger link in the UPDATE.
+        If CDbl(codplancuenta) = 0 Then
+            codplancuenta = "NULL"
+        End If
         cnn = New SqlConnection
         Dim conexionBD As New BD.ABD
         cnn = conexionBD.Abrir
@@ -128,16 +134,11 @@ Public Class SentCuentaBancaria
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CuentaBancariaModificar")
         cmd.Connection = cnn
         cmd.Transaction = myTrans
-        ' A plan code that parses to zero becomes the bare word NULL, which clears the account's
-        ' ledger link in the UPDATE.
-        If CDbl(codplancuenta) = 0 Then
-            codplancuenta = "NULL"
-        End If
         
         Try
             sql = ""
             ' codbanco is set to the same value the WHERE matches on, so this update never moves
-            ' an account to another bank, and no company filter limits which rows match.
+            ' an account to another bank, and only rows of the given company match.
             sql = "UPDATE CuentaBancaria " _
                 & "SET CODUSUARIO = " & codusuario & ", " _
                 & "CODEMPRESA = " & codempresa & ", " _
@@ -145,7 +146,7 @@ Public Class SentCuentaBancaria
                 & "codplancuenta = " & codplancuenta & ", " _
                 & "codmoneda = " & codmoneda & ", " _
                 & "codbanco = " & codbanco1 & ", " _
-                & " descripcion = @descripcion , fechaapertura = '" & Fechaapertura & "', saldominimo = " & saldominimo & ",  FECGRA = GETDATE ()  WHERE numcuenta = @numcuenta AND Codbanco = " & codbanco1 & " "
+                & " descripcion = @descripcion , fechaapertura = '" & Fechaapertura & "', saldominimo = " & saldominimo & ",  FECGRA = GETDATE ()  WHERE numcuenta = @numcuenta AND Codbanco = " & codbanco1 & " AND CODEMPRESA = " & codempresa & " "
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@descripcion", If(Descripcion, ""))
             cmd.Parameters.AddWithValue("@numcuenta", If(numcuenta, ""))
@@ -177,8 +178,11 @@ Public Class SentCuentaBancaria
         ' has none.
         da = New SqlDataAdapter("SELECT RTRIM(NUMCUENTA) As NUMCUENTA, codbanco FROM CUENTABANCARIA WHERE CODEMPRESA = " & cod_empresa & "", cnn)
         ds = New DataSet
-        da.Fill(ds)
-        conexionBD.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            conexionBD.Cerrar(cnn)
+        End Try
         Return ds
 
     End Function
@@ -210,8 +214,11 @@ Public Class SentCuentaBancaria
         da = New SqlDataAdapter(sql, cnn)
         da.SelectCommand.Parameters.AddWithValue("@numcuenta", If(codigo_de_busqueda, ""))
         ds = New DataSet
-        da.Fill(ds)
-        conexionBD.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            conexionBD.Cerrar(cnn)
+        End Try
         Return ds
 
     End Function
