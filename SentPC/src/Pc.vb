@@ -170,10 +170,13 @@ Codigo_Sucursal & ", " & _
         " WHERE CODEMPRESA = " & Codigo_De_Empresa & _
         " ORDER BY IP"
         da = New SqlDataAdapter(sql, cnn)
-        ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
-        Return ds
+        Try
+            ds = New DataSet
+            da.Fill(ds)
+            Return ds
+        Finally
+            ser.Cerrar(cnn)
+        End Try
     End Function
 
     '*************** RECORRER POR DESCRIPCION ****************
@@ -191,10 +194,13 @@ Codigo_Sucursal & ", " & _
         " WHERE P.IP = @IP AND P.CodEmpresa = " & Codigo_De_Empresa & " AND P.CODSUCURSAL = S.CODSUCURSAL"
         da = New SqlDataAdapter(sql, cnn)
         da.SelectCommand.Parameters.AddWithValue("@IP", If(Codigo_De_Pc, String.Empty))
-        ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
-        Return ds
+        Try
+            ds = New DataSet
+            da.Fill(ds)
+            Return ds
+        Finally
+            ser.Cerrar(cnn)
+        End Try
     End Function
 
 End Class
