@@ -133,16 +133,16 @@ Public Class Comprobante
                 ByVal Ncredito As String, ByVal Ndebito As String, ByVal Otros As String, ByVal codPlancuenta As String, ByVal numcomprobante As String, _
                 ByVal plancuenta As String, ByVal codempresa As Long) As Boolean
 
+        ' CDbl raises on empty or non-numeric text and sits outside the Try, so the caller gets
+        ' the exception rather than False. The "Null" marker must match the check at
+        ' @CODPLANCUENTA exactly.
+        If CDbl(codPlancuenta) = 0 Then codPlancuenta = "Null"
+
         cnn = New SqlConnection
         cnn = ser.Abrir
 
         b = Date.Parse(Now, formato)
         strFecha = b
-
-        ' CDbl raises on empty or non-numeric text and sits outside the Try, so the caller gets
-        ' the exception rather than False. The "Null" marker must match the check at
-        ' @CODPLANCUENTA exactly.
-        If CDbl(codPlancuenta) = 0 Then codPlancuenta = "Null"
 
         Try
             sql = ""
