@@ -50,13 +50,14 @@ Public Class SentTipoCredito
 
         ' codigo is 0 only when Maximo yields -1; that case is forced to 1.
         If codigo = 0 Then codigo = 1
-        fechaActual = Date.Parse(Now, formato)
+        fechaActual = Now
         strFecha = fechaActual
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoCreditoInsertar")
 
         comando.Connection = cnn
         comando.Transaction = myTrans
 
+        Try
         ' Only one type per company may carry priority 1. These calls run before the insert and
         ' are handed neither comando nor myTrans.
         If CDbl(prioridad) = 1 Then
@@ -71,7 +72,6 @@ Public Class SentTipoCredito
             CodPlanCuenta = "NULL"
         End If
 
-        Try
             sql = ""
             sql = "INSERT INTO TipoCredito (codTipoCredito, numTipoCredito, codplancuenta, desTipoCredito, CODUSUARIO, CODEMPRESA, PRIORIDAD, FECGRA) " & _
                    " VALUES (" & codigo & ", @numTipoCredito, @codPlanCuenta, @desTipoCredito, " & usugra & "," & codempresa & ", @prioridad, getdate ())"
@@ -176,6 +176,7 @@ Public Class SentTipoCredito
         comando.Connection = cnn
         comando.Transaction = myTrans
 
+        Try
         ' This clears the company's current priority before the update, outside myTrans, exactly
         ' as in Insertar.
         If CDbl(prioridad) = 1 Then
@@ -184,7 +185,6 @@ Public Class SentTipoCredito
             End If
         End If
 
-        Try
 
             If CodPlanCuenta = "0" Then
                 CodPlanCuenta = "NULL"
@@ -237,11 +237,14 @@ Public Class SentTipoCredito
         Dim obj As New ABD
         cnn = obj.Abrir()
         da = New SqlDataAdapter
-        da = New SqlDataAdapter("SELECT codtipocredito FROM TIPOCREDITO WHERE CODEMPRESA = " & cod_empresa & "", cnn)
-        ds = New DataSet
-        da.Fill(ds)
-        DsRecorrerCodigo = ds
-        obj.Cerrar(cnn)
+        Try
+            da = New SqlDataAdapter("SELECT codtipocredito FROM TIPOCREDITO WHERE CODEMPRESA = " & cod_empresa & "", cnn)
+            ds = New DataSet
+            da.Fill(ds)
+            DsRecorrerCodigo = ds
+        Finally
+            obj.Cerrar(cnn)
+        End Try
     End Function
 #End Region
 
@@ -273,11 +276,14 @@ Public Class SentTipoCredito
                 "T.PRIORIDAD " & _
                 "FROM TIPOCREDITO T " & _
                 "WHERE T.codtipocredito = " & codigo_de_busqueda & " AND T.CODEMPRESA = " & codigo_empresa & ""
-        da = New SqlDataAdapter(sql, cnn)
-        ds = New DataSet
-        da.Fill(ds)
-        DsRecorrerDescripcion = ds
-        obj.Cerrar(cnn)
+        Try
+            da = New SqlDataAdapter(sql, cnn)
+            ds = New DataSet
+            da.Fill(ds)
+            DsRecorrerDescripcion = ds
+        Finally
+            obj.Cerrar(cnn)
+        End Try
     End Function
 #End Region
 
