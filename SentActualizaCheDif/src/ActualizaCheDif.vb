@@ -68,8 +68,11 @@ Public Class ActualizaCheDif
         da.SelectCommand.Parameters.AddWithValue("@HFECHAVENC", If(HFECHAVENC, ""))
         da.SelectCommand.Parameters.AddWithValue("@CODEMPRESA", CODEMPRESA)
         ds = New DataSet
-        da.Fill(ds)
-        a.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            a.Cerrar(cnn)
+        End Try
         Actualiza = ds
     End Function
 
@@ -183,8 +186,11 @@ Public Class ActualizaCheDif
         da = New SqlClient.SqlDataAdapter(sql, cnn)
         da.SelectCommand.Parameters.AddWithValue("@CODEMPRESA", cod_empresa)
         ds = New DataSet
-        da.Fill(ds)
-        a.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            a.Cerrar(cnn)
+        End Try
         DsRecorrerCodigo = ds
     End Function
     ''' <summary>
@@ -204,8 +210,11 @@ Public Class ActualizaCheDif
         da.SelectCommand.Parameters.AddWithValue("@CODBANCO", If(codigo_de_busqueda, ""))
         da.SelectCommand.Parameters.AddWithValue("@CODEMPRESA", codigo_empresa)
         ds = New DataSet
-        da.Fill(ds)
-        a.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            a.Cerrar(cnn)
+        End Try
         DsRecorrerDescripcion = ds
     End Function
 End Class
