@@ -269,16 +269,15 @@ Public Class SentTipoDebito
         cnn = New SqlConnection
         cnn = ABD.Abrir
 
-        b = DateTime.Parse(Now, formato)
+        b = Now
         strFecha = b
         Dim valor As String = "0"
         Dim valor2 As String = "1"
         Try
             sql = ""
-            ' FECGRA is sent as the text in strFecha, so the server must be able to read that date
-            ' format. The other methods use GETDATE() instead.
-            sql = "UPDATE TipoDebito SET CODUSUARIO = '" & cod_Usuario & "', FECGRA = '" & strFecha & _
-            "', PRIORIDAD = '" & valor & "' WHERE PRIORIDAD = '" & valor2 & "' AND CODEMPRESA = " & cod_empresa & " "
+            ' FECGRA is set with GETDATE(), as in the other methods.
+            sql = "UPDATE TipoDebito SET CODUSUARIO = '" & cod_Usuario & "', FECGRA = GETDATE ()" & _
+            ", PRIORIDAD = '" & valor & "' WHERE PRIORIDAD = '" & valor2 & "' AND CODEMPRESA = " & cod_empresa & " "
             cmd = New SqlCommand(sql, cnn)
             cmd.ExecuteNonQuery()
         Catch
