@@ -451,26 +451,10 @@ Public Class ActualizaCheDif
     End Sub
 
     ''' <summary>
-    ''' Returns False, the default, as soon as one check fails. The two codes are compared as
-    ''' numbers only when both are numeric, otherwise as strings: "9" and "10" pass as numbers,
-    ''' while "9A" against "10A" fails because "9" sorts after "1".
+    ''' Returns False, the default, as soon as one check fails. The bank and the account are not
+    ''' a range, so they are not compared with each other.
     ''' </summary>
     Function Validaciones() As Boolean
-        If TextBox1.Text.Trim.Length <> 0 And TextBox2.Text.Trim.Length <> 0 Then
-            If IsNumeric(TextBox1.Text) And IsNumeric(TextBox2.Text) Then
-                If Val(TextBox1.Text) > Val(TextBox2.Text) Then
-                    Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
-                    TextBox2.Focus()
-                    Exit Function
-                End If
-            Else
-                If TextBox1.Text > TextBox2.Text Then
-                    Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
-                    TextBox2.Focus()
-                    Exit Function
-                End If
-            End If
-        End If
         ' Equal dates are accepted; only a Hasta earlier than the Desde is rejected.
         If Fecha1.FechaCadena <> "" And Fecha2.FechaCadena <> "" Then
             If Fecha2.FechaDate < Fecha1.FechaDate Then
@@ -500,6 +484,7 @@ Public Class ActualizaCheDif
                 TextBox1.Focus()
             End If
         Else
+            TextBox1.Tag = 0
             Label18.Text = ""
             TextBox2.Text = ""
             Label30.Text = ""
@@ -626,6 +611,7 @@ Public Class ActualizaCheDif
             Dim cnav As New SqlClient.SqlConnection
             Dim i As Integer
             cnav = Abd.Abrir()
+            Try
             Dim Encontrado As Integer = 0
             ' Rows are read from the table named "Table", the name a DataAdapter gives the first
             ' result set it fills.
@@ -658,8 +644,10 @@ Public Class ActualizaCheDif
                     Mensaje("El Proceso se realizo con Exito")
                 End If
             End If
+            Finally
             cnav.Close()
             Abd.Cerrar(cnav)
+            End Try
         Else
             Mensaje("No Existen Datos para Procesar")
         End If
