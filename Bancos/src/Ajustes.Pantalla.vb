@@ -2,6 +2,8 @@ Imports System.Data.OleDb
 Partial Public Class Ajustes
     Inherits System.Windows.Forms.Form
 
+    Private detalleAgregado As Boolean
+
     Public Sub Mensaje(ByVal mensaje_a_desplegar As String)
 
         WinPopup1.WinPopupAutoShow = True
@@ -382,6 +384,7 @@ Partial Public Class Ajustes
         EstadoDetalle = 2
     End Sub
     Public Sub agregarDetalle()
+        detalleAgregado = False
         If TextBox9.TextLength = 0 Then
             Mensaje("Debe cargar un Producto")
             TextBox9.Focus()
@@ -413,6 +416,7 @@ Partial Public Class Ajustes
             ' agregamos la tabla de detalle a la grilla
 
             dgDetalle.DataSource = myDataSet.tables("detAjustes")
+            detalleAgregado = True
 
         End If
 
@@ -441,13 +445,14 @@ Partial Public Class Ajustes
         txtFocus.Focus()
     End Sub
     ''' <summary>
-    ''' txtFocus carries a command in its Text, and focusing it runs that command. After "linea" the
-    ''' Text changes to "agregarNuevoDetalle()", so the second If also runs in the same call and
-    ''' clears the detail fields for the next entry.
+    ''' txtFocus carries a command in its Text, and focusing it runs that command. When "linea" adds
+    ''' a line, the Text changes to "agregarNuevoDetalle()", so the second If also runs in the same
+    ''' call and clears the detail fields for the next entry.
     ''' </summary>
     Private Sub txtFocus_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFocus.GotFocus
         If txtFocus.Text = "linea" Then
             agregarDetalle()
+            If Not detalleAgregado Then Exit Sub
             txtFocus.Text = "agregarNuevoDetalle()"
             txtFocus.Focus()
         End If
