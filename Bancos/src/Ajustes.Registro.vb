@@ -69,7 +69,7 @@ Partial Public Class Ajustes
         ' Only the last detail row is checked. A trailing row with CodProducto 0 makes the voucher
         ' count as having no detail lines.
         Dim vl As Integer = detAjustes.Rows.Count
-        If detAjustes.Rows(vl - 1)("CodProducto") = 0 Then
+        If vl = 0 OrElse detAjustes.Rows(vl - 1)("CodProducto") = 0 Then
             Mensaje("El comprobante número " & Me.TextBox4.Text & " no contiene lineas de Detalle ")
             Exit Sub
         End If
@@ -262,8 +262,6 @@ Partial Public Class Ajustes
                 TextBox10.Text = dr.Item("desproducto")
                 TxtMoneda3.Text = dr.Item("cantidadAJUSTE")
                 TxtMoneda4.Text = dr.Item("costoultimo")
-                ' The line total is cost times quantity, for example 12.50 × 4 = 50.
-                TxtMoneda6.Text = CDbl(TxtMoneda4.TxtMonedaBase) * CDbl(TxtMoneda3.TxtMonedaBase)
                 TextBox10.Tag = dr.Item("codmoneda")
 
                 TxtMoneda18.Text = dr.Item("costoultimo")
@@ -279,6 +277,8 @@ Partial Public Class Ajustes
 
                 Me.TxtMoneda3.TextoSQL(TxtMoneda3.Text)
                 Me.TxtMoneda4.TextoSQL(TxtMoneda4.Text)
+                ' The line total is cost times quantity, for example 12.50 × 4 = 50.
+                TxtMoneda6.Text = Val(TxtMoneda4.TxtMonedaBase) * Val(TxtMoneda3.TxtMonedaBase)
                 Me.TxtMoneda6.TextoSQL(TxtMoneda6.Text)
                 CotizacionMonedaProducto()
 
@@ -476,7 +476,6 @@ Partial Public Class Ajustes
         ' The chosen key is taken only when the dialog returns OK.
         If frmBuscaProducto.DialogResult = Windows.Forms.DialogResult.OK Then
             Dim ParamResultado As Parametros = frmBuscaProducto.ResultadoBusqueda
-            TextBox1.Text = ParamResultado.CodBuscar
             campo_clave_tablas = ParamResultado.CodBuscar
         End If
         frmBuscaProducto.Dispose()
