@@ -171,8 +171,16 @@ Partial Public Class Ajustes
                 Dim res As Decimal
 
                 coti_prod_eur = TxtMoneda4.Text
+                If TxtMoneda15.Text.Length = 0 Or TxtMoneda1.Text.Length = 0 Then
+                    Mensaje("No existe una cotización cargada para la fecha " & TextBox5.Text & " , por favor ingrese una")
+                    Exit Sub
+                End If
                 coti_moneda_prod = TxtMoneda15.Text
                 coti_moneda_mopred = TxtMoneda1.Text
+                If coti_moneda_mopred = 0 Then
+                    Mensaje("No existe una cotización cargada para la fecha " & TextBox5.Text & " , por favor ingrese una")
+                    Exit Sub
+                End If
 
                 res = 0
                 res = coti_prod_eur * coti_moneda_prod
