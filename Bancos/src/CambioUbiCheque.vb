@@ -38,6 +38,7 @@ Public Class CambioUbiCheque
     ''' The base class is not called, so the default background never paints over the gradient.
     ''' </summary>
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
+        If Me.ClientRectangle.Width = 0 OrElse Me.ClientRectangle.Height = 0 Then Return
         Using b As System.Drawing.Brush = New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, Me.TopLeftColor.Color, Me.BottomRightColor.Color, Drawing2D.LinearGradientMode.ForwardDiagonal)
             Try
                 e.Graphics.FillRectangle(b, Me.ClientRectangle)
@@ -394,7 +395,8 @@ Public Class CambioUbiCheque
             datosCheque(CLng(Val(TextBox3.Tag)))
         Else
             TextBox4.Text = "" : TextBox4.Tag = 0
-            Label4.Text = ""
+            TextBox23.Text = "" : TextBox23.Tag = 0
+            Label30.Text = ""
             Label9.Text = ""
             TxtMoneda1.Text = ""
             TxtMoneda2.Text = ""
