@@ -629,10 +629,11 @@ Public Class ChequesEmitidos
             dt = funcion.Moneda_Cotizacion(EmpCodigo, TextBox19.Tag, Fecha2.FechaCadena).Tables("Table")
             TxtMoneda1.TextoSQL(dt.Rows(0).Item("COTIZACION1VENTA"))
         Catch ex As Exception
+            TxtMoneda1.Text = ""
         Finally
-            ' A missing row leaves the previous text in place, and a zero rate also asks the user
+            ' A missing row clears the rate, and an empty or zero rate asks the user
             ' to enter one.
-            If CDbl(TxtMoneda1.Text) = 0 Or TxtMoneda1.Text = "" Then Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una")
+            If TxtMoneda1.Text = "" OrElse CDbl(TxtMoneda1.Text) = 0 Then Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una")
         End Try
     End Sub
     ''' <summary>
