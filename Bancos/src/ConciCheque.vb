@@ -670,7 +670,7 @@ Public Class ConciCheque
         Principal.NumCodigoBus = "Numcuenta"
         Principal.DescripcionBus = "Descripcion"
         Principal.NombretablaBus = "CUENTABANCARIA"
-        buscarp.sentencia_where = " CODBANCO = " & NumeroSql(TextBox14.Text) & " and CODEMPRESA = "
+        buscarp.sentencia_where = " CODBANCO = " & NumeroSql(TextBox14.Tag) & " and CODEMPRESA = "
         buscarp.Text = "CUENTABANCARIA"
         buscarp.ShowDialog()
         If buscarp.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -789,6 +789,7 @@ Public Class ConciCheque
         TextBox2.DataBindings.Clear()
         TextBox3.DataBindings.Clear()
         TextBox4.DataBindings.Clear()
+        TextBox5.DataBindings.Clear()
         TxtMoneda1.DataBindings.Clear()
         TextBox7.DataBindings.Clear()
         TextBox8.DataBindings.Clear()
@@ -1622,6 +1623,7 @@ Public Class ConciCheque
                 Finally
                     ' This runs in Finally, so it also runs when reading the rows failed. An empty
                     ' printer name shows a message and closes the whole form.
+                    dr.Close()
                     If nomImpresora = "" Then
                         Mensaje("No ha seleccionado una impresora")
                         Me.Close()
@@ -1630,7 +1632,6 @@ Public Class ConciCheque
                         Me.Mensaje("El Cheque se Impimio Correctamente")
 
                     End If
-                    dr.Close()
                 End Try
             Catch
                 Mensaje("No ha seleccionado una impresora")
@@ -1663,7 +1664,7 @@ Public Class ConciCheque
         End Try
         informe = informe & "\" & Nombre_reporte & ".rpt"
         Dim cr As New ReportDocument
-
+        Try
         cr.Load(informe)
         Dim margin As PageMargins = cr.PrintOptions.PageMargins
         margin.bottomMargin = 350
@@ -1676,7 +1677,10 @@ Public Class ConciCheque
         cr.PrintOptions.PrinterName = printerName
         ' Prints one copy, not collated, with start and end page 0, which means all pages.
         cr.PrintToPrinter(1, False, 0, 0)
-
+        Finally
+            cr.Close()
+            cr.Dispose()
+        End Try
     End Sub
 
     Public Function ImpCheque() As DataSet
@@ -1759,7 +1763,7 @@ Public Class ConciCheque
             ' currency.
             Nombre_Reporte = ""
             Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox15, Label21, "CODTIPOCHEQUE", "TIPOCHEQUE", "DESTIPOCHEQUE", "NUMTIPOCHEQUE", EmpCodigo))
-            Nombre_Reporte = sentFuncion.Descripcion_Tabla("NOMREPORT", "CHEQUERA", "NUMCUENTA", TextBox5.Text, CStr(EmpCodigo) & "  and CODBANCO = " & NumeroSql(TextBox14.Text) & "" & "  and CODTIPOCHEQUE = " & NumeroSql(TextBox15.Text) & "")
+            Nombre_Reporte = sentFuncion.Descripcion_Tabla("NOMREPORT", "CHEQUERA", "NUMCUENTA", TextBox5.Text, CStr(EmpCodigo) & "  and CODBANCO = " & NumeroSql(TextBox14.Tag) & "" & "  and CODTIPOCHEQUE = " & NumeroSql(TextBox15.Text) & "")
             MonedaCotizacion()
         End If
     End Sub

@@ -24,6 +24,12 @@ Namespace CrystalDecisions.CrystalReports.Engine
             conjunto = dataSet
         End Sub
 
+        ' Unloads the report: its layout's name and its data are let go.
+        Public Sub Close()
+            archivo = ""
+            conjunto = Nothing
+        End Sub
+
         Public ReadOnly Property PrintOptions() As PrintOptions
             Get
                 Return opciones
