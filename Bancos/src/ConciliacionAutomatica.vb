@@ -443,7 +443,7 @@ Public Class ConciliacionAutomatica
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                TextBox4.Focus()
+                TextBox5.Focus()
             Case Keys.Down
                 TextBox2.Focus()
         End Select
