@@ -644,7 +644,6 @@ Public Class ConciliacionCreditos
                     FechaConcilia = ""
                 End Try
             Else
-                Mensaje("Verifique Fecha No valida...")
             End If
         Catch ex As Exception
 
@@ -658,9 +657,9 @@ Public Class ConciliacionCreditos
             Mensaje("No Existen Depositos a Conciliar")
             Exit Sub
         Else
-            ' The bound is dtDetalle but the rows read are detConci's. This relies on
-            ' AsignarDataBindsGrilla building exactly one detConci row per dtDetalle row.
-            For i = 0 To dtDetalle.Rows.Count - 1
+            ' The bound and the rows read are both detConci's, so a partial load still stays in
+            ' range.
+            For i = 0 To detConci.Rows.Count - 1
                 If detConci.Rows(i)("CONCILIAR") = True Then
                     cantidad = cantidad + 1
 
