@@ -20,7 +20,13 @@ Partial Public Class CreditosEgresos
         Try
             dtCheque = sentCreditos.DsRecorrerDatosCheque(Val(TextBox13.Tag), RTrim(TextBox15.Text.Trim))
         Catch ex As Exception
+            MsgBox(ex.ToString)
+            Exit Sub
         End Try
+        If dtCheque.Rows.Count = 0 Then
+            Mensaje("Cheque no existe", WinPopup1)
+            Exit Sub
+        End If
         TxtMoneda1.TxtMonedaDecimales = canDecimales
         TxtMoneda1.Text = dtCheque.Rows.Item(0)("IMPORTE")
         TxtMoneda1.TextoSQL(TxtMoneda1.Text)
@@ -370,6 +376,7 @@ Partial Public Class CreditosEgresos
 
         dt = sentCreditos.DsRecorrerDatosChequeSinDepositar(Val(EmpCodigo), CondR)
         dtCheque.Rows.Clear()
+        totales()
         Try
             For i = 0 To dt.Rows.Count - 1 Step +1
                 TxtMoneda1.Text = dt.Rows.Item(i).Item("IMPORTE")
