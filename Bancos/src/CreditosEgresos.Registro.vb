@@ -101,7 +101,7 @@ Partial Public Class CreditosEgresos
                 Mensaje("Registro guardado correctamente", WinPopup1)
             Else
                 Mensaje("El registro no se ha guardado", WinPopup1)
-                Limpiar()
+                Exit Sub
             End If
         End If
 
@@ -263,6 +263,7 @@ Partial Public Class CreditosEgresos
                 Mensaje("Registro no fue Eliminado", WinPopup1)
             End If
         End If
+        Msg.Dispose()
 
     End Sub
 
