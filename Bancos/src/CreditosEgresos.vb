@@ -432,6 +432,7 @@ Partial Public Class CreditosEgresos
             MakeTableCheque()
             MakeTableBilletes()
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
         End Try
     End Sub
@@ -478,6 +479,7 @@ Partial Public Class CreditosEgresos
             cmdGrabar.Text = "&Grabar Mod."
             TextBox9.Focus()
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
         End Try
     End Sub
