@@ -451,7 +451,7 @@ Public Class CuentaBancaria
                 Mensaje("Registro guardado correctamente")
             Else
                 Mensaje("El registro no se ha guardado")
-                Limpiar()
+                Exit Sub
             End If
         End If
         If cmdGrabar.Text = "&Grabar Mod." Then
@@ -776,11 +776,14 @@ Public Class CuentaBancaria
         Dim tecla As Short
         Dim str As Object
         tecla = Asc(e.KeyChar)
-        str = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789*" + Chr(8) + Chr(13) + " "
+        str = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789*-" + Chr(8) + Chr(13) + " "
         If InStr(str, Chr(tecla)) = 0 Then
             tecla = 0
         End If
         If tecla = 13 Then TextBox2.Focus()
+        If tecla = 0 Then
+            e.Handled = True
+        End If
 
     End Sub
 
@@ -864,6 +867,7 @@ Public Class CuentaBancaria
         str = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789*" + Chr(8) + Chr(13) + " "
         If InStr(str, Chr(tecla)) = 0 Then
             tecla = 0
+            e.Handled = True
         Else
             If tecla = 13 Then TextBox6.Focus()
             If tecla = 42 Then
@@ -949,7 +953,7 @@ Public Class CuentaBancaria
             e.Handled = True
         End If
 
-        If tecla <> 8 And e.KeyChar <> "/" And (TextBox1.Text.Trim.Length = 2 Or TextBox1.Text.Trim.Length = 5) Then
+        If tecla <> 8 And tecla <> 0 And tecla <> 13 And e.KeyChar <> "/" And (TextBox1.Text.Trim.Length = 2 Or TextBox1.Text.Trim.Length = 5) Then
             TextBox1.AppendText("/")
         End If
 
@@ -1067,10 +1071,12 @@ Public Class CuentaBancaria
 
             TextBox7.Text = TextBox7.Text.ToUpper
             If cmdGrabar.Text = "&Grabar" Then
-                Me.TextBox3.Text = sentFuncion.Descripcion_Tabla("CODMONEDA", "CUENTABANCARIA", "NUMCUENTA", Me.TextBox5.Text, EmpCodigo)
-                decimales = sentFuncion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", Me.TextBox7.Text, EmpCodigo)
-                If Val(decimales) = 0 Then
-                    candecimal = 0
+                Me.TextBox3.Text = sentFuncion.Descripcion_Tabla("CODMONEDA", "CUENTABANCARIA", "NUMCUENTA", Me.TextBox7.Text, EmpCodigo)
+                If Me.TextBox3.Text.Trim <> "" Then
+                    decimales = Val(sentFuncion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", Me.TextBox3.Text, EmpCodigo))
+                    If Val(decimales) = 0 Then
+                        candecimal = 0
+                    End If
                 End If
                 NumeroCuenta = sentFuncion.Validar_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", TextBox7.Text, EmpCodigo & "  and CODBANCO = " & CodigoBanco & "")
                 If NumeroCuenta <> 0 Then
@@ -1245,7 +1251,7 @@ Public Class CuentaBancaria
     End Sub
 
     Private Sub TextBox1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.GotFocus
-        Me.TextBox1.Text = Date.Today.ToShortDateString
+        If Me.TextBox1.Text.Trim = "" Then Me.TextBox1.Text = Date.Today.ToShortDateString
     End Sub
 
     Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
