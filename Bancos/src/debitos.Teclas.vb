@@ -198,7 +198,7 @@ Partial Public Class debitos
         If cmdGrabar.Enabled = True And TextBox5.Text.Trim <> "" Then
 
             TextBox6.Text = sentFuncion.Validar_Tabla("CODBANCO", "CUENTABANCARIA", _
-                                              "NUMCUENTA", TextBox5.Text, EmpCodigo)
+                                              "NUMCUENTA", TextBox5.Text, EmpCodigo & "  and CODBANCO = " & Val(TextBox14.Tag))
             If TextBox6.Text = 0 Then
                 Mensaje("La Cuenta no coincide con el Banco")
                 TextBox5.Focus()
@@ -350,7 +350,7 @@ Partial Public Class debitos
         If KeyAscii = 0 Then
             e.Handled = True
         End If
-        If KeyAscii <> 8 And e.KeyChar <> "/" And (TextBox4.Text.Trim.Length = 2 Or TextBox4.Text.Trim.Length = 5) Then
+        If KeyAscii <> 8 And KeyAscii <> 0 And KeyAscii <> 13 And e.KeyChar <> "/" And (TextBox4.Text.Trim.Length = 2 Or TextBox4.Text.Trim.Length = 5) Then
             TextBox4.AppendText("/")
         End If
     End Sub
@@ -410,6 +410,9 @@ Partial Public Class debitos
                 TxtMoneda1.Focus()
             End If
         End If
+        If KeyAscii = 0 Then
+            e.Handled = True
+        End If
     End Sub
     Private Sub TxtMoneda3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda3.Validated
         If cmdGrabar.Enabled = True Then
@@ -456,7 +459,7 @@ Partial Public Class debitos
                 TextBox7.Focus()
             End If
         End If
-        If KeyAscii <> 8 And e.KeyChar <> "/" And (TextBox16.Text.Trim.Length = 2 Or TextBox16.Text.Trim.Length = 5) Then
+        If KeyAscii <> 8 And KeyAscii <> 0 And KeyAscii <> 13 And e.KeyChar <> "/" And (TextBox16.Text.Trim.Length = 2 Or TextBox16.Text.Trim.Length = 5) Then
             TextBox16.AppendText("/")
         End If
         If KeyAscii = 0 Then
