@@ -87,15 +87,25 @@ Public Class DepositoFechaVenta
                 If xmlNode.Attributes.GetNamedItem("key").Value = "DepositosRealizadosColor1" Then
                     ' Color.FromName gives a colour with an ARGB value of 0 for a name it does not
                     ' recognise.
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = LeerColor(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = "DepositosRealizadosColor2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = LeerColor(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
 
     End Sub
+    ''' <summary>
+    ''' Reads a colour saved by its Name: a known colour name, or the hexadecimal ARGB name of a
+    ''' custom colour.
+    ''' </summary>
+    Private Function LeerColor(ByVal valor As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then c = System.Drawing.Color.FromArgb(argb)
+        Return c
+    End Function
     ''' <summary>
     ''' Rewrites only the add nodes already in the file; keys that are missing are not created. The
     ''' file is saved back beside the assembly, so that folder must be writable when the form
@@ -493,7 +503,7 @@ Public Class DepositoFechaVenta
     End Sub
     ''' <summary>
     ''' Loads the selling rate of the currency in TextBox19.Tag for the date in Fecha2. On any
-    ''' failure TxtMoneda1 is not written and keeps the rate it held before.
+    ''' failure TxtMoneda1 is cleared so no earlier rate remains.
     ''' </summary>
     Private Sub MonedaCotizacion()
         Try
@@ -501,8 +511,9 @@ Public Class DepositoFechaVenta
             tabla = funcion.Moneda_Cotizacion(EmpCodigo, TextBox19.Tag, Fecha2.FechaCadena).Tables("Table")
             TxtMoneda1.TextoSQL(tabla.Rows(0).Item("COTIZACION1VENTA"))
         Catch ex As Exception
+            TxtMoneda1.Text = ""
         Finally
-            If TxtMoneda1.Text = 0 Or TxtMoneda1.Text = "" Then Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una")
+            If TxtMoneda1.Text = "" OrElse TxtMoneda1.Text = 0 Then Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una")
         End Try
     End Sub
 
