@@ -146,7 +146,7 @@ Public Class DesConciCheque
     ''' <summary>
     ''' Moves focus to the next sibling, skipping at most one hidden sibling, and then back. Leaving
     ''' and re-entering runs the active control's Validated and GotFocus handlers again. So if
-    ''' TextBox4, TextBox16 or TextBox17 is active, its GotFocus handler rewrites its date on every
+    ''' TextBox4, TextBox16 or TextBox17 is active, its GotFocus handler runs again on every
     ''' activation. Any failure, such as no active control or an index past the last sibling, is
     ''' swallowed.
     ''' </summary>
@@ -479,12 +479,13 @@ Public Class DesConciCheque
     ''' <summary>
     ''' Sets the conciliado flag sent to DModificar. If the due date (TextBox16) is after the
     ''' document date (TextBox4), type "1" gives 1 and any other type gives 2. Otherwise any type
-    ''' other than "1" gives 2, and type "1" stays 0. CDate needs both fields to hold dates, or it
-    ''' raises an exception that is not caught here.
+    ''' other than "1" gives 2, and type "1" stays 0. An empty due date counts as not after the
+    ''' document date; otherwise CDate needs both fields to hold dates, or it raises an exception
+    ''' that is not caught here.
     ''' </summary>
     Public Sub Grabar()
         Dim conciliado As Integer = 0
-        If CDate(TextBox16.Text) > CDate(TextBox4.Text) Then
+        If TextBox16.Text.Trim <> "" AndAlso CDate(TextBox16.Text) > CDate(TextBox4.Text) Then
             If TextBox2.Text = "1" Then
                 conciliado = 1
             Else
@@ -560,6 +561,7 @@ Public Class DesConciCheque
                 Mensaje("Registro no fue Eliminado")
             End If
         End If
+        msg.Dispose()
     End Sub
     Public Sub Primero()
         ' muestra el primer registro
@@ -658,7 +660,7 @@ Public Class DesConciCheque
 
     ''' <summary>
     ''' Sets the shared lookup globals before ShowDialog, so they must not change while the dialog
-    ''' is open. The bank filter uses the bank number text, not the code in the Tag.
+    ''' is open. The bank filter uses the bank code in the Tag.
     ''' </summary>
     Public Sub Buscar_Cuenta()
 
@@ -667,7 +669,7 @@ Public Class DesConciCheque
         NumCodigoBus = "Numcuenta"
         DescripcionBus = "Descripcion"
         NombretablaBus = "CUENTABANCARIA"
-        buscador.sentencia_where = " CODBANCO = " & CodigoNumerico(TextBox14.Text) & " and CODEMPRESA = "
+        buscador.sentencia_where = " CODBANCO = " & CodigoNumerico(TextBox14.Tag) & " and CODEMPRESA = "
         buscador.Text = "CUENTABANCARIA"
         buscador.ShowDialog()
 
@@ -894,6 +896,10 @@ Public Class DesConciCheque
         Label16.DataBindings.Clear()
         Label17.DataBindings.Clear()
 
+        Nombre_Reporte = ""
+        If Tcheque = TextBox2.Text Then
+            Nombre_Reporte = sentFuncion.Descripcion_Tabla("NOMREPORT", "CHEQUERA", "NUMCUENTA", TextBox5.Text, EmpCodigo & "  and CODBANCO = " & CodigoNumerico(TextBox14.Tag) & "" & "  and CODTIPOCHEQUE = " & CodigoNumerico(TextBox15.Text) & "")
+        End If
     End Sub
 #End Region
 
@@ -1358,11 +1364,11 @@ Public Class DesConciCheque
         End If
     End Sub
     ''' <summary>
-    ''' Overwrites the document date with today on every focus, whatever the loaded record held.
+    ''' Fills an empty document date with today on focus; a loaded record keeps its date.
     ''' </summary>
     Private Sub TextBox4_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.GotFocus
 
-        TextBox4.Text = Date.Today.ToShortDateString
+        If TextBox4.Text.Trim = "" Then TextBox4.Text = Date.Today.ToShortDateString
     End Sub
     ''' <summary>
     ''' In edit mode, a non-empty account must resolve to a bank code. A result of 0 shows a message
@@ -1683,6 +1689,7 @@ Public Class DesConciCheque
                     End While
                 Catch
                 Finally
+                    dr.Close()
                     ' With no printer found, the whole form closes after the message, not just the
                     ' print action.
                     If nomImpresora = "" Then
@@ -1692,10 +1699,10 @@ Public Class DesConciCheque
                         PrintReport(nomImpresora, Nombre_Reporte)
                         Mensaje("El Cheque se Impimio Correctamente")
                     End If
-                    dr.Close()
                 End Try
             Catch
                 Mensaje("No ha seleccionado una impresora")
+                msg.Dispose()
                 Exit Sub
             End Try
         End If
@@ -1818,15 +1825,14 @@ Public Class DesConciCheque
         buscador.Dispose()
     End Sub
     ''' <summary>
-    ''' Here the report lookup filters on TextBox14.Text, the bank number, whereas AsignarDataBinds
-    ''' uses TextBox14.Tag, the bank code.
+    ''' Here the report lookup filters on TextBox14.Tag, the bank code, as AsignarDataBinds does.
     ''' </summary>
     Private Sub TextBox15_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox15.Validated
         If cmdGrabar.Enabled Then
             Nombre_Reporte = ""
             Mensaje(sentFuncion.validacion_codigo_tabla_dependiente _
         (cmdGrabar, TextBox15, Label21, "CODTIPOCHEQUE", "TIPOCHEQUE", "DESTIPOCHEQUE", "NUMTIPOCHEQUE", EmpCodigo))
-            Nombre_Reporte = sentFuncion.Descripcion_Tabla("NOMREPORT", "CHEQUERA", "NUMCUENTA", TextBox5.Text, EmpCodigo & "  and CODBANCO = " & CodigoNumerico(TextBox14.Text) & "  and CODTIPOCHEQUE = " & CodigoNumerico(TextBox15.Text) & "")
+            Nombre_Reporte = sentFuncion.Descripcion_Tabla("NOMREPORT", "CHEQUERA", "NUMCUENTA", TextBox5.Text, EmpCodigo & "  and CODBANCO = " & CodigoNumerico(TextBox14.Tag) & "  and CODTIPOCHEQUE = " & CodigoNumerico(TextBox15.Text) & "")
             MonedaCotizacion()
         End If
     End Sub
@@ -1913,9 +1919,9 @@ Public Class DesConciCheque
             e.Handled = True
         End If
         ' Auto-inserts the date separators. KeyPress fires before the typed character is inserted,
-        ' so keys 1 2 3 4 give "12/34". This runs even when the key was rejected above, and also
-        ' for Enter, whenever the trimmed length is 2 or 5.
-        If KeyAscii <> 8 And e.KeyChar <> "/" And (TextBox17.Text.Trim.Length = 2 Or TextBox17.Text.Trim.Length = 5) Then
+        ' so keys 1 2 3 4 give "12/34". It is skipped for keys rejected above and for Enter, and
+        ' otherwise runs whenever the trimmed length is 2 or 5.
+        If KeyAscii <> 0 And KeyAscii <> 13 And KeyAscii <> 8 And e.KeyChar <> "/" And (TextBox17.Text.Trim.Length = 2 Or TextBox17.Text.Trim.Length = 5) Then
             TextBox17.AppendText("/")
         End If
 
