@@ -715,7 +715,7 @@ System.Reflection.Assembly.GetExecutingAssembly
             Exit Sub
         End If
         ' comprueba que exista al menos un depósito marcado
-        For i = 0 To dtDetalle.Rows.Count - 1
+        For i = 0 To detConci.Rows.Count - 1
             If detConci.Rows(i).Item("CONCILIAR") = True Then
                 cantidad = cantidad + 1
             End If
@@ -735,6 +735,7 @@ System.Reflection.Assembly.GetExecutingAssembly
                 Mensaje("Proceso realizado correctamente")
             Else
                 Mensaje("El proceso no se ha realizado")
+                frmMsg.Dispose()
                 Exit Sub
             End If
             ' Reloads the grid with the same filter after a successful run.
