@@ -90,11 +90,11 @@ Public Class EstadoCivil
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = "EstadoCivilColor1" Then
-                    Me.TopLeftColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = LeerColor(node.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
                 If node.Attributes.GetNamedItem("key").Value = "EstadoCivilColor2" Then
-                    Me.BottomRightColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = LeerColor(node.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
@@ -102,6 +102,15 @@ Public Class EstadoCivil
         Next
     End Sub
 
+
+    Private Function LeerColor(ByVal valor As String) As Color
+        Dim c As Color = Color.FromName(valor)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Writes the window state and colours back into ElriVo.xml. Only add elements already present
@@ -510,6 +519,7 @@ Public Class EstadoCivil
 
                 End If
             End If
+            vmen.Dispose()
         End If
     End Sub
     Public Sub Primero()
