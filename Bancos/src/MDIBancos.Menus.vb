@@ -185,6 +185,7 @@ Partial Public Class MDIBancos
             ' runs only after the user leaves the window, and AbreForm's single-instance check
             ' does not apply to this form.
             conciban.ShowDialog()
+            conciban.Dispose()
             ' The argument order is Anterior, Primero, Siguiente, Ultimo, Eliminar, Buscar, Nuevo,
             ' Modificar. This differs from the order in which the buttons are declared above.
             If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", btnAnterior, btnPrimero, btnSiguiente, btnUltimo, btnEliminar, btnBuscar, btnNuevo, btnModificar, EmpCodigo) Then
