@@ -42,6 +42,7 @@ Public Class PlanillaServicioFennobex
         Catch
         Finally
             If Not (br Is Nothing) Then
+                br.Dispose()
             End If
         End Try
     End Sub
@@ -113,9 +114,7 @@ Public Class PlanillaServicioFennobex
 		TextBox1.Text = directorio
 		If directorio <> "" Then
             Dim m_Thread As System.Threading.Thread
-            m_Thread = New System.Threading.Thread(AddressOf Me.LeerOtroT)
-            m_Thread.Start()
-            m_Thread.Join()
+            Call LeerOtroT()
             Me.Refresh()
         End If
         FlatComboBox1.Focus()
@@ -145,6 +144,7 @@ Public Class PlanillaServicioFennobex
         Dim Hoja As Object
         Dim Mihoja As Object
         'Abrimos una hoja de calculo de excel
+        On Error GoTo E1
         Libro = CreateObject("Excel.Application")
         With Libro
             .DisplayAlerts = False
@@ -154,21 +154,28 @@ Public Class PlanillaServicioFennobex
                 If Not Mihoja Is Nothing Then
                     Mihoja.Select()
                     FlatComboBox1.Items.Add(Mihoja.Name)
+                    If IsComObject(Mihoja) Then ReleaseComObject(Mihoja)
 
                 End If
             Next
+            .Workbooks.Close()
         End With
         'cerramos excel
         Libro.Quit()
+        If IsComObject(Libro) Then ReleaseComObject(Libro)
+        Mihoja = Nothing
         Hoja = Nothing
         Libro = Nothing
 
         FlatComboBox1.SelectedIndex = 0
     Exit Sub
 E1: MsgBox(Err.Description)
+        On Error GoTo -1
         On Error Resume Next
         Mihoja = Nothing
+        Libro.Workbooks.Close()
         Libro.Quit()
+        If IsComObject(Libro) Then ReleaseComObject(Libro)
         Hoja = Nothing
         Libro = Nothing
     End Sub
@@ -231,9 +238,7 @@ E1: MsgBox(Err.Description)
             End If
             Me.Cursor = Cursors.WaitCursor
             Dim m_Thread As System.Threading.Thread
-            m_Thread = New System.Threading.Thread(AddressOf Me.LeerArchivoT)
-            m_Thread.Start()
-            m_Thread.Join()
+            Call LeerArchivoT()
             Me.Cursor = Cursors.Default
             Me.TextBox1.Text = ""
             Me.FlatComboBox1.Items.Clear()
@@ -247,7 +252,8 @@ E1: MsgBox(Err.Description)
         End If
 	End Sub
     Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
-        LeerArchivo(TextBox1.Text, FlatComboBox1.Text, "")
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
     End Sub
     Private Sub LeerArchivoT()
         LeerArchivo(TextBox1.Text, FlatComboBox1.Text, "")
@@ -369,13 +375,16 @@ E1: MsgBox(Err.Description)
                         catorce = CDec(dt.Rows(i).Item(15))
                     End If
                     'Validamos que no se reitere el registro
+                    x = 0
                     For h As Integer = 1 To dtFennobex.Rows.Count
                         If dtFennobex.Rows(h - 1).Item("CodServicioFennobex") = uno Then
                             x = 1
                             Exit For
                         End If
                     Next
-                    If funcion.Validar_Tabla("CODSERVICIOFENNOBEX", "SERVICIOFENNOBEX", "NUMSERVICIO", tres, EmpCodigo) > 0 Then
+                    If x = 1 Then
+                        j += 1
+                    ElseIf funcion.Validar_Tabla("CODSERVICIOFENNOBEX", "SERVICIOFENNOBEX", "NUMSERVICIO", tres, EmpCodigo) > 0 Then
                         CONT += 1
                     Else
                         'Se procede a agregar campos a dataset del grid
@@ -509,10 +518,8 @@ E1: MsgBox(Err.Description)
         Dim m_Thread As System.Threading.Thread
         directorio = TextBox1.Text
         If directorio <> "" Then
-
-            m_Thread = New System.Threading.Thread(AddressOf Me.LeerOtroT)
-            m_Thread.Start()
-            m_Thread.Join()
+            FlatComboBox1.Items.Clear()
+            Call LeerOtroT()
             Me.Refresh()
         End If
         FlatComboBox1.Focus()

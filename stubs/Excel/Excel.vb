@@ -58,7 +58,7 @@ Public Class Application
 
     ' Closes every workbook without saving.
     Public Sub Quit()
-        libros.Cerrar()
+        libros.Close()
     End Sub
 End Class
 
@@ -98,7 +98,7 @@ Public Class Workbooks
         End Get
     End Property
 
-    Friend Sub Cerrar()
+    Public Sub Close()
         lista.Clear()
     End Sub
 End Class
