@@ -342,7 +342,7 @@ Public Class RangoChequesAnulados
             Me.TextBox2.Tag = res.CodBuscar
             If Me.TextBox2.Tag <> "" Then
                 Me.TextBox2.Text = sentFuncion.Descripcion_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", Me.TextBox2.Tag, EmpCodigo)
-                Me.Label30.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "CODTIPOCUENTA", TextBox2.Tag, EmpCodigo)
+                Me.Label30.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Tag, EmpCodigo)
             End If
         End If
         frm.Dispose()
@@ -363,7 +363,7 @@ Public Class RangoChequesAnulados
             Me.TextBox3.Tag = res.CodBuscar
             If Me.TextBox3.Tag <> "" Then
                 Me.TextBox3.Text = sentFuncion.Descripcion_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", Me.TextBox3.Tag, EmpCodigo)
-                Me.Label4.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "CODTIPOCUENTA", TextBox3.Tag, EmpCodigo)
+                Me.Label4.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox3.Tag, EmpCodigo)
             End If
         End If
         frm.Dispose()
@@ -735,6 +735,7 @@ Public Class RangoChequesAnulados
             dt = funcion.Moneda_Cotizacion(EmpCodigo, Me.TextBox19.Tag, Fecha2.FechaCadena).Tables("Table")
             Me.TxtMoneda1.TextoSQL(dt.Rows(0).Item("COTIZACION1VENTA"))
         Catch ex As Exception
+            Me.TxtMoneda1.Text = ""
         Finally
             ' OrElse matters here: an empty Text is never compared with 0, which would fail to
             ' convert.
