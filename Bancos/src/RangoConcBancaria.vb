@@ -185,6 +185,7 @@ Public Class RangoConcBancaria
     '-------------------------------------------------------------------------------
     Public Sub Limpiar()
         Me.TextBox1.Text = ""
+        Me.TextBox1.Tag = 0
         Me.TextBox2.Text = ""
         Me.Fecha1.ResetText()
         Me.Fecha2.ResetText()
