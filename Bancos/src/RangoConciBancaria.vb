@@ -64,16 +64,24 @@ Public Class RangoConciBancaria
                 End If
 
                 If n.Attributes.GetNamedItem("key").Value = "RangoConciBancariaColor1" Then
-                    Me.TopLeftColor.Color = Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString())
+                    Me.TopLeftColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString())
                 End If
 
                 If n.Attributes.GetNamedItem("key").Value = "RangoConciBancariaColor2" Then
-                    Me.BottomRightColor.Color = Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString())
+                    Me.BottomRightColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString())
 
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        If c.IsKnownColor Then Return c
+        Dim argb As Integer
+        If Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then Return Color.FromArgb(argb)
+        Return c
+    End Function
 
     Private Sub RangoConciBancaria_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
