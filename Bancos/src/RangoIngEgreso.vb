@@ -96,15 +96,15 @@ Public Class RangoIngEgreso
 
                 If Xnodo.Attributes.GetNamedItem("key").Value = "RangoIngEgresoColor1" Then
 
-                    ' Color.FromName accepts known colour names. An unrecognised name yields a
-                    ' colour whose ARGB components are all zero.
-                    Me.TopLeftColor.Color = Drawing.Color.FromName(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    ' Known colour names and the hex ARGB names saved for custom colours are both
+                    ' accepted.
+                    Me.TopLeftColor.Color = ColorGuardado(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
                 If Xnodo.Attributes.GetNamedItem("key").Value = "RangoIngEgresoColor2" Then
 
-                    Me.BottomRightColor.Color = Drawing.Color.FromName(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorGuardado(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
@@ -112,6 +112,15 @@ Public Class RangoIngEgreso
 
         Next
     End Sub
+
+    Private Function ColorGuardado(ByVal nombre As String) As Color
+        Dim c As Color = Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Only keys already present in the file are rewritten; missing keys are not added. The file is
     ''' saved in place on every close.
@@ -247,6 +256,7 @@ Public Class RangoIngEgreso
         txtBanco1.Text = ""
         txtNroCuenta1.Text = ""
         txtBanco2.Text = ""
+        txtBanco2.Tag = 0
         txtNroCuenta2.Text = ""
         Fecha1.ResetText()
         Fecha2.ResetText()
@@ -823,13 +833,13 @@ Public Class RangoIngEgreso
         Try
             Dim tabla As New DataTable
             ' The rate is read for Fecha2's date, so Fecha2 must be set before this runs. When no
-            ' rows come back, Rows(0) throws and the Catch leaves the rate box as it was.
+            ' rows come back, Rows(0) throws and the Catch empties the rate box.
             tabla = Principal.funcion.Moneda_Cotizacion(EmpCodigo, TextBox19.Tag, Fecha2.FechaCadena).Tables("Table")
 
             TxtMoneda1.TextoSQL(tabla.Rows(0).Item("COTIZACION1VENTA"))
 
         Catch ex As Exception
-
+            TxtMoneda1.Text = ""
         Finally
             ' OrElse stops CDbl from running on an empty box. A rate of zero gets the same warning
             ' as a missing rate.
@@ -917,6 +927,7 @@ Public Class RangoIngEgreso
             End If
         Else
             lblBanco2.Text = ""
+            txtBanco2.Tag = 0
         End If
     End Sub
 
