@@ -93,14 +93,26 @@ Public Class RangoMaestroCuentas
                     End If
                 End If
                 If xmlserver.Attributes.GetNamedItem("key").Value = "RangoMaestroCuentasColor1" Then
-                    Me.TopLeftColor.Color = Color.FromName(xmlserver.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(xmlserver.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xmlserver.Attributes.GetNamedItem("key").Value = "RangoMaestroCuentasColor2" Then
-                    Me.BottomRightColor.Color = Color.FromName(xmlserver.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(xmlserver.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+    ''' <summary>
+    ''' Resolves a stored colour name. A custom colour is stored as its hex ARGB name, which
+    ''' Color.FromName does not know, so that name is read back as an ARGB value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes the current window state and colour names back into the same file. Only add entries
     ''' that already exist are updated. A key absent from the file is never created, so that setting
@@ -604,12 +616,14 @@ Public Class RangoMaestroCuentas
     ''' Loads today's rates for the currency whose code is in TextBox3.Tag. Adding a binding and
     ''' clearing it at once serves only to copy the first row's Cotizacion1Compra and
     ''' Cotizacion2Compra into the boxes. Clearing also keeps later calls from stacking bindings on
-    ''' the same Text property. Any failure is swallowed, and the rate boxes keep whatever text they
-    ''' had.
+    ''' the same Text property. The rate boxes are emptied first, so a failure or a missing row
+    ''' leaves them blank and a message is shown.
     ''' </summary>
     Private Sub MonedaCotizacion()
 
         Try
+            TxtMoneda2.Text = ""
+            TxtMoneda3.Text = ""
             Dim ds As New Data.DataSet
             ds = sentFuncion.Moneda_Cotizacion(EmpCodigo, TextBox3.Tag, Date.Today)
 
@@ -623,7 +637,11 @@ Public Class RangoMaestroCuentas
             TxtMoneda3.TextoSQL(TxtMoneda3.Text)
 
         Catch ex As Exception
-
+            TxtMoneda2.Text = ""
+            TxtMoneda3.Text = ""
+            TxtMoneda2.TextoSQL(TxtMoneda2.Text)
+            TxtMoneda3.TextoSQL(TxtMoneda3.Text)
+            Mensaje("No se pudo obtener la cotizacion de la moneda..verifique")
         Finally
         End Try
     End Sub
@@ -685,8 +703,8 @@ Public Class RangoMaestroCuentas
         TxtMoneda2.Text = TxtMoneda2.Text.Trim
         ' OrElse matters here. The blank and lone-separator cases are caught before the numeric
         ' comparison, which under Option Strict Off converts the text to a number and would throw
-        ' on them. Text that still isn't a number, such as "1,2,3", throws at that comparison.
-        If TxtMoneda2.Text = "" OrElse TxtMoneda2.Text = "." OrElse TxtMoneda2.Text = "," OrElse TxtMoneda2.Text < 0 Then
+        ' on them. Text that still isn't a number is caught by IsNumeric before that comparison.
+        If TxtMoneda2.Text = "" OrElse TxtMoneda2.Text = "." OrElse TxtMoneda2.Text = "," OrElse Not IsNumeric(TxtMoneda2.Text) OrElse TxtMoneda2.Text < 0 Then
             TxtMoneda2.Text = 0
             TxtMoneda2.TextoSQL(TxtMoneda2.Text)
         End If
