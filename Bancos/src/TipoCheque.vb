@@ -429,8 +429,10 @@ Public Class TipoCheque
         Dim frmDel As New frmMensaje
         frmDel.lblMensaje.Text = "Esta seguro de eliminar la Descripcion &" + TextBox3.Text + "?"
         frmDel.ShowDialog()
+        Dim resDel As System.Windows.Forms.DialogResult = frmDel.DialogResult
+        frmDel.Dispose()
 
-        If frmDel.DialogResult = DialogResult.Yes Then
+        If resDel = DialogResult.Yes Then
             Dim i As Boolean
             i = sentenciaTipoCheque.Eliminar(TextBox1.Text, RTrim(TextBox2.Text), RTrim(TextBox3.Text), UsuCodigo, CStr(EmpCodigo))
             If i = True Then
