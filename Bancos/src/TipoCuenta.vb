@@ -71,13 +71,21 @@ Public Class TipoCuenta
                                     WindowState = FormWindowState.Normal
                             End Select
                         Case "TipoCuentaColor1"
-                            Me.TopLeftColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                            Me.TopLeftColor.Color = LeerColor(nodo.Attributes.GetNamedItem("value").Value.ToString)
                         Case "TipoCuentaColor2"
-                            Me.BottomRightColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                            Me.BottomRightColor.Color = LeerColor(nodo.Attributes.GetNamedItem("value").Value.ToString)
                     End Select
             End Select
         Next
     End Sub
+    Private Function LeerColor(ByVal valor As String) As Color
+        Dim c As Color = Color.FromName(valor)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            Return Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Rewrites only keys already present in the file; no missing key is added.
     ''' </summary>
@@ -376,7 +384,7 @@ Public Class TipoCuenta
     Sub Eliminar()
         ' After Limpiar TextBox1 is empty, Val gives 0, and nothing is deleted.
         If Val(TextBox1.Text) <> 0 Then
-            Dim FrmMsg As New frmMensaje
+            Using FrmMsg As New frmMensaje
             FrmMsg.lblMensaje.Text = "Esta seguro de eliminar la Descripcion & " & TextBox3.Text & "?"
             FrmMsg.ShowDialog()
             If FrmMsg.DialogResult = Windows.Forms.DialogResult.Yes Then
@@ -389,6 +397,7 @@ Public Class TipoCuenta
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            End Using
         End If
     End Sub
     Sub Primero()
