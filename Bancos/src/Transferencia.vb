@@ -90,9 +90,9 @@ Partial Public Class Transferencia
             Return False
         End If
 
-        If TextBox4.Text.Trim() = "" Then
+        If Fecha1.FechaCadena = "" Then
             Mensaje("Ingrese una Fecha")
-            TextBox4.Focus()
+            Fecha1.Focus()
             Return False
         End If
 
@@ -240,7 +240,7 @@ Partial Public Class Transferencia
         TextBox4.DataBindings.Add(New Binding("Text", DsMover, "Table.NUMTIPOCREDITO_CREDITO"))
         Label11.DataBindings.Add(New Binding("Text", DsMover, "Table.DESTIPOCREDITO_CREDITO"))
         TxtMoneda4.DataBindings.Add(New Binding("Text", DsMover, "Table.COTIZACION1_CREDITO"))
-        numMoneda = sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", TextBox5.Text, Principal.EmpCodigo)
+        numMoneda = sentFuncion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", TextBox7.Tag, Principal.EmpCodigo)
 
         DecimalMoneda()
 
