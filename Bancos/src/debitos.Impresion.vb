@@ -82,19 +82,20 @@ Partial Public Class debitos
                     End While
                 Catch
                 Finally
+                    dr.Close()
                     If nomImpresora = "" Then
                         Mensaje("No ha seleccionado una impresora")
                     Else
                         PrintReport(nomImpresora, Nombre_Reporte)
                         Mensaje("El Cheque se Impimio Correctamente")
                     End If
-                    ' The reader is closed here only after printing finishes. If PrintReport
+                    ' The reader is closed above, before printing. If PrintReport
                     ' throws, the outer Catch shows the no-printer message.
-                    dr.Close()
                 End Try
             Catch ex As Exception
                 MsgBox(ex.Message)
                 Mensaje("No ha seleccionado una impresora")
+                frmMensaje.Dispose()
                 Exit Sub
             End Try
         End If
@@ -118,10 +119,15 @@ Partial Public Class debitos
         ' Dire is assigned before ImpCheque is called below, because ImpCheque reads it.
         Dire = Dire + "\" + Nombre_reporte + ".rpt"
         Dim MyReportDocument As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        MyReportDocument.Load(Dire)
-        MyReportDocument.SetDataSource(ImpCheque(Nombre_reporte))
-        MyReportDocument.PrintOptions.PrinterName = printerName
-        MyReportDocument.PrintToPrinter(1, False, 0, 0)
+        Try
+            MyReportDocument.Load(Dire)
+            MyReportDocument.SetDataSource(ImpCheque(Nombre_reporte))
+            MyReportDocument.PrintOptions.PrinterName = printerName
+            MyReportDocument.PrintToPrinter(1, False, 0, 0)
+        Finally
+            MyReportDocument.Close()
+            MyReportDocument.Dispose()
+        End Try
     End Sub
 
     Function ImpCheque(Optional ByVal nomReporte As String = "") As DataSet
@@ -336,7 +342,7 @@ Partial Public Class debitos
         Dim CodigoDetalle As Long
         If TextBox17.Text.Trim = "" Then
             Mensaje("Ingrese un Proveedor")
-            TextBox3.Focus()
+            TextBox17.Focus()
             Exit Sub
         End If
         If TextBox19.Text.Trim = "" Then
@@ -478,7 +484,7 @@ Partial Public Class debitos
     Private Sub TextBox18_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox18.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                TextBox18.Focus()
+                TextBox17.Focus()
             Case Keys.Down
                 TxtMoneda4.Focus()
         End Select
@@ -507,6 +513,7 @@ Partial Public Class debitos
                             TextBox17.Text = ""
                             TextBox18.Text = ""
                             TextBox17.Focus()
+                            Exit For
                         End If
                     Next
                 End If
