@@ -68,11 +68,11 @@ Partial Public Class debitos
                                 If TextBox17.Tag <> detordenpago.Rows(0).Item("CODPROVEEDOR") Then
                                     codcompra1 = sentFuncion.Descripcion_Tabla("CODCOMPRA", "ORDENPAGO", "NROORDEN", Val(codOrden), EmpCodigo)
                                     resultado1 = sentFuncion.Descripcion_Tabla("CODCOMPRA", "FACTURAPAGAR", "CODCOMPRA", Val(codcompra1), EmpCodigo)
-                                    ' Rejects the new order when it has a payable-invoice row and
-                                    ' the first detail order has none. Both branches apply this
-                                    ' same test and differ only in the message, which depends on
-                                    ' whether the supplier matches the first row.
-                                    If Val(resultado) > 0 And Val(resultado1) = 0 Then
+                                    ' Rejects the new order when it or the first detail order has
+                                    ' a payable-invoice row. The other branch rejects it when it has
+                                    ' one and the first detail order has none, with a message that
+                                    ' depends on whether the supplier matches the first row.
+                                    If Val(resultado) > 0 Or Val(resultado1) > 0 Then
                                         Mensaje("Solo si las ordenes de Pago corresponden a facturas Contado se puede ingresar distintos Poveedores")
                                         TextBox19.Text = ""
                                         TextBox17.Text = ""
