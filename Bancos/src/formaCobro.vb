@@ -32,13 +32,10 @@ Public Class formaCobro
         ' returns 0, which lets 0 stand for failure.
         If (clave_primaria = 0) Then clave_primaria = 1
 
-        'Comprobra la forma de cobro
-        If (codplancuenta = 0) Then codplancuenta = "NULL"
-
         '*************************************************
         'LEEMOS LA HORA Y LA FECHA DEL SERVIDOR 
         '*************************************************
-        fechaServidor = DateTime.Parse(Now, formato)
+        fechaServidor = Now
         strFecha = fechaServidor
 
         'Para transaccion
@@ -49,6 +46,9 @@ Public Class formaCobro
         cmd.Transaction = myTrans
 
         Try
+            'Comprobra la forma de cobro
+            If (codplancuenta = 0) Then codplancuenta = "NULL"
+
             'Generar la instruccion sql 
             sql = ""
             sql = "INSERT INTO tipoformacobro(CODFORCOBRO, NUMFORCOBRO, DESFORCOBRO, CODUSUARIO, CODEMPRESA, CODPLANCUENTA, PRIORIDAD, COBRANZAS, CAJA, FECGRA) " &
@@ -93,7 +93,7 @@ Public Class formaCobro
         '*************************************************
         'LEEMOS LA HORA Y LA FECHA DEL SERVIDOR 
         '*************************************************
-        fechaServidor = DateTime.Parse(Now, formato)
+        fechaServidor = Now
         strFecha = fechaServidor
 
         'Para transaccion
@@ -136,7 +136,7 @@ Public Class formaCobro
         '*************************************************
         'LEEMOS LA HORA Y LA FECHA DEL SERVIDOR 
         '*************************************************
-        fechaServidor = DateTime.Parse(Now, formato)
+        fechaServidor = Now
         strFecha = fechaServidor
 
         'Para transaccion
@@ -144,10 +144,10 @@ Public Class formaCobro
         cmd.Connection = cnn
         cmd.Transaction = myTrans
 
-        'Comprobra la forma de cobro
-        If (codplancuenta = 0) Then codplancuenta = "NULL"
-
         Try
+            'Comprobra la forma de cobro
+            If (codplancuenta = 0) Then codplancuenta = "NULL"
+
             sql = ""
             ' NUMFORCOBRO is not updated, so the number keeps the value given at insert.
             sql = "UPDATE TIPOFORMACOBRO SET DESFORCOBRO=@desforcobro, CODUSUARIO='" & usugra & "', CODEMPRESA='" & codempresa & "', " &
@@ -194,10 +194,12 @@ Public Class formaCobro
         da = New SqlClient.SqlDataAdapter("SELECT CODMODELO, DESMODELO FROM MODELO", cnn)
         ds = New DataSet
 
-        'Llena el DataAdapter
-        da.Fill(ds)
-
-        cnn.Close()
+        Try
+            'Llena el DataAdapter
+            da.Fill(ds)
+        Finally
+            cnn.Close()
+        End Try
         Return ds
     End Function
 
@@ -211,10 +213,12 @@ Public Class formaCobro
         da = New SqlClient.SqlDataAdapter("SELECT CODFORCOBRO FROM TIPOFORMACOBRO WHERE CODEMPRESA = " & cod_empresa & "", cnn)
         ds = New DataSet
 
-        'Llena el DataAdapter
-        da.Fill(ds)
-
-        cnn.Close()
+        Try
+            'Llena el DataAdapter
+            da.Fill(ds)
+        Finally
+            cnn.Close()
+        End Try
         Return ds
 
     End Function
@@ -240,14 +244,16 @@ Public Class formaCobro
                                           "T.PRIORIDAD, " &
                                           "T.COBRANZAS, " &
                                           "T.CAJA, " &
-                                          "T.FECGRA FROM TIPOFORMACOBRO T, PLANCUENTAS P WHERE T.CODFORCOBRO = " & codigo_de_busqueda & "" &
+                                          "T.FECGRA FROM TIPOFORMACOBRO T WHERE T.CODFORCOBRO = " & codigo_de_busqueda & "" &
                                           " AND T.CODEMPRESA = @Empre ", cnn)
         ds = New DataSet
 
-        'Llena el DataAdapter
-        da.Fill(ds)
-
-        cnn.Close()
+        Try
+            'Llena el DataAdapter
+            da.Fill(ds)
+        Finally
+            cnn.Close()
+        End Try
         Return ds
     End Function
 
@@ -263,10 +269,10 @@ Public Class formaCobro
         '*************************************************
         'LEEMOS LA HORA Y LA FECHA DEL SERVIDOR 
         '*************************************************
-        fechaServidor = DateTime.Parse(Now, formato)
+        fechaServidor = Now
         ' FECGRA here is text built from this machine's clock, while the other statements use the
         ' server's getdate().
-        strFecha = fechaServidor
+        strFecha = fechaServidor.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
         Dim primero As String = "0"
         Dim segundo As String = "1"
 
