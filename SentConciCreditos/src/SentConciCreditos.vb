@@ -36,12 +36,17 @@ Public Class SentConciCreditos
         Dim command As SqlCommand = cnn.CreateCommand
 
 
-        b = System.DateTime.Parse(Now, formato)
-        strFecha = b
+        Try
+            b = System.DateTime.Parse(Now.ToString(formato), formato)
+            strFecha = b
 
 
-        ' Inicia una transacción de base de datos local.
-        myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CreditosModificar")
+            ' Inicia una transacción de base de datos local.
+            myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CreditosModificar")
+        Catch
+            pin.Cerrar(cnn)
+            Throw
+        End Try
 
         ' Debe asignarse la transacción al objeto Command para
         ' que la instrucción ExecuteNonQuery pueda aportar 
@@ -152,8 +157,11 @@ Public Class SentConciCreditos
         da = New SqlDataAdapter("SELECT RTRIM(C.codcredito) As codcredito, C.CODBANCO, RTRIM(B.NUMBANCO) AS NUMBANCO " & _
         " FROM Creditos C, BANCO B WHERE C.CODEMPRESA = " & cod_empresa & " And (fechaconciliacion Is null or fechaconciliacion = '01/01/1900') AND C.CODBANCO=B.CODBANCO", cnn) 'CARGA EL DATASET DE LA TABLA BANCO
         ds = New DataSet()
-        da.Fill(ds) 'LLENA EL DATASET
-        pin.Cerrar(cnn)
+        Try
+            da.Fill(ds) 'LLENA EL DATASET
+        Finally
+            pin.Cerrar(cnn)
+        End Try
         'RECORRER LOS CODIGOS DE BANCO
         Return ds
     End Function
@@ -183,9 +191,12 @@ Public Class SentConciCreditos
         ' A Nothing code is sent as an empty string.
         da.SelectCommand.Parameters.AddWithValue("@CodCredito", If(codigo_de_busqueda, ""))
         ds = New DataSet()
-        da.Fill(ds)
-        'RECORRER LAS DESCRIPCIONES
-        pin.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+            'RECORRER LAS DESCRIPCIONES
+        Finally
+            pin.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 
