@@ -20,7 +20,7 @@ Public Class SentTipoCuenta
     Dim myTrans As SqlTransaction 'declaramos una transaccion
     Dim strFecha As String
     ''' <summary>
-    ''' es-PY culture used to parse and format the current time into b and strFecha.
+    ''' es-PY culture. The current time is taken directly into b and strFecha.
     ''' </summary>
     Private formato As New CultureInfo("es-PY", True)
     Dim fecha As DateTime
@@ -44,12 +44,13 @@ Public Class SentTipoCuenta
             valor = 1
         End If
         ' obtenermos la fecha del sistema y la convertimos en formato dateTime
-        b = Date.Parse(Now, formato)
+        b = Now
         strFecha = CType(b, String)
         ' declaramos una nueva transaccion
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoCuentaInsertar")
         sqlins.Connection = cnn
         sqlins.Transaction = myTrans
+        Try
         ' prioridad must be numeric text. When it converts to 1 and the company already has a
         ' priority type, that one is reset first, so only one priority type per company remains.
         If CDbl(prioridad) = 1 Then
@@ -57,7 +58,6 @@ Public Class SentTipoCuenta
                 sentFuncion.EstablerPrioridad("TipoCuenta", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
             End If
         End If
-        Try
             sql = ""
             ' The new code and the numeric ids are written into the text. The user-entered strings
             ' go in as parameters.
@@ -110,7 +110,7 @@ Public Class SentTipoCuenta
         cnn = BD.Abrir()
         Dim sqlelim As SqlCommand = cnn.CreateCommand()
         ' obtenemos la fecha del sistema y la convertimos en formato dateTime
-        b = Date.Parse(Now, formato)
+        b = Now
         strFecha = CType(b, String)
         ' declaramos una nueva tranasccion
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoCuentaEliminar")
@@ -152,7 +152,7 @@ Public Class SentTipoCuenta
         cnn = BD.Abrir()
         Dim sqlmod As SqlCommand = cnn.CreateCommand()
         ' obtenemos la fecha del sistema y la convertimos en formato dateTime
-        b = Date.Parse(Now, formato)
+        b = Now
         strFecha = CType(b, String)
         ' declaramos una nueva transaccion
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoCuentaModificar")
@@ -210,8 +210,11 @@ Public Class SentTipoCuenta
         ' Returns only the codes of the company's account types, one row each.
         da = New SqlDataAdapter("SELECT codTipoCuenta FROM TipoCuenta WHERE CODEMPRESA = " & cod_empresa & "", cnn)
         ds = New DataSet
-        da.Fill(ds)
-        BD.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            BD.Cerrar(cnn)
+        End Try
         Return ds
 
     End Function
@@ -232,8 +235,11 @@ Public Class SentTipoCuenta
            "CODEMPRESA = " & codigo_empresa & ""
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        BD.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            BD.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 
@@ -246,8 +252,8 @@ Public Class SentTipoCuenta
         cnn = New SqlConnection
         Dim BD As New BD.ABD
         cnn = BD.Abrir()
-        b = Date.Parse(Now, formato)
-        ' FECGRA receives this es-PY formatted text here, while the other methods store GETDATE().
+        b = Now
+        ' FECGRA receives this current time as a parameter here, while the other methods store GETDATE().
         strFecha = CType(b, String)
         Dim priori0, priori1 As String
         priori0 = "0"
@@ -255,9 +261,10 @@ Public Class SentTipoCuenta
         Try
             sql = ""
             sql = "UPDATE TipoCuenta SET CODUSUARIO = '" & cod_Usuario & "', " & _
-            "FECGRA = '" & strFecha & "', PRIORIDAD = '" & priori0 & "' WHERE PRIORIDAD = '" & priori1 & _
+            "FECGRA = @fecha, PRIORIDAD = '" & priori0 & "' WHERE PRIORIDAD = '" & priori1 & _
             "' AND CODEMPRESA = " & cod_empresa & " "
             cmd = New SqlCommand(sql, cnn)
+            cmd.Parameters.AddWithValue("@fecha", b)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             Return False
