@@ -26,6 +26,7 @@ Public Class Moneda
         cnn = New SqlConnection
         cnn = ser.Abrir()
         'INSERCION EN LA TABLA MONEDA
+        Try
         codigo_moneda = sentFuncion.MaximoMas1("CODMONEDA", "MONEDA", cnn)
         ' A result of 0 becomes 1, so a successful insert never returns 0; 0 is kept as the
         ' failure value returned by the Catch.
@@ -43,6 +44,10 @@ Public Class Moneda
         ' again by CStr.
         b = DateTime.Parse(CStr(Now), formato)
         strFecha = CStr(b)
+        Catch
+            ser.Cerrar(cnn)
+            Throw
+        End Try
 
         'TOMA LA FECHA Y HORA DEL SISTEMA
         Try
@@ -59,10 +64,12 @@ Public Class Moneda
             cmd.ExecuteNonQuery()
             ' Parameters are cleared before the same command is handed to the audit call.
             cmd.Parameters.Clear()
-            auditoria.InsertarTabla("Moneda", numMoneda, desMoneda, 1, 0, 0, codUsuario, codEmpresa, cmd)
+            Try
+                auditoria.InsertarTabla("Moneda", numMoneda, desMoneda, 1, 0, 0, codUsuario, codEmpresa, cmd)
+            Catch
+            End Try
         Catch ex As Exception
-            ' The audit write is inside the Try, so its failure also returns 0 after the row was
-            ' already inserted.
+            ' An audit write failure does not return 0, since the row is already inserted.
             Return 0
         Finally
             ser.Cerrar(cnn)
@@ -93,6 +100,7 @@ Public Class Moneda
     Public Function Modificar(ByVal codMoneda As Integer, ByVal codUsuario As Integer, ByVal codEmpresa As String, ByVal numMoneda As String, ByVal desMoneda As String, ByVal Prioridad As Integer, ByVal decimales As Integer, ByVal Simbolo As String) As Boolean
         cnn = New SqlConnection
         cnn = ser.Abrir()
+        Try
         b = DateTime.Parse(CStr(Now), formato)
         strFecha = CStr(b)
         If Prioridad = 1 Then
@@ -100,6 +108,10 @@ Public Class Moneda
                 sentFuncion.EstablerPrioridad("MONEDA", CLng(codUsuario), CInt(codEmpresa), "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
             End If
         End If
+        Catch
+            ser.Cerrar(cnn)
+            Throw
+        End Try
         Try
             sql = ""
             sql = "UPDATE MONEDA SET " _
@@ -167,12 +179,15 @@ Public Class Moneda
         cnn = New SqlConnection
         cnn = ser.Abrir()
         da = New SqlDataAdapter
-        ' No Try: query errors reach the caller. A company with no currencies gives a table with
+        ' Query errors reach the caller. A company with no currencies gives a table with
         ' zero rows.
-        da = New SqlDataAdapter("SELECT CODMONEDA FROM MONEDA WHERE CODEMPRESA = " & codigo_empresa & "", cnn)
-        ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da = New SqlDataAdapter("SELECT CODMONEDA FROM MONEDA WHERE CODEMPRESA = " & codigo_empresa & "", cnn)
+            ds = New DataSet
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
     Public Function DsRecorrerDescripcion(ByVal codigo_de_busqueda As Long, ByVal codigo_empresa As Integer) As DataSet
@@ -184,10 +199,13 @@ Public Class Moneda
         ' to NUMMONEDA.
         sql = "SELECT CODUSUARIO, rtrim(DESMONEDA) as DESMONEDA, rtrim(NUMMONEDA) as NUMMONEDA, FECGRA, PRIORIDAD, DECIMALES, rtrim(SIMBOLO) as SIMBOLO FROM MONEDA WHERE CODMONEDA = " _
             & codigo_de_busqueda & " AND CODEMPRESA = " & codigo_empresa & ""
-        da = New SqlDataAdapter(sql, cnn)
-        ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da = New SqlDataAdapter(sql, cnn)
+            ds = New DataSet
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 End Class
