@@ -150,8 +150,11 @@ Public Class SentConciCheque
         da = New SqlDataAdapter("SELECT RTRIM(D.CODDEBITO) As CODDEBITO, D.CODBANCO, RTRIM(B.NUMBANCO) AS NUMBANCO FROM Debitos D, BANCO B WHERE D.CODEMPRESA = " & cod_empresa & " And (cast(d.fechaconciliacion as datetime) Is null or cast(d.fechaconciliacion as datetime) = cast('01/01/1900' as datetime)) AND D.CODBANCO=B.CODBANCO ORDER BY D.CODBANCO ASC", cnn)
 
         ds = New DataSet()
-        da.Fill(ds)
-        ab.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ab.Cerrar(cnn)
+        End Try
 
         Return ds
     End Function
