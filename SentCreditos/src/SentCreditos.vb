@@ -46,7 +46,7 @@ Public Class SentCreditos
         Comando = cnn.CreateCommand
         codcredito = sentfuncion.Maximo("codcredito", "Creditos") + 1
 
-        b = Date.Parse(Now(), formato)
+        b = Now()
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CreditosInsertar")
@@ -444,8 +444,11 @@ Public Class SentCreditos
         'ADAPTACION DEL COMANDO SQL
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        conexion.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            conexion.Cerrar(cnn)
+        End Try
 
         Return ds
 
