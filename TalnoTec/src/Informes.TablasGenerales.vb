@@ -46,8 +46,14 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            ' An error raised while executing the query is not caught here and goes to the caller.
-            dar = cmd.ExecuteReader
+            ' An error raised while executing the query closes the connection and goes to the caller.
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 ' The count starts at zero, so a company with no records still gets a header row
                 ' with Numero1 = 0.
@@ -121,7 +127,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
@@ -186,7 +198,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
@@ -251,7 +269,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
@@ -314,7 +338,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
@@ -374,7 +404,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
