@@ -51,12 +51,17 @@ Partial Public Class Informes
                 dr.Item("Numero1") = numreg
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds
@@ -102,12 +107,17 @@ Partial Public Class Informes
                 dr.Item("Numero1") = numreg
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds
@@ -208,12 +218,17 @@ Partial Public Class Informes
                 dr.Item("Campo15") = RangoFecha2
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds
@@ -323,12 +338,17 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds
