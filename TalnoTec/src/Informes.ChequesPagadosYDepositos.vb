@@ -79,6 +79,10 @@ Partial Public Class Informes
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            If cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return dts
@@ -163,13 +167,17 @@ Partial Public Class Informes
                 dts.Tables("Cabecera").Rows.Add(dr)
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return dts
