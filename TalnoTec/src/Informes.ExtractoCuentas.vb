@@ -93,7 +93,7 @@ Partial Public Class Informes
                     If codMoneda = dar.Item("CODMONEDA") Then
                         dr.Item("Numero4") = dar.Item("uio1")
                     Else
-                        dr.Item("Numero4") = dar.Item("uio")
+                        dr.Item("Numero4") = System.Math.Round(dar.Item("uio") / cotizacion, candecimales)
                     End If
 
                     If CantidadMonedas = 0 Then
@@ -165,13 +165,19 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Catch ex As Exception
+            Throw
         Finally
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
 
@@ -276,6 +282,10 @@ Partial Public Class Informes
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds
