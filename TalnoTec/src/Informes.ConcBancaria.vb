@@ -87,7 +87,7 @@ Partial Public Class Informes
              " AND C.NUMCUENTA = @Cuenta AND CONVERT(DATETIME,C.FECHA,103) < " & _
              " CONVERT(DATETIME,@Fecha1,103)) " & _
              " - (SELECT ISNULL(SUM(D.IMPORTE),0) AS DEBE " & _
-             " FROM DEBITOS D, BANCO B WHERE D.CODBANCO = B.CODBANCO " & _
+             " FROM DEBITOS D, BANCO B WHERE ISNULL(D.ANULADO,0) = 0 AND D.CODBANCO = B.CODBANCO " & _
               " AND D.CODBANCO = @Banco" & _
               " AND D.NUMCUENTA = @Cuenta AND CONVERT(DATETIME,D.FECHAVENCIMIENTO,103) < " & _
               " CONVERT(DATETIME,@Fecha1,103)) " & _
@@ -302,9 +302,14 @@ Partial Public Class Informes
                 End Try
             Catch ex As Exception
                 MsgBox(ex.ToString)
+                cnn.Close()
+                ser.Cerrar(cnn)
             Finally
             End Try
 
+        Else
+            cnn.Close()
+            ser.Cerrar(cnn)
         End If
 
         Return DS
