@@ -50,12 +50,17 @@ Partial Public Class Informes
                 dato.Item("Numero1") = cuenta
                 ds.Tables("Cabecera").Rows.Add(dato)
             Catch
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
         Return (ds)
 	End Function
@@ -171,12 +176,17 @@ Partial Public Class Informes
                     totalnumeros = totalnumeros + 1
                 Loop
             Catch
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
         Return (ds)
     End Function
@@ -318,12 +328,17 @@ Partial Public Class Informes
                     totalnumeros = totalnumeros + 1
                 Loop
             Catch
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
         Return (ds)
 	End Function
