@@ -140,7 +140,7 @@ Partial Public Class Informes
                 End While
 
             Catch ex As Exception
-
+                Throw
             Finally
                 Me.dar.Close()
 
@@ -150,7 +150,7 @@ Partial Public Class Informes
             End Try
 
         Finally
-
+            Me.cnn.Close()
         End Try
 
         Return ds
@@ -280,7 +280,7 @@ Partial Public Class Informes
                 End While
 
             Catch ex As Exception
-
+                Throw
             Finally
                 Me.dar.Close()
 
