@@ -63,6 +63,7 @@ Partial Public Class Informes
         & " 0 AS NUMERO,'PROBANDO' AS NOMBRE,0 AS IMPORTES,0 AS SALDO,0 AS BANDERA " _
         & " FROM CREDITOS WHERE CODEMPRESA=@CODEMPRESA AND NUMCUENTA=@CUENTA " _
         & " AND FECHACONCILIACION IS NOT NULL AND FECHACONCILIACION BETWEEN @FECHAINICIO AND @FECHAFIN " _
+        & " AND ISNULL(CONVERT(DATETIME,FECHA,103),@FECHAINICIO) >= @FECHAINICIO " _
         & " AND CODBANCO=@CODBANCO " _
         & " UNION ALL " _
         & " SELECT @A AS SALDOANTERIOR,0 AS IMPORTE,'DEPOSITO NO TOMADOS POR EL BANCO' AS TITULO, CONVERT(VARCHAR(10),C.FECHA,103) AS FECHA, " _
@@ -177,7 +178,9 @@ Partial Public Class Informes
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                ser.Cerrar(cnn)
+            End If
         End Try
         Return d
     End Function
