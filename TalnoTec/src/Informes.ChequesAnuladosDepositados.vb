@@ -13,12 +13,12 @@ Partial Public Class Informes
         sql = " SELECT  CONVERT(VARCHAR(10), D.FECHA,103) AS FECHA, CONVERT(VARCHAR(10),D.FECHAVENCIMIENTO,103) AS FECHAVENCIMIENTO, " & _
                 " D.NUMBOLETA, RTRIM(D.NOMBREBENE) AS BENEFICIARIO, D.IMPORTE AS IMPORTE, (D.IMPORTE * COTIZACION1) AS IMPORTEINFORME, RTRIM(D.NUMCUENTA) AS NUMCUENTA, " & _
                 " D.CODBANCO, TD.IMPRIMECHEQUE, RTRIM(B.NUMBANCO) AS NUMBANCO, RTRIM(B.DESBANCO)AS DESCRIPCION, D.DEBITADO, RTRIM(CB.DESCRIPCION) AS DESCUENTA, " & _
-                " ISNULL((SELECT CODMONEDA FROM CUENTABANCARIA WHERE NUMCUENTA = D.NUMCUENTA),0) AS CODMONEDA, " & _
+                " ISNULL((SELECT CODMONEDA FROM CUENTABANCARIA WHERE NUMCUENTA = D.NUMCUENTA AND CODBANCO = D.CODBANCO),0) AS CODMONEDA, " & _
                 " REPLICATE('0',5-LEN(RTRIM(B.NUMBANCO)))+LTRIM(RTRIM(B.NUMBANCO)) AS ORDENBANCO, " & _
                 " REPLICATE('0',30-LEN(RTRIM(CB.NUMCUENTA)))+LTRIM(RTRIM(CB.NUMCUENTA)) AS ORDENCUENTA " & _
                 " FROM DEBITOS D, BANCO B, TIPODEBITO TD, CUENTABANCARIA CB " & _
                 " WHERE D.ANULADO = 1 " & _
-                " AND D.CODTIPODEBITO = TD.CODTIPODEBITO AND D.NUMCUENTA = CB.NUMCUENTA " & _
+                " AND D.CODTIPODEBITO = TD.CODTIPODEBITO AND D.NUMCUENTA = CB.NUMCUENTA AND D.CODBANCO = CB.CODBANCO " & _
                 " AND CB.CODBANCO = B.CODBANCO " & _
                 " AND D.CODEMPRESA = " & EmpCodigo & " " & condiciones & _
                 "  ORDER BY ORDENBANCO, ORDENCUENTA, CONVERT(DATETIME,FECHAVENCIMIENTO) "
@@ -95,6 +95,8 @@ Partial Public Class Informes
             End Try
         Catch ex As Exception
             MsgBox(ex.ToString)
+            cnn.Close()
+            ser.Cerrar(cnn)
         Finally
 
         End Try
@@ -192,7 +194,7 @@ Partial Public Class Informes
                     dr.Item("Campo2") = dar.Item("NUMDEPOSITO")
                     dr.Item("Numero2") = dar.Item("EFECTIVO")
                     dr.Item("Numero3") = dar.Item("IMPORTE")
-                    dr.Item("Numero4") = Math.Round(dar.Item("EFECTIVO") + dar.Item("IMPORTE"))
+                    dr.Item("Numero4") = Math.Round(dar.Item("EFECTIVO") + dar.Item("IMPORTE"), candecimales)
 
                     If codMoneda = dar.Item("CODMONEDA") Then
                         dr.Item("Numero5") = Math.Round(dar.Item("EFECTIVO") + dar.Item("IMPORTE"), candecimales)
@@ -248,6 +250,8 @@ Partial Public Class Informes
             End Try
         Catch ex As Exception
             MsgBox(ex.ToString)
+            cnn.Close()
+            ser.Cerrar(cnn)
 
         Finally
 
