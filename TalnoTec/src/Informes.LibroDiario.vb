@@ -139,15 +139,14 @@ Partial Public Class Informes
                 End While
 
             Catch
+                Throw
             Finally
-                ' The reader is closed and the connection obtained from ser.Abrir is passed back
-                ' to ser.Cerrar, even when reading stops early.
+                ' The reader is closed even when reading stops early.
                 dar.Close()
-                ser.Cerrar(cnn)
             End Try
 
         Finally
-
+            ser.Cerrar(cnn)
         End Try
 
         Return ds
@@ -283,13 +282,13 @@ Partial Public Class Informes
                 End While
 
             Catch
+                Throw
             Finally
                 dar.Close()
-                ser.Cerrar(cnn)
             End Try
 
         Finally
-
+            ser.Cerrar(cnn)
         End Try
 
         Return ds
@@ -491,15 +490,14 @@ Partial Public Class Informes
                 End While
 
             Catch
+                Throw
             Finally
-                ' The reader is closed and the connection released in every case once reading
-                ' ends.
+                ' The reader is closed in every case once reading ends.
                 dar.Close()
-                ser.Cerrar(cnn)
             End Try
 
         Finally
-
+            ser.Cerrar(cnn)
         End Try
 
         Return ds
@@ -693,15 +691,14 @@ Partial Public Class Informes
                 End While
 
             Catch
+                Throw
             Finally
-                ' The reader is closed and the connection returned through ser.Cerrar even if
-                ' filling the rows stops partway.
+                ' The reader is closed even if filling the rows stops partway.
                 dar.Close()
-                ser.Cerrar(cnn)
             End Try
 
         Finally
-
+            ser.Cerrar(cnn)
         End Try
 
         Return ds
