@@ -92,6 +92,9 @@ Partial Public Class Informes
                 dar.Close()
             End Try
 
+        Catch
+            obj.Cerrar(cnn)
+            Throw
         Finally
         End Try
 
@@ -99,7 +102,8 @@ Partial Public Class Informes
         Dim importeD As Decimal
         sql = ""
         Dim importeH, TotInDebe, TotInHaber As Decimal
-        Dim Resul, ResulHaber, CodPlanCuenta, NumPlanCuenta, DesPlanCuenta, sumasDebe, sumasHaber, SaldosDebe, SaldosHaber, Pri1, Pri2 As String
+        Dim CodPlanCuenta, NumPlanCuenta, DesPlanCuenta As String
+        Dim Resul, ResulHaber, sumasDebe, sumasHaber, SaldosDebe, SaldosHaber, Pri1, Pri2 As Object
         Dim UltimaFila1, UltimaFila2, Rubro As Integer
         ' Excludes closing entries and deleted entries. It sums debits and credits per account
         ' within Desde..Hasta (inclusive) and orders the rows by account number, which sets the
@@ -330,11 +334,11 @@ Partial Public Class Informes
                 & " where ppp.codempresa = @Empre and ppp.codplancuenta = c.codplancuenta) as  Cuenta, " _
                 & " isnull((select sum(d.ImporteD) from detasiento d, asientos a " _
                 & " where a.codempresa = @empre and a.codasiento = d.codasiento " _
-                & " AND d.codplancuenta = c.codplancuenta AND (a.fechaasiento <=  @Desde) " _
+                & " AND d.codplancuenta = c.codplancuenta AND (a.fechaasiento <  @Desde) " _
                 & " AND (a.fechaasiento between @Inicio and @Fin)), 0) as TransporteSumasDebe, " _
                 & "  isnull((select sum(d.ImporteH) from detasiento d, asientos a " _
                 & " where a.codempresa = @empre and a.codasiento = d.codasiento " _
-                & " AND d.codplancuenta = c.codplancuenta AND (a.fechaasiento <=  @Desde) " _
+                & " AND d.codplancuenta = c.codplancuenta AND (a.fechaasiento <  @Desde) " _
                 & " AND (a.fechaasiento between @Inicio and @Fin)), 0) as TransporteSumasHaber " _
                 & " from plancuentas c " _
                 & " where c.codempresa = @Empre  " _
@@ -357,7 +361,7 @@ Partial Public Class Informes
             ' Returns postable accounts whose padded number falls within
             ' @CuentaDesde..@CuentaHasta, ordered by that padded number. Numbers whose length is
             ' not 1, 3, 5, 7 or 10 pad to NULL, fail both comparisons and are left out. The
-            ' carried-forward sums include entries dated up to and including @Desde that also fall
+            ' carried-forward sums include entries dated before @Desde that also fall
             ' within @Inicio..@Fin.
             cmd = New SqlCommand(sql, cnn)
             AgregarParametros(cmd)
@@ -587,6 +591,10 @@ otro:
                 obj.Cerrar(cnn2)
             End Try
 
+        Catch
+            obj.Cerrar(cnn)
+            obj.Cerrar(cnn2)
+            Throw
         Finally
         End Try
 
