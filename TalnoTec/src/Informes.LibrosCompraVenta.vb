@@ -17,12 +17,12 @@ Partial Public Class Informes
 
         ser = New BD.ABD
         cnn = ser.Abrir
-        ' Any error inside this block is caught, and the dataset is returned as filled so far,
-        ' possibly without the header row.
+        ' Any error inside this block is passed on to the caller, and the reader and connection
+        ' are released either way.
         Try
             ' Day strings become full-day bounds for the inclusive BETWEEN.
             Fecha_Desde += " 00:00:00.000"
-            Fecha_Hasta += " 23:59:59.999"
+            Fecha_Hasta += " 23:59:59.997"
             Dim DR As DataRow
             sql = ""
             sql = " SELECT COM.NUMCOMPROBANTE, COM.FECCOMPROBANTE, COM.CODCONCOMPRA, COM.NUMCOMPRA, " & _
@@ -78,6 +78,11 @@ Partial Public Class Informes
             DR.Item("Campo2") = EmpDescripcion
             ds.Tables("Cabecera").Rows.Add(DR)
         Catch
+            Throw
+        Finally
+            If dar IsNot Nothing Then dar.Close()
+            ser.Cerrar(cnn)
+            cnn.Close()
         End Try
         Return ds
     End Function
@@ -97,7 +102,7 @@ Partial Public Class Informes
         cnn = ser.Abrir
         Try
             Fecha_Desde += " 00:00:00.000"
-            Fecha_Hasta += " 23:59:59.999"
+            Fecha_Hasta += " 23:59:59.997"
             Dim DR As DataRow
             sql = ""
             sql = " SELECT COM.NUMCOMPROBANTE, COM.FECCOMPROBANTE, COM.CODCONVENTAS, COM.NUMVENTA, " & _
@@ -152,6 +157,11 @@ Partial Public Class Informes
             DR.Item("Campo2") = EmpDescripcion
             ds.Tables("Cabecera").Rows.Add(DR)
         Catch
+            Throw
+        Finally
+            If dar IsNot Nothing Then dar.Close()
+            ser.Cerrar(cnn)
+            cnn.Close()
         End Try
         Return ds
     End Function
@@ -205,11 +215,11 @@ Partial Public Class Informes
             End Select
 
             ' A range filter applies only when both bounds are given; a single bound is ignored.
-            ' Dates expand to whole days, with 00:00:00.000 added to the start and 23:59:59.999 to
+            ' Dates expand to whole days, with 00:00:00.000 added to the start and 23:59:59.997 to
             ' the end.
             If Desde_Fecha_Comprobante <> "" And Hasta_Fecha_Comprobante <> "" Then
                 Dim Desde_Fecha_Comprobante1 As String = Desde_Fecha_Comprobante & " 00:00:00.000"
-                Dim Hasta_Fecha_Comprobante1 As String = Hasta_Fecha_Comprobante & " 23:59:59.999"
+                Dim Hasta_Fecha_Comprobante1 As String = Hasta_Fecha_Comprobante & " 23:59:59.997"
                 sql += " AND COM.FECCOMPROBANTE BETWEEN @DesdeFechaComprobante AND @HastaFechaComprobante" & _
                 "      "
                 Parametros.Add(New SqlParameter("@DesdeFechaComprobante", Desde_Fecha_Comprobante1))
@@ -225,7 +235,7 @@ Partial Public Class Informes
             End If
             If Desde_Fecha_Grabacion <> "" And Hasta_Fecha_Grabacion <> "" Then
                 Dim Desde_Fecha_Grabacion1 As String = Desde_Fecha_Grabacion & " 00:00:00.000"
-                Dim Hasta_Fecha_Grabacion1 As String = Hasta_Fecha_Grabacion & " 23:59:59.999"
+                Dim Hasta_Fecha_Grabacion1 As String = Hasta_Fecha_Grabacion & " 23:59:59.997"
                 sql += "  AND COM.FECGRA         BETWEEN @DesdeFechaGrabacion AND @HastaFechaGrabacion"
                 Parametros.Add(New SqlParameter("@DesdeFechaGrabacion", Desde_Fecha_Grabacion1))
                 Parametros.Add(New SqlParameter("@HastaFechaGrabacion", Hasta_Fecha_Grabacion1))
@@ -285,6 +295,11 @@ Partial Public Class Informes
             End If
             ds.Tables("Cabecera").Rows.Add(DR)
         Catch
+            Throw
+        Finally
+            If dar IsNot Nothing Then dar.Close()
+            ser.Cerrar(cnn)
+            cnn.Close()
         End Try
         Return ds
     End Function
@@ -479,9 +494,9 @@ Partial Public Class Informes
                     Cantidad = numplan.Substring(0, 1)
                 End While
             Catch
-                ' If reading fails partway, the slots are returned still at zero, and Finally
+                ' If reading fails partway, the error is passed on to the caller, and Finally
                 ' closes the reader either way.
-                Return Valores
+                Throw
             Finally
                 darr.Close()
             End Try
@@ -524,9 +539,9 @@ Partial Public Class Informes
                 Valores(1) = Haber - Debe
             End If
         Finally
+            ser.Cerrar(cnn1)
+            cnn1.Close()
         End Try
-        ser.Cerrar(cnn1)
-        cnn1.Close()
         Return Valores
     End Function
 
