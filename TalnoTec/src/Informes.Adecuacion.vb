@@ -210,7 +210,7 @@ Partial Public Class Informes
                 Sql3 = ""
                 ' Sums postings whose padded account code starts with the layout account and whose
                 ' date lies inside both Desde-Hasta and Inicio-Fin. GROUP BY returns no row when
-                ' nothing matches, and Debe and Haber then keep their earlier values.
+                ' nothing matches, and Debe and Haber then stay at 0.
                 Sql3 = " DECLARE @Inicio datetime, @Fin datetime, " & _
                        " @TransporteSaldoDebe decimal(13,5), @Desde datetime, @Hasta datetime, " & _
                        " @CuentaDesde varchar(25), @CuentaHasta varchar(25), @Empre  numeric(9) " & _
@@ -239,8 +239,11 @@ Partial Public Class Informes
                 cmd3.Parameters.AddWithValue("@pFin", If(Fin, ""))
                 cmd3.Parameters.AddWithValue("@pDesde", If(Desde, ""))
                 cmd3.Parameters.AddWithValue("@pHasta", If(Hasta, ""))
-                cmd3.Parameters.AddWithValue("@pCuenta", If(AdecuacionCabeceraCuenta, ""))
+                cmd3.Parameters.AddWithValue("@pCuenta", If(SinSigno(AdecuacionCabeceraCuenta), ""))
                 dar3 = cmd3.ExecuteReader
+
+                Debe = 0
+                Haber = 0
 
                 While dar3.Read
                     Debe = (dar3("SumasDebe"))
@@ -289,7 +292,7 @@ Partial Public Class Informes
                 ' 800, Haber 300 gives 500. With no prefix match, the previous line's balance is
                 ' written again.
                 Case "S"
-                    OrdenCuenta = AdecuacionCabeceraCuenta
+                    OrdenCuenta = SinSigno(AdecuacionCabeceraCuenta)
                     ' The account must be at least as long as Activo, Patrimonio and Pasivo, or
                     ' Substring throws.
                     Orden = Val(OrdenCuenta.Substring(0, Len(Activo)))
@@ -405,9 +408,17 @@ Partial Public Class Informes
             Catch ex As Exception
             End Try
         End While
+        dar.Close()
+        cnn.Close()
+        cnn2.Close()
 
         Return ds
 
+    End Function
+
+    Private Function SinSigno(ByVal Cuenta As String) As String
+        If Cuenta IsNot Nothing AndAlso Cuenta.StartsWith("(-)") Then Return Cuenta.Substring(3)
+        Return Cuenta
     End Function
 
 End Class
