@@ -14,13 +14,14 @@ Partial Public Class Informes
         Dim fm1 As DataRow
 
         Dim b, I, X, Y, Proy, Cont As Integer
+        Dim objBD, objBD2 As BD.ABD
         Try
 
-            Dim objBD As New BD.ABD
+            objBD = New BD.ABD
 
             cnn = objBD.Abrir
 
-            Dim objBD2 As New BD.ABD
+            objBD2 = New BD.ABD
             ' A second connection is needed because the account reader on cnn stays open while
             ' each per-account sum query runs. A SqlConnection serves only one open reader at a
             ' time unless multiple active result sets are enabled.
@@ -306,11 +307,15 @@ Partial Public Class Informes
                 Tab4 = 0
 
             Next
-            objBD.Cerrar(cnn)
-
-            objBD2.Cerrar(cnn2)
         Catch
         Finally
+            If objBD IsNot Nothing AndAlso cnn IsNot Nothing Then
+                objBD.Cerrar(cnn)
+            End If
+
+            If objBD2 IsNot Nothing AndAlso cnn2 IsNot Nothing Then
+                objBD2.Cerrar(cnn2)
+            End If
         End Try
 
         ' Errors after ReadXml are swallowed at every level. The caller gets whatever rows were
@@ -327,12 +332,13 @@ Partial Public Class Informes
         Dim fm1 As DataRow
 
         Dim b, I, X, Y, Proy, Cont, sw As Integer
+        Dim objBD, objBD2 As BD.ABD
         Try
 
-            Dim objBD As New BD.ABD
+            objBD = New BD.ABD
 
             cnn = objBD.Abrir
-            Dim objBD2 As New BD.ABD
+            objBD2 = New BD.ABD
             cnn2 = objBD2.Abrir
             Cont = 0
             sw = 0
@@ -595,10 +601,14 @@ Partial Public Class Informes
 
             Next
 
-            objBD.Cerrar(cnn)
-            objBD2.Cerrar(cnn2)
         Catch
         Finally
+            If objBD IsNot Nothing AndAlso cnn IsNot Nothing Then
+                objBD.Cerrar(cnn)
+            End If
+            If objBD2 IsNot Nothing AndAlso cnn2 IsNot Nothing Then
+                objBD2.Cerrar(cnn2)
+            End If
         End Try
 
         Return ds
