@@ -29,11 +29,10 @@ Partial Public Class Informes
             ' Definimos las variables de fechas a utilizar para calcular el
             ' saldo anterior a la fecha "Desde"
             Dim FechaInicio As Date = CDate("01/01/" & (CDate(Desde).Year - 1))
-            ' The prior balance covers the whole calendar year before the range, not the days
-            ' before Desde. With Desde in year N and Hasta in year M it reads from 01/01 of N-1 to
-            ' 31/12 of M-1. CDate parses these strings with the current culture, which must read
-            ' the day before the month, or "31/12/" fails to convert.
-            Dim FechaFin As Date = CDate("31/12/" & (CDate(Hasta).Year - 1))
+            ' The prior balance runs from 01/01 of the year before Desde up to the day before
+            ' Desde. CDate parses the start string with the current culture, which must read the
+            ' day before the month.
+            Dim FechaFin As Date = CDate(Desde).AddDays(-1)
 
             ' Definimos la summa del plan de cuenta del asiento
             Dim SqlPlanCuentaAso As String = ""
@@ -76,9 +75,9 @@ Partial Public Class Informes
             " group by c.codplancuenta, c.NUMPLANCUENTA, c.DESPLANCUENTA, c.NIVELCUENTA " & _
             " Order by Cuenta " & vbTab
 
-            Me.cmd = New SqlCommand(SqlPlanCuenta, Me.cnn)
-            Me.dar = cmd.ExecuteReader
             Try
+                Me.cmd = New SqlCommand(SqlPlanCuenta, Me.cnn)
+                Me.dar = cmd.ExecuteReader
 
                 ' The header row is added before any detail row. Campo2 and Campo3 carry Desde and
                 ' Hasta exactly as received, not as parsed dates.
@@ -101,7 +100,7 @@ Partial Public Class Informes
                     Dim SqlCuentaDetalle As String = ""
                     Dim SqlCuentaSaldoAnt As String = ""
 
-                    ' This query uses the year-before dates written as literals, not the declared
+                    ' This query uses the prior-balance dates written as literals, not the declared
                     ' variables. It is run once per account, so N accounts cost 2N extra round
                     ' trips.
                     SqlCuentaSaldoAnt = SqlPlanCuentaAso & _
@@ -212,7 +211,7 @@ Partial Public Class Informes
                                             Haber = 0
                                         Else
 
-                                            Orden = Val(OrdenCuenta.Substring(0, Len(Egresos)))
+                                            Orden = Val(OrdenCuenta.Substring(0, Len(Resultados)))
                                             If Orden = Val(Resultados) Then
                                                 Haber = Haber - Debe
                                                 SaldoHaber = Haber + TotalHaber - TotalDebe
@@ -266,7 +265,7 @@ Partial Public Class Informes
                 End While
 
             Finally                    ' Cerramos el datareader y la conexión
-                dar.Close()
+                If dar IsNot Nothing Then dar.Close()
                 ser.Cerrar(cnn)
                 ser.Cerrar(cnn2)
                 ser.Cerrar(cnn3)
@@ -298,11 +297,11 @@ Partial Public Class Informes
         " FROM RUBRO C, USUARIO U, LINEA L WHERE C.CODEMPRESA = " & EmpCodigo & _
         " AND C.CODUSUARIO = U.CODUSUARIO AND C.CODLINEA = L.CODLINEA"
 
-        Me.cmd = New SqlCommand(sql, Me.cnn)
-        Me.dar = cmd.ExecuteReader
-        ' The empty Catch means a failure while reading still returns the dataset. It holds the
-        ' detail rows read so far, and the header row may be missing.
+        ' A failure while running the query or reading its rows reaches the caller once the
+        ' reader and the connection are closed.
         Try
+            Me.cmd = New SqlCommand(sql, Me.cnn)
+            Me.dar = cmd.ExecuteReader
             Dim i As Long = 0
             While dar.Read
                 drow = ds.Tables.Item("Detalle").NewRow()
@@ -327,8 +326,9 @@ Partial Public Class Informes
 
 
         Catch
+            Throw
         Finally
-            dar.Close()
+            If dar IsNot Nothing Then dar.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try
@@ -372,6 +372,7 @@ Partial Public Class Informes
 
 
         Catch
+            Throw
         Finally
             dar.Close()
             cnn.Close()
@@ -418,6 +419,7 @@ Partial Public Class Informes
 
 
         Catch
+            Throw
         Finally
             dar.Close()
             cnn.Close()
@@ -462,6 +464,7 @@ Partial Public Class Informes
 
 
         Catch
+            Throw
         Finally
             dar.Close()
             cnn.Close()
@@ -507,6 +510,7 @@ Partial Public Class Informes
 
 
         Catch
+            Throw
         Finally
             dar.Close()
             cnn.Close()
@@ -552,6 +556,7 @@ Partial Public Class Informes
 
 
         Catch
+            Throw
         Finally
             dar.Close()
             cnn.Close()
@@ -605,6 +610,7 @@ Partial Public Class Informes
 
 
         Catch
+            Throw
         Finally
             dar.Close()
             cnn.Close()
