@@ -60,9 +60,8 @@ Partial Public Class Informes
 
             cmd = New SqlCommand(sql, cnn)
             dar = cmd.ExecuteReader()
-            ' Errors while reading or filling rows are dropped by the empty Catch. The dataset is
-            ' still returned with the rows added so far, and with no Cabecera row if the failure
-            ' came before it.
+            ' Errors while reading or filling rows are passed on to the caller once the reader and
+            ' the connection are closed.
             Try
                 Dim Contador As Long = 0
                 While dar.Read
@@ -89,13 +88,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfModeloInformes = ds
@@ -147,13 +146,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfFormulas = ds
@@ -219,13 +218,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfColor = ds
@@ -282,13 +281,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfTalle = ds
@@ -344,13 +343,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfResponsable = ds
@@ -427,13 +426,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfDepartamento = ds
@@ -510,13 +509,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfCiudad = ds
@@ -608,13 +607,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfZona = ds
@@ -695,8 +694,7 @@ Partial Public Class Informes
 
                     ' CANTIDADANHO is the useful life in years. At zero or less nothing is
                     ' depreciated and NETO is the revalued value. A DBNull in any column used here
-                    ' throws, and the Catch then ends the worksheet at that row without a Cabecera
-                    ' row.
+                    ' throws, and the Catch passes the error on to the caller.
                     If dar("CANTIDADANHO") > 0 Then
                         ' Accumulated depreciation is scaled by the same coefficient, and VNETO is
                         ' its increase. For example, 400 * 1.05 = 420, so VNETO = 20.
@@ -716,9 +714,8 @@ Partial Public Class Informes
                             Mes = dar("MES")
                             ' This is the yearly share of the revalued value, prorated by 12 -
                             ' (Mes + 1) months. For example, 1050 / 10 = 105, and with Mes = 4,
-                            ' 105 * 7 / 12 = 61.25. The factor is 0 for month 11 and -1 for month
-                            ' 12, which makes wRA negative there.
-                            wRA = ((wRA * (12 - (Mes + 1))) / 12)
+                            ' 105 * 7 / 12 = 61.25. The factor is 0 for months 11 and 12.
+                            wRA = ((wRA * Math.Max(0, 12 - (Mes + 1))) / 12)
                             ' Continuing the example: VGASTO = 420 / 10 + 61.25 = 103.25, so NETO
                             ' = 1050 - 103.25 = 946.75.
                             VGASTO = (DEPREANUAL / dar("CANTIDADANHO")) + wRA
@@ -778,13 +775,13 @@ Partial Public Class Informes
 
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn.State <> System.Data.ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
         InfHojaTrabajo = ds
