@@ -32,7 +32,7 @@ Public Class SentTipoCheque
         ' The new code is the current maximum plus one, read before the transaction opens. If
         ' Maximo returns 41, the row is saved as 42 and 42 is returned.
         valor_maximo_codigo_tabla = sentFuncion.Maximo("codtipocheque", "tipocheque") + 1 'averigua codigo maximo en la tabla
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         ' The transaction name must match the one passed to Rollback in the Catch block.
         myTrans = cnn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted, "TipoChequeInsertar")
@@ -93,7 +93,7 @@ Public Class SentTipoCheque
         Dim cmd As SqlCommand = cnn.CreateCommand
         'Fin de conexion con sql
 
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted, "TipoChequeEliminar")
 
@@ -145,13 +145,12 @@ Public Class SentTipoCheque
         cmd.Connection = cnn
         cmd.Transaction = myTrans
 
-        If CDbl(prioridad) = 1 Then 'SI PRIORIDAD = 1 CAMBIA A CERO
-            If sentFuncion.ExistePrioridad("TIPOCHEQUE", "CODTIPOCHEQUE", codempresa, "codempresa", "prioridad") Then
-                sentFuncion.EstablerPrioridad("TIPOCHEQUE", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
-            End If
-        End If
-
         Try
+            If CDbl(prioridad) = 1 Then 'SI PRIORIDAD = 1 CAMBIA A CERO
+                If sentFuncion.ExistePrioridad("TIPOCHEQUE", "CODTIPOCHEQUE", codempresa, "codempresa", "prioridad") Then
+                    sentFuncion.EstablerPrioridad("TIPOCHEQUE", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                End If
+            End If
 
             sql = ""
             ' The row is matched by numtipocheque and company, not by codtipocheque. numtipocheque
