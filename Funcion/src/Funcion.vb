@@ -575,7 +575,7 @@ Public Class Funcion
         strFecha = b
         Try
             sql = ""
-            sql = "UPDATE " & nombre_tabla & " SET " & nombre_campo_usuario & " = " & codigo_usuario & ", " & nombre_campo_fecha_de_grabacion & " = '" & strFecha & "', " & nombre_campo_prioridad & " = 0 WHERE " & nombre_campo_empresa & " = " & codigo_empresa & " "
+            sql = "UPDATE " & nombre_tabla & " SET " & nombre_campo_usuario & " = " & codigo_usuario & ", " & nombre_campo_fecha_de_grabacion & " = GETDATE(), " & nombre_campo_prioridad & " = 0 WHERE " & nombre_campo_empresa & " = " & codigo_empresa & " "
             cmd = New SqlClient.SqlCommand(sql, cnn)
             cmd.ExecuteNonQuery()
         Catch

@@ -201,8 +201,11 @@ Public Class SentBancos
         ds = New System.Data.DataSet
         ' Fill leaves an already open connection open, so Cerrar is still needed. The DataSet
         ' stays usable after the connection closes.
-        da.Fill(ds)
-        abd.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            abd.Cerrar(cnn)
+        End Try
         Return ds
 
     End Function

@@ -184,8 +184,11 @@ Public Class Comprobante
         da = New SqlDataAdapter
         da = New SqlDataAdapter("SELECT CODCOMPROBANTE FROM TIPOCOMPROBANTE WHERE CODEMPRESA = " & cod_empresa & "", cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 
@@ -205,8 +208,11 @@ Public Class Comprobante
             & " FROM TIPOCOMPROBANTE C WHERE C.CODCOMPROBANTE = " & codigo_de_busqueda & " AND C.CODEMPRESA = " & codigo_empresa & " "
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 

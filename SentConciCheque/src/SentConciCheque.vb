@@ -34,7 +34,7 @@ Public Class SentConciCheque
         Dim cmd As SqlCommand
         cmd = cnn.CreateCommand()
 
-        b = Date.Parse(Now, formato)
+        b = Now
         strFecha = b
 
         '/****** Comienza혀진acci킥 *************/
@@ -96,7 +96,7 @@ Public Class SentConciCheque
         Dim cmd As SqlCommand
         cmd = cnn.CreateCommand()
 
-        b = Date.Parse(Now, formato)
+        b = Now
         strFecha = b
 
         '/****** Comienza혀진acci킥 *************/
@@ -183,8 +183,11 @@ Public Class SentConciCheque
         ' is used instead.
         da.SelectCommand.Parameters.AddWithValue("@codigo", If(codigo_de_busqueda, ""))
         ds = New DataSet()
-        da.Fill(ds)
-        ab.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ab.Cerrar(cnn)
+        End Try
 
         Return ds
     End Function
@@ -201,7 +204,7 @@ Public Class SentConciCheque
         Dim cmd As SqlCommand
         cmd = cnn.CreateCommand()
 
-        b = Date.Parse(Now, formato)
+        b = Now
         strFecha = b
 
         '/****** Comienza혀진acci킥 *************/

@@ -105,7 +105,7 @@ Public Class SentConciCreditos
         Dim command As SqlCommand = cnn.CreateCommand
 
 
-        b = System.DateTime.Parse(Now, formato)
+        b = System.DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
 
 

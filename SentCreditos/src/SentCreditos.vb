@@ -176,7 +176,7 @@ Public Class SentCreditos
         Dim Comando As SqlCommand
         Comando = cnn.CreateCommand
 
-        b = Date.Parse(Now(), formato)
+        b = Now()
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CreditosEliminar")
@@ -229,7 +229,7 @@ Public Class SentCreditos
         Dim codDesglose As Long
         Dim i As Integer
 
-        b = Date.Parse(Now(), formato)
+        b = Now()
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CreditosModificar")
@@ -501,8 +501,11 @@ Public Class SentCreditos
         da = New SqlDataAdapter(sql, cnn)
         da.SelectCommand.Parameters.AddWithValue("@CODCREDITO", If(codigo_de_busqueda, ""))
         ds = New DataSet
-        da.Fill(ds)
-        conexion.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            conexion.Cerrar(cnn)
+        End Try
 
         Return ds
     End Function

@@ -146,10 +146,11 @@ Public Class SentCuentaBancaria
                 & "codplancuenta = " & codplancuenta & ", " _
                 & "codmoneda = " & codmoneda & ", " _
                 & "codbanco = " & codbanco1 & ", " _
-                & " descripcion = @descripcion , fechaapertura = '" & Fechaapertura & "', saldominimo = " & saldominimo & ",  FECGRA = GETDATE ()  WHERE numcuenta = @numcuenta AND Codbanco = " & codbanco1 & " AND CODEMPRESA = " & codempresa & " "
+                & " descripcion = @descripcion , fechaapertura = @fechaapertura, saldominimo = " & saldominimo & ",  FECGRA = GETDATE ()  WHERE numcuenta = @numcuenta AND Codbanco = " & codbanco1 & " AND CODEMPRESA = " & codempresa & " "
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@descripcion", If(Descripcion, ""))
             cmd.Parameters.AddWithValue("@numcuenta", If(numcuenta, ""))
+            cmd.Parameters.AddWithValue("@fechaapertura", Fechaapertura)
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
             auditoria.InsertarTabla("Cuenta Bancaria", numcuenta, Descripcion & " Tipo de Cuenta = " & tipocuenta & " Plan de Cuenta = " & plancuenta, 0, 1, 0, codusuario, codempresa, cmd)

@@ -138,7 +138,7 @@ Public Class SentTipoCheque
         Dim cmd As SqlCommand = cnn.CreateCommand
         'Fin de conexion con sql
 
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted, "TipoChequeModificar")
 

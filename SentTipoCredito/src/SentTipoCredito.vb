@@ -123,7 +123,7 @@ Public Class SentTipoCredito
         cnn = obj.Abrir()
 
         Dim comando As SqlCommand = cnn.CreateCommand()
-        fechaActual = Date.Parse(Now, formato)
+        fechaActual = Now
         strFecha = fechaActual
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoCreditoEliminar")
 
@@ -169,7 +169,7 @@ Public Class SentTipoCredito
         cnn = obj.Abrir()
 
         Dim comando As SqlCommand = cnn.CreateCommand()
-        fechaActual = Date.Parse(Now, formato)
+        fechaActual = Now
         strFecha = fechaActual
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoCreditoModificar")
 
@@ -297,17 +297,17 @@ Public Class SentTipoCredito
         cnn = New SqlConnection
         Dim obj As New ABD
         cnn = obj.Abrir()
-        fechaActual = Date.Parse(Now, formato)
+        fechaActual = Now
         strFecha = fechaActual
 
         Dim prioriinsertar As String = "0"
         Dim beforeprio As String = "1"
         Try
             sql = ""
-            ' This uses the current user and a string timestamp rather than GETDATE().
+            ' This uses the current user and GETDATE(), as the other methods do.
             sql = "UPDATE TIPOCREDITO SET " & _
                     "CODUSUARIO = '" & cod_Usuario & "', " & _
-                    "FECGRA = '" & strFecha & "', " & _
+                    "FECGRA = GETDATE (), " & _
                     "PRIORIDAD = '" & prioriinsertar & "' " & _
                     "WHERE PRIORIDAD = '" & beforeprio & "' AND " & _
                     "CODEMPRESA = " & cod_empresa & " "

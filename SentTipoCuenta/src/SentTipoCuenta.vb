@@ -158,13 +158,13 @@ Public Class SentTipoCuenta
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoCuentaModificar")
         sqlmod.Connection = cnn
         sqlmod.Transaction = myTrans
+        Try
         If CDbl(prioridad) = 1 Then
 
             If sentFuncion.ExistePrioridad("TipoCuenta", "CODTipoCuenta", codempresa, "codempresa", "prioridad") Then
                 sentFuncion.EstablerPrioridad("TipoCuenta", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
             End If
         End If
-        Try
             sql = ""
             ' The row is found by numTipoCuenta within the company, so this method cannot change
             ' numTipoCuenta itself. CODEMPRESA is written back with the same value.

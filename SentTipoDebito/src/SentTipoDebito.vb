@@ -230,8 +230,11 @@ Public Class SentTipoDebito
         da = New SqlDataAdapter("SELECT codTipoDebito " & _
         "FROM TipoDebito WHERE CODEMPRESA = " & cod_empresa & "", cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ABD.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ABD.Cerrar(cnn)
+        End Try
         Return ds
 
     End Function
@@ -258,8 +261,11 @@ Public Class SentTipoDebito
               " WHERE T.codTipoDebito = " & codigo_de_busqueda & " AND T.CODEMPRESA = " & codigo_empresa & ""
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ABD.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ABD.Cerrar(cnn)
+        End Try
         Return ds
     End Function
     'para modifiar la prioidad
