@@ -517,6 +517,7 @@ Public Class CuentaBancaria
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            F.Dispose()
         End If
 
 

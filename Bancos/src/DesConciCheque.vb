@@ -1727,6 +1727,7 @@ Public Class DesConciCheque
 
 
         Dim rptDocument As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Try
         rptDocument.Load(ruta)
         PageMargins = rptDocument.PrintOptions.PageMargins
         ' Crystal Reports page margins are in twips (1440 per inch), so 350 is about 0.24 inch on
@@ -1740,6 +1741,10 @@ Public Class DesConciCheque
         rptDocument.PrintOptions.PrinterName = printerName
         ' One copy, not collated; start and end page 0 print all pages.
         rptDocument.PrintToPrinter(1, False, 0, 0)
+        Finally
+            rptDocument.Close()
+            rptDocument.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Builds the check data from the DsBalance.xsd schema, using the same "bin" trimming as

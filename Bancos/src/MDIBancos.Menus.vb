@@ -217,6 +217,7 @@ Partial Public Class MDIBancos
             ' As with the debit conciliation, the dialog is modal, and the permission call runs
             ' only after the dialog closes.
             conciban.ShowDialog()
+            conciban.Dispose()
             If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", btnAnterior, btnPrimero, btnSiguiente, btnUltimo, btnEliminar, btnBuscar, btnNuevo, btnModificar, EmpCodigo) Then
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If
@@ -276,6 +277,7 @@ Partial Public Class MDIBancos
         Dim acerca As New AcercaDe
         ' There is no access check here, so any user can open the About window modally.
         acerca.ShowDialog()
+        acerca.Dispose()
     End Sub
 
     ''' <summary>
@@ -396,6 +398,7 @@ Partial Public Class MDIBancos
             ' The dialog is modal. The permission call below runs after it closes and receives
             ' only the local buttons declared above.
             control.ShowDialog()
+            control.Dispose()
             If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", btnAnterior, btnPrimero, btnSiguiente, btnUltimo, btnEliminar, btnBuscar, btnNuevo, btnModificar, EmpCodigo) Then
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If
@@ -422,6 +425,7 @@ Partial Public Class MDIBancos
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
         Else
             control.ShowDialog()
+            control.Dispose()
             If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", btnAnterior, btnPrimero, btnSiguiente, btnUltimo, btnEliminar, btnBuscar, btnNuevo, btnModificar, EmpCodigo) Then
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If

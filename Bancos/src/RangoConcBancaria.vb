@@ -423,6 +423,7 @@ Public Class RangoConcBancaria
 
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
         If Me.TextBox1.Text.Length = 0 Then
+            Me.TextBox1.Tag = 0
             Return
         End If
         If Me.TextBox1.Text.Trim <> "" Then

@@ -722,7 +722,7 @@ Public Class RangoExtractoCuentas
             TxtMoneda1.TextoSQL(DataTable.Rows(0).Item("COTIZACION1VENTA"))
 
         Catch e As Exception
-
+            TxtMoneda1.Text = ""
         Finally
             If TxtMoneda1.Text = "" OrElse CDbl(TxtMoneda1.Text) = 0 Then
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una")

@@ -254,6 +254,7 @@ Public Class RangoIngEgreso
     Public Sub Limpiar()
 
         txtBanco1.Text = ""
+        txtBanco1.Tag = 0
         txtNroCuenta1.Text = ""
         txtBanco2.Text = ""
         txtBanco2.Tag = 0
@@ -677,6 +678,7 @@ Public Class RangoIngEgreso
             End If
         Else
             lblBanco1.Text = ""
+            txtBanco1.Tag = 0
         End If
 
     End Sub

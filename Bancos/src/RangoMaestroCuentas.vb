@@ -397,7 +397,7 @@ Public Class RangoMaestroCuentas
             TextBox2.Tag = r.CodBuscar
             If TextBox2.Tag <> "" Then
                 TextBox2.Text = sentFuncion.Descripcion_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Tag, EmpCodigo)
-                Label30.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "CODTIPOCUENTA", TextBox2.Tag, EmpCodigo)
+                Label30.Text = sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Tag, EmpCodigo)
             End If
         End If
 

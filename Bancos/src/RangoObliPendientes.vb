@@ -369,7 +369,7 @@ Public Class RangoObliPendientes
 
             If TextBox2.Tag <> "" Then
                 TextBox2.Text = Me.sentFuncion.Descripcion_Tabla("NUMCUENTA", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Tag, Principal.EmpCodigo)
-                Label30.Text = Me.sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "CODTIPOCUENTA", TextBox2.Tag, Principal.EmpCodigo)
+                Label30.Text = Me.sentFuncion.Descripcion_Tabla("DESCRIPCION", "CUENTABANCARIA", "NUMCUENTA", TextBox2.Tag, Principal.EmpCodigo)
             End If
         End If
         Mibusqueda.Dispose()
@@ -694,8 +694,9 @@ Public Class RangoObliPendientes
             dt = funcion.Moneda_Cotizacion(Principal.EmpCodigo, Me.TextBox19.Tag, Me.Fecha2.FechaCadena).Tables("Table")
             Me.TxtMoneda1.TextoSQL(CStr(dt.Rows(0).Item("COTIZACION1VENTA")))
         Catch ex As Exception
+            Me.TxtMoneda1.Text = ""
         Finally
-            If Me.TxtMoneda1.Text = 0 Or Me.TxtMoneda1.Text = "" Then Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha2.FechaCadena & " , por favor ingrese una")
+            If Me.TxtMoneda1.Text = "" OrElse Me.TxtMoneda1.Text = 0 Then Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha2.FechaCadena & " , por favor ingrese una")
         End Try
     End Sub
 

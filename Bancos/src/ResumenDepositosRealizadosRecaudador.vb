@@ -884,6 +884,7 @@ Public Class ResumenDepositosRealizadosRecaudador
             dtMonCot = Principal.funcion.Moneda_Cotizacion(Principal.EmpCodigo, Me.TextBox19.Tag, Fecha2.FechaCadena).Tables("Table")
             Me.TxtMoneda1.TextoSQL(dtMonCot.Rows(0)("COTIZACION1VENTA"))
         Catch ex As Exception
+            Me.TxtMoneda1.Text = ""
         Finally
             ' OrElse matters here. The comparison with 0 runs only when the text is not empty,
             ' because an empty string cannot be converted to a number.
