@@ -14,11 +14,11 @@ Partial Public Class Informes
         " CONVERT (DATETIME, D.FECHA,112) AS PEPINO, D.NUMBOLETA, RTRIM(D.NOMBREBENE) AS BENEFICIARIO, D.IMPORTE AS IMPORTE, " & _
         "(D.IMPORTE * COTIZACION1) AS IMPORTEINFORME, RTRIM(D.NUMCUENTA) AS NUMCUENTA, " & _
         " D.CODBANCO, TD.IMPRIMECHEQUE, RTRIM(B.DESBANCO)AS DESCRIPCION, D.DEBITADO, RTRIM(CB.DESCRIPCION) AS DESCUENTA, " & _
-        " ISNULL((SELECT CODMONEDA  FROM CUENTABANCARIA WHERE NUMCUENTA = D.NUMCUENTA),0) AS CODMONEDA, TC.CODTIPOCHEQUE, " & _
+        " ISNULL((SELECT CODMONEDA  FROM CUENTABANCARIA WHERE NUMCUENTA = D.NUMCUENTA AND CODBANCO = D.CODBANCO),0) AS CODMONEDA, TC.CODTIPOCHEQUE, " & _
         "RTRIM(TC.NUMTIPOCHEQUE) AS NUMTIPOCHEQUE ,RTRIM(TC.DESTIPOCHEQUE) AS DESTIPOCEQUE " & _
         " FROM DEBITOS D, BANCO B, TIPODEBITO TD, CUENTABANCARIA CB, TIPOCHEQUE TC " & _
         " WHERE ISNULL(D.ANULADO, 0) = 0 " & _
-        " AND D.CODTIPODEBITO = TD.CODTIPODEBITO AND D.NUMCUENTA = CB.NUMCUENTA " & _
+        " AND D.CODTIPODEBITO = TD.CODTIPODEBITO AND D.NUMCUENTA = CB.NUMCUENTA AND D.CODBANCO = CB.CODBANCO " & _
         " AND CB.CODBANCO = B.CODBANCO " & _
         " AND D.CODTIPOCHEQUE = TC.CODTIPOCHEQUE " & _
         " AND D.CODEMPRESA = " & EmpCodigo & " " & condiciones & _
@@ -116,7 +116,7 @@ Partial Public Class Informes
         " CONVERT(VARCHAR(10),D.FECHAVENCIMIENTO,103) AS FECHAVENCIMIENTO, D.NUMBOLETA, " & _
         " RTRIM(D.NOMBREBENE) AS BENEFICIARIO, D.IMPORTE AS IMPORTE, (D.IMPORTE * D.COTIZACION1) AS IMPORTEINFORME, D.NUMCUENTA, " & _
         " D.CODBANCO, RTRIM(B.DESBANCO)AS DESCRIPCION, " & _
-        " ISNULL((SELECT CODMONEDA FROM CUENTABANCARIA WHERE NUMCUENTA = D.NUMCUENTA),0) AS CODMONEDA " & _
+        " ISNULL((SELECT CODMONEDA FROM CUENTABANCARIA WHERE NUMCUENTA = D.NUMCUENTA AND CODBANCO = D.CODBANCO),0) AS CODMONEDA " & _
         " FROM DEBITOS D, BANCO B " & _
         " WHERE ISNULL(D.ANULADO,0) = 0" & _
         " AND D.CODBANCO = B.CODBANCO" & _
@@ -262,7 +262,10 @@ Partial Public Class Informes
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds
@@ -327,7 +330,10 @@ Partial Public Class Informes
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds
@@ -385,7 +391,10 @@ Partial Public Class Informes
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then
+                cnn.Close()
+                ser.Cerrar(cnn)
+            End If
         End Try
 
         Return ds

@@ -290,7 +290,7 @@ Partial Public Class Informes
             End Try
 
         Finally
-
+            Me.cnn.Close()
         End Try
 
         Return ds
@@ -412,7 +412,7 @@ Partial Public Class Informes
             End Try
 
         Finally
-
+            Me.cnn.Close()
         End Try
 
         Return ds
@@ -533,7 +533,7 @@ Partial Public Class Informes
             End Try
 
         Finally
-
+            Me.cnn.Close()
         End Try
 
         Return ds

@@ -233,6 +233,9 @@ Partial Public Class Informes
                 dar.Close()
                 obj.Cerrar(cnn)
             End Try
+        Catch
+            obj.Cerrar(cnn)
+            Throw
         Finally
         End Try
 

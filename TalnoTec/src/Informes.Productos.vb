@@ -348,9 +348,9 @@ Partial Public Class Informes
         " FROM FAMILIA C, USUARIO U WHERE C.CODEMPRESA = " & EmpCodigo & _
         " AND C.CODUSUARIO = U.CODUSUARIO "
 
-        Me.cmd = New SqlCommand(sql, Me.cnn)
-        Me.dar = cmd.ExecuteReader
         Try
+            Me.cmd = New SqlCommand(sql, Me.cnn)
+            Me.dar = cmd.ExecuteReader
             Dim i As Long = 0
             While dar.Read
                 drow = ds.Tables.Item("Detalle").NewRow()
@@ -374,7 +374,7 @@ Partial Public Class Informes
         Catch
             Throw
         Finally
-            dar.Close()
+            If dar IsNot Nothing Then dar.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try
@@ -394,9 +394,9 @@ Partial Public Class Informes
         " FROM LINEA C, USUARIO U, FAMILIA F WHERE C.CODEMPRESA = " & EmpCodigo & _
         " AND C.CODUSUARIO = U.CODUSUARIO AND C.CODFAMILIA = F.CODFAMILIA"
 
-        Me.cmd = New SqlCommand(sql, Me.cnn)
-        Me.dar = cmd.ExecuteReader
         Try
+            Me.cmd = New SqlCommand(sql, Me.cnn)
+            Me.dar = cmd.ExecuteReader
             Dim i As Long = 0
             While dar.Read
                 drow = ds.Tables.Item("Detalle").NewRow()
@@ -421,7 +421,7 @@ Partial Public Class Informes
         Catch
             Throw
         Finally
-            dar.Close()
+            If dar IsNot Nothing Then dar.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try
@@ -440,9 +440,9 @@ Partial Public Class Informes
         " FROM UNIDADMEDIDA C, USUARIO U WHERE C.CODEMPRESA = " & EmpCodigo & _
         " AND C.CODUSUARIO = U.CODUSUARIO "
 
-        Me.cmd = New SqlCommand(sql, Me.cnn)
-        Me.dar = cmd.ExecuteReader
         Try
+            Me.cmd = New SqlCommand(sql, Me.cnn)
+            Me.dar = cmd.ExecuteReader
             Dim i As Long = 0
             While dar.Read
                 drow = ds.Tables.Item("Detalle").NewRow()
@@ -466,7 +466,7 @@ Partial Public Class Informes
         Catch
             Throw
         Finally
-            dar.Close()
+            If dar IsNot Nothing Then dar.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try
@@ -486,9 +486,9 @@ Partial Public Class Informes
         " FROM ESTADOPRODUCTO C, USUARIO U WHERE C.CODEMPRESA = " & EmpCodigo & _
         " AND C.CODUSUARIO = U.CODUSUARIO "
 
-        Me.cmd = New SqlCommand(sql, Me.cnn)
-        Me.dar = cmd.ExecuteReader
         Try
+            Me.cmd = New SqlCommand(sql, Me.cnn)
+            Me.dar = cmd.ExecuteReader
             Dim i As Long = 0
             While dar.Read
                 drow = ds.Tables.Item("Detalle").NewRow()
@@ -512,7 +512,7 @@ Partial Public Class Informes
         Catch
             Throw
         Finally
-            dar.Close()
+            If dar IsNot Nothing Then dar.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try
@@ -532,9 +532,9 @@ Partial Public Class Informes
         " FROM DESCUENTOPRODUCTO C, USUARIO U WHERE C.CODEMPRESA = " & EmpCodigo & _
         " AND C.CODUSUARIO = U.CODUSUARIO "
 
-        Me.cmd = New SqlCommand(sql, Me.cnn)
-        Me.dar = cmd.ExecuteReader
         Try
+            Me.cmd = New SqlCommand(sql, Me.cnn)
+            Me.dar = cmd.ExecuteReader
             Dim i As Long = 0
             While dar.Read
                 drow = ds.Tables.Item("Detalle").NewRow()
@@ -558,7 +558,7 @@ Partial Public Class Informes
         Catch
             Throw
         Finally
-            dar.Close()
+            If dar IsNot Nothing Then dar.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try
@@ -584,9 +584,9 @@ Partial Public Class Informes
         " END AS PREDETERMINADO) AS PREDETERMINADO" + _
         " FROM TIPOCHEQUE T,USUARIO U WHERE T.CODEMPRESA = " & EmpCodigo & " AND T.CODUSUARIO = U.CODUSUARIO"
 
-        Me.cmd = New SqlCommand(sql, Me.cnn)
-        Me.dar = cmd.ExecuteReader
         Try
+            Me.cmd = New SqlCommand(sql, Me.cnn)
+            Me.dar = cmd.ExecuteReader
             Dim i As Long = 0
             While dar.Read
                 drow = ds.Tables.Item("Detalle").NewRow()
@@ -612,7 +612,7 @@ Partial Public Class Informes
         Catch
             Throw
         Finally
-            dar.Close()
+            If dar IsNot Nothing Then dar.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try

@@ -468,7 +468,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
@@ -525,7 +531,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
@@ -594,7 +606,13 @@ Partial Public Class Informes
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@EmpCodigo", EmpCodigo)
-            dar = cmd.ExecuteReader
+            Try
+                dar = cmd.ExecuteReader
+            Catch
+                cnn.Close()
+                ser.Cerrar(cnn)
+                Throw
+            End Try
             Try
                 Dim numerofilas As Long = 0
                 Do While dar.Read
