@@ -82,10 +82,12 @@ Public Class CuentaBancariaTests
             Assert.Equal(otra, Caja(ventana, "TextBox7").Text)
             Pulsar(ventana, "cmdModificar")
             Escribir(ventana, "TextBox6", "NUEVA DESCRIPCION")
+            ' The user passes through the opening date on the way to Grabar.
+            GetType(Control).GetMethod("OnGotFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Caja(ventana, "TextBox1"), {EventArgs.Empty})
             Pulsar(ventana, "cmdGrabar")
             Assert.Equal("Registro Modificado", Aviso(ventana))
-            Assert.Equal(If(otra = "AHO-2401", "2401", "2400") & " NUEVA DESCRIPCION",
-                         f.ExecuteScalar("SELECT CAST(CODPLANCUENTA AS VARCHAR(9)) + ' ' + DESCRIPCION FROM CUENTABANCARIA WHERE CODEMPRESA = 84 AND NUMCUENTA = '" & otra & "'"))
+            Assert.Equal(If(otra = "AHO-2401", "2401", "2400") & " NUEVA DESCRIPCION 02/01/2026",
+                         f.ExecuteScalar("SELECT CAST(CODPLANCUENTA AS VARCHAR(9)) + ' ' + DESCRIPCION + ' ' + CONVERT(VARCHAR(10), FECHAAPERTURA, 103) FROM CUENTABANCARIA WHERE CODEMPRESA = 84 AND NUMCUENTA = '" & otra & "'"))
         Finally
             If Not ventana.IsDisposed Then ventana.Close()
             Borrar()

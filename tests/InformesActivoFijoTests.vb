@@ -44,10 +44,14 @@ Public Class InformesActivoFijoTests
         Ejecutar("INSERT INTO PLANCUENTAS (CODPLANCUENTA, NUMPLANCUENTA, DESPLANCUENTA, CODEMPRESA) VALUES (1500, '1030101', 'RODADOS', 95) " &
                  "INSERT INTO VIDAUTIL (CODVIDAUTIL, DESVIDAUTIL, CANTIDADANHO, CODEMPRESA) VALUES (1500, 'RODADOS', 10, 95) " &
                  "INSERT INTO ACTIVOFIJO (CODACTIVO, DESACTIVO, FECADQUISICION, COSTO, COHEFIACTUAL, CUENTAACTIVO, CODVIDAUTIL) VALUES (1500, 'CAMIONETA', '15/04/2023', 900, 1.05, 1500, 1500) " &
-                 "INSERT INTO REVALUO (CODREVALUO, CODACTIVO, INICIO, FIN, RAVALUOANTERIOR, DEPRECIAACUMULADA, CODEMPRESA) VALUES (1500, 1500, '01/01/2026', '31/12/2026', 1000, 400, 95)")
+                 "INSERT INTO REVALUO (CODREVALUO, CODACTIVO, INICIO, FIN, RAVALUOANTERIOR, DEPRECIAACUMULADA, CODEMPRESA) VALUES (1500, 1500, '01/01/2026', '31/12/2026', 1000, 400, 95) " &
+                 "INSERT INTO ACTIVOFIJO (CODACTIVO, DESACTIVO, FECADQUISICION, COSTO, COHEFIACTUAL, CUENTAACTIVO, CODVIDAUTIL) VALUES (1501, 'MOTO', '15/12/2023', 900, 1.05, 1500, 1500) " &
+                 "INSERT INTO REVALUO (CODREVALUO, CODACTIVO, INICIO, FIN, RAVALUOANTERIOR, DEPRECIAACUMULADA, CODEMPRESA) VALUES (1501, 1501, '01/01/2026', '31/12/2026', 1000, 400, 95)")
         Try
             Dim ds = informes.InfHojaTrabajo(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL", "01/01/2026", "31/12/2026")
-            Dim fila = ds.Tables("Detalle").Rows.Cast(Of DataRow).Single()
+            ' One bought in December has no share of this year's revaluation left.
+            Assert.Equal(0D, CDec(ds.Tables("Detalle").Rows.Cast(Of DataRow).Single(Function(r) CStr(r("Campo1")) = "MOTO")("Numero13")))
+            Dim fila = ds.Tables("Detalle").Rows.Cast(Of DataRow).Single(Function(r) CStr(r("Campo1")) = "CAMIONETA")
             Assert.Equal("CAMIONETA", fila("Campo1"))
             Assert.Equal("RODADOS", fila("Campo2"))
             Assert.Equal("", fila("Campo3"))
@@ -63,9 +67,9 @@ Public Class InformesActivoFijoTests
             Dim cab = ds.Tables("Cabecera").Rows(0)
             Assert.Equal("01/01/2026", cab("Campo2"))
             Assert.Equal("31/12/2026", cab("Campo3"))
-            Assert.Equal(1D, CDec(cab("Numero1")))
+            Assert.Equal(2D, CDec(cab("Numero1")))
         Finally
-            Ejecutar("DELETE FROM REVALUO WHERE CODEMPRESA = 95 DELETE FROM ACTIVOFIJO WHERE CODACTIVO = 1500 " &
+            Ejecutar("DELETE FROM REVALUO WHERE CODEMPRESA = 95 DELETE FROM ACTIVOFIJO WHERE CODACTIVO IN (1500, 1501) " &
                      "DELETE FROM VIDAUTIL WHERE CODEMPRESA = 95 DELETE FROM PLANCUENTAS WHERE CODEMPRESA = 95")
         End Try
     End Sub

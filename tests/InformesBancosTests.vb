@@ -109,6 +109,7 @@ Public Class InformesBancosTests
             Assert.Equal("COBRANZAS", filas(2)("Campo3"))
             Assert.Equal(68.49D, CDec(filas(2)("Numero3")))
             Assert.Equal(136.98D, CDec(filas(2)("Numero2")))
+            Assert.Equal(95.89D, CDec(filas(2)("Numero4")))
             Dim cab = Cabecera(ds)
             Assert.Equal("B15", cab("Campo2"))
             Assert.Equal("CTA1500", cab("Campo4"))
@@ -204,6 +205,21 @@ Public Class InformesBancosTests
             Assert.Equal("01/03/2026", cab("Campo6"))
             Assert.Equal("31/03/2026", cab("Campo4"))
             Assert.Equal("CTA1500", cab("Campo5"))
+        Finally
+            Borrar()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub InfConciBancaria_cuenta_una_vez_el_deposito_de_febrero_conciliado_en_marzo()
+        Sembrar()
+        Ejecutar("INSERT INTO CREDITOS (CODCREDITO, CODEMPRESA, CODBANCO, NUMCUENTA, NUMDEPOSITO, FECHA, FECHACONCILIACION, IMPORTE, EFECTIVO, COTIZACION1, CODTIPOCREDITO, CODMONEDA, DETALLE) " &
+                 "VALUES (1502, 95, 1500, 'CTA1500', 7002, '27/02/2026', '05/03/2026', 100000, 0, 1, 1500, 1, 'FEBRERO')")
+        Try
+            Dim ds = informes.InfConciBancaria(xsd, 95, "EMPRESA 95", "B15", "BANCO QUINCE", 1500, "CTA1500", "01/03/2026", "31/03/2026")
+            ' In the opening balance only, not again in March's deposits.
+            Assert.Equal(800000D, CDec(Cabecera(ds)("Numero1")))
+            Assert.Equal(500000D, CDec(Detalle(ds).Single(Function(r) CStr(r("Campo2")) = "2")("Numero2")))
         Finally
             Borrar()
         End Try

@@ -92,6 +92,20 @@ Public Class OrdenTests
     End Sub
 
     <Fact>
+    Public Sub Una_celda_de_importe_vacia_se_guarda_como_cero()
+        Limpiar()
+        Try
+            Planilla({#12/16/2026#, "8203", "DEPOSITO", Nothing, 500})
+            Assert.True(orden.Insertar(1, 1, 1361, "1361-01", "OP1363", "20/12/2026", orden.Importar(archivo, "Hoja1", "")))
+            Dim linea = orden.DsRecorrerFilas(f.ExecuteScalar("SELECT CODOPERACION FROM IMPORTARDATOS WHERE CODBANCO = 1361")).Rows(0)
+            Assert.Equal(0D, CDec(linea("IMPORTEC")))
+            Assert.Equal(500D, CDec(linea("IMPORTED")))
+        Finally
+            Limpiar()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Extracto_con_un_importe_que_no_es_numero_no_deja_cabecera_ni_lineas()
         Limpiar()
         Try

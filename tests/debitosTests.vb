@@ -367,6 +367,23 @@ Public Class debitosTests
     End Sub
 
     <Fact>
+    Public Sub Una_cuenta_de_otro_banco_no_se_acepta()
+        Sembrar()
+        Assert.True(f.Insertar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (2102, 'B2102', 'BANCO 2102', 81)"))
+        Dim ventana As New debitos
+        Try
+            ventana.Show()
+            Pulsar(ventana, "cmdNuevo")
+            Escribir(ventana, "TextBox14", "B2102", "TextBox5")
+            Escribir(ventana, "TextBox5", "2101-01", "TextBox2")
+            Assert.Equal("La Cuenta no coincide con el Banco", Aviso(ventana))
+        Finally
+            ventana.Close()
+            Limpiar()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Un_numero_de_cheque_que_ya_existe_en_la_cuenta_no_se_graba()
         Sembrar()
         Cheque("502", 2101, "BENE 502", "2101=1500000")
