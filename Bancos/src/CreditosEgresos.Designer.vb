@@ -15,7 +15,7 @@ Partial Class CreditosEgresos
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    ' The controls are declared in CreditosEgresos.vb, CreditosEgresos.2.vb and Creditos.vb.
+    ' The controls are declared in CreditosEgresos.vb, CreditosEgresos.Registro.vb and Creditos.vb.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.lblNumeroCaja = New System.Windows.Forms.Label

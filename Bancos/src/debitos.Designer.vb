@@ -5,7 +5,7 @@ Partial Class debitos
     Private components As System.ComponentModel.IContainer
 
     ' The controls InitializeComponent creates that the declarations in Debitos.vb and
-    ' debitos.6/.8.vb leave out.
+    ' debitos.Impresion.vb and debitos.Detalle.vb leave out.
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label

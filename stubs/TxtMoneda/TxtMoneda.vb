@@ -2,13 +2,14 @@
 ' Written from its callers in Bancos and TalnoTec, with only the members they use:
 '  - TextoSQL(valor): shows an amount with "." for thousands, "," for decimals and as many
 '    decimals as TxtMonedaDecimales says. With no decimals the text still ends in the decimal
-'    separator ("1.500,"): TalnoTec's cheque reports (Informes.17/18) drop that last character
+'    separator ("1.500,"): TalnoTec's cheque reports (Informes.ImpresionCheques and
+'    Informes.ImpresionChequesPorRango) drop that last character
 '    before printing the figure. The value may come from SQL ("1500.0000"), from the current
 '    culture ("1500,5", a bound column; "300.000", typed) or be a number or the box's own
 '    formatted text.
 '  - TxtMonedaBase: the same amount in the form the data classes put into SQL: no thousands
 '    separator, "." for decimals ("1500" or "1500.50"; "0" for an empty box). It follows every
-'    change of Text (Ajustes.3 reads it right after setting Text).
+'    change of Text (Ajustes.Registro reads it right after setting Text).
 '  - TxtMonedaDecimales: the number of decimals, as text (Nothing or "" mean none).
 Imports System.Globalization
 
