@@ -113,7 +113,6 @@ Public Class PlanillaServicioFennobex
         FlatComboBox1.Items.Clear()
 		TextBox1.Text = directorio
 		If directorio <> "" Then
-            Dim m_Thread As System.Threading.Thread
             Call LeerOtroT()
             Me.Refresh()
         End If
@@ -237,7 +236,6 @@ E1: MsgBox(Err.Description)
                 Exit Sub
             End If
             Me.Cursor = Cursors.WaitCursor
-            Dim m_Thread As System.Threading.Thread
             Call LeerArchivoT()
             Me.Cursor = Cursors.Default
             Me.TextBox1.Text = ""
@@ -515,7 +513,6 @@ E1: MsgBox(Err.Description)
 	End Sub
 
 	Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
-        Dim m_Thread As System.Threading.Thread
         directorio = TextBox1.Text
         If directorio <> "" Then
             FlatComboBox1.Items.Clear()
