@@ -25,7 +25,7 @@ Public Class MDIBancosMenuTests
     End Sub
 
     Private Sub Limpiar()
-        f.Insertar("DELETE FROM USUARIO WHERE CODUSUARIO = 2801 DELETE FROM SUCURSAL WHERE CODSUCURSAL = 2801 DELETE FROM EMPRESA WHERE CODEMPRESA = 88")
+        f.Insertar("DELETE FROM MODULOUSUARIO WHERE CODUSUARIO = 2801 DELETE FROM USUARIO WHERE CODUSUARIO = 2801 DELETE FROM SUCURSAL WHERE CODSUCURSAL = 2801 DELETE FROM EMPRESA WHERE CODEMPRESA = 88")
     End Sub
 
     Private Sub Terminar() Implements IDisposable.Dispose
@@ -67,6 +67,24 @@ Public Class MDIBancosMenuTests
             Assert.Empty(ventana.MdiChildren)
             ventana.Close()
         End Using
+    End Sub
+
+    ' A user who may only look (SELECT) at the cheque (de)conciliation: the modal dialog opens
+    ' without its Nuevo, Modificar and Eliminar buttons.
+    <Theory>
+    <InlineData("ConciliaciónDeChequesToolStripMenuItem", "ConciCheque", 8)>
+    <InlineData("DesconciliacionDeChequesToolStripMenuItem", "DesConciCheque", 12)>
+    Public Sub Un_usuario_que_solo_consulta_no_ve_Nuevo_Modificar_ni_Eliminar(ByVal entrada As String, ByVal pantalla As String, ByVal modulo As Integer)
+        Principal.UsuCodigo = 2801
+        Assert.True(f.Insertar("INSERT INTO MODULOUSUARIO (CODUSUARIO, CODEMPRESA, CODMODULO, [SELECT]) VALUES (2801, 1, " & modulo & ", 1)"))
+        Dim visibles As New List(Of String)
+        Using ventana As New MDIBancos
+            ventana.Show()
+            Assert.Equal(1, Respondiendo(Of Form)(Sub(d) visibles.AddRange(From b In {"cmdNuevo", "cmdModificar", "cmdEliminar", "cmdBuscar"} Where Control(d, b).Visible),
+                                                  Sub() ElegirEnElMenu(ventana, entrada), Function(d) d.GetType().Name = pantalla))
+            ventana.Close()
+        End Using
+        Assert.Equal({"cmdBuscar"}, visibles)
     End Sub
 
     <Fact>

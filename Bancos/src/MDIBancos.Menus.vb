@@ -164,16 +164,6 @@ Partial Public Class MDIBancos
     ''' </summary>
     Private Sub ConciliaciónDeChequesToolStripMenuItem_Click_2(sender As Object, e As EventArgs) Handles ConciliaciónDeChequesToolStripMenuItem.Click
         Dim conciban As New ConciCheque
-        ' These buttons are new local instances, not controls of the dialog. They fill the eight
-        ' button parameters of Otorgarpermisos_sin_reporte.
-        Dim btnAnterior As New Button
-        Dim btnPrimero As New Button
-        Dim btnSiguiente As New Button
-        Dim btnUltimo As New Button
-        Dim btnNuevo As New Button
-        Dim btnModificar As New Button
-        Dim btnEliminar As New Button
-        Dim btnBuscar As New Button
 
         ' This code is display text with accented letters, not the form's class name. Both
         ' permission calls receive it exactly as written, accents included.
@@ -181,16 +171,15 @@ Partial Public Class MDIBancos
         If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
         Else
-            ' ShowDialog blocks until the dialog is closed. The permission call below therefore
-            ' runs only after the user leaves the window, and AbreForm's single-instance check
-            ' does not apply to this form.
-            conciban.ShowDialog()
-            conciban.Dispose()
-            ' The argument order is Anterior, Primero, Siguiente, Ultimo, Eliminar, Buscar, Nuevo,
-            ' Modificar. This differs from the order in which the buttons are declared above.
-            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", btnAnterior, btnPrimero, btnSiguiente, btnUltimo, btnEliminar, btnBuscar, btnNuevo, btnModificar, EmpCodigo) Then
+            ' ShowDialog blocks until the dialog is closed, so the permissions go to the dialog's
+            ' own buttons before it opens; AbreForm's single-instance check does not apply to
+            ' this form. The argument order is Anterior, Primero, Siguiente, Ultimo, Eliminar,
+            ' Buscar, Nuevo, Modificar.
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", conciban.cmdAnterior, conciban.cmdPrimero, conciban.cmdSiguiente, conciban.cmdUltimo, conciban.cmdEliminar, conciban.cmdBuscar, conciban.cmdNuevo, conciban.cmdModificar, EmpCodigo) Then
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If
+            conciban.ShowDialog()
+            conciban.Dispose()
 
         End If
 
@@ -381,27 +370,18 @@ Partial Public Class MDIBancos
     Private Sub DesconciliacionDeChequesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DesconciliacionDeChequesToolStripMenuItem.Click
         Dim control As New DesConciCheque
 
-        Dim btnAnterior As New Button
-        Dim btnPrimero As New Button
-        Dim btnSiguiente As New Button
-        Dim btnUltimo As New Button
-        Dim btnNuevo As New Button
-        Dim btnModificar As New Button
-        Dim btnEliminar As New Button
-        Dim btnBuscar As New Button
         ' Like the conciliation codes, this code contains accented letters that must be kept
         ' exactly.
         ModuloCodigo = "Desconciliación de Débitos"
         If (sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False) Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
         Else
-            ' The dialog is modal. The permission call below runs after it closes and receives
-            ' only the local buttons declared above.
-            control.ShowDialog()
-            control.Dispose()
-            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", btnAnterior, btnPrimero, btnSiguiente, btnUltimo, btnEliminar, btnBuscar, btnNuevo, btnModificar, EmpCodigo) Then
+            ' The dialog is modal: its own buttons get the permissions before it opens.
+            If Not sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", control.cmdAnterior, control.cmdPrimero, control.cmdSiguiente, control.cmdUltimo, control.cmdEliminar, control.cmdBuscar, control.cmdNuevo, control.cmdModificar, EmpCodigo) Then
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If
+            control.ShowDialog()
+            control.Dispose()
 
         End If
     End Sub
