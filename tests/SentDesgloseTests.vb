@@ -23,4 +23,19 @@ Public Class SentDesgloseTests
         Assert.Equal("111", f.ExecuteScalar("SELECT CAST(SUM(INSERTAR) AS VARCHAR) + CAST(SUM(MODIFICAR) AS VARCHAR) + CAST(SUM(ELIMINAR) AS VARCHAR) " & _
                                             "FROM AUDITORIATABLAS WHERE TABLA = 'Denominación de Billetes' AND NUMCODIGO = '1101' AND USUARIO = 'admin'"))
     End Sub
+
+    ' On a machine whose culture writes the date otherwise (ko-KR: "2026-12-17 오후 3:30:00"), the
+    ' denominations are still saved and deleted.
+    <Fact>
+    Public Sub Billete_se_inserta_y_borra_con_otra_cultura_en_la_maquina()
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ko-KR")
+        Try
+            Dim codigo As Integer = billetes.Insertar("1102", "DIEZ MIL", "10000", "1", 1, 1)
+            Assert.NotEqual(0, codigo)
+            Assert.True(billetes.Eliminar(codigo, "1102", "DIEZ MIL", 1, 1))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+    End Sub
 End Class

@@ -39,7 +39,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         ' Everything this call deletes and inserts commits together or is rolled back together
@@ -144,7 +144,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "AdecuacionInsertar")
@@ -198,7 +198,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "AdecuacionEliminar")
@@ -330,7 +330,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "ModificarColumnas")
@@ -412,7 +412,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "DetAdecuacionInsertar")
@@ -467,7 +467,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "DetAdecuacionEliminar")
@@ -511,7 +511,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "DetAdecuacionModificar")
@@ -601,7 +601,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "DetAdecuacion2Insertar")
@@ -657,7 +657,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "DetAdecuacion2Eliminar")
@@ -696,7 +696,7 @@ Public Class Adecuacion
 
         Dim com As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now, Me.formato)
+        b = Date.Parse(Now.ToString(Me.formato), Me.formato)
         strFecha = b
 
         Me.myTrans = Me.cnn.BeginTransaction(Data.IsolationLevel.ReadCommitted, "DetAdecuacion2Modificar")

@@ -23,7 +23,7 @@ Public Class Funcion
         cnn = New System.Data.SqlClient.SqlConnection
         cnn = ser.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(DateAndTime.Now, formato)
+        b = Date.Parse(DateAndTime.Now.ToString(formato), formato)
         strFecha = b
 
         Dim T As SqlTransaction = cnn.BeginTransaction(IsolationLevel.ReadUncommitted, "InsertarGlobal")
@@ -571,7 +571,7 @@ Public Class Funcion
     Public Function EstablerPrioridad(ByVal nombre_tabla As String, ByVal codigo_usuario As Long, ByVal codigo_empresa As Integer, Optional ByVal nombre_campo_usuario As String = "CODUSUARIO", Optional ByVal nombre_campo_fecha_de_grabacion As String = "FECGRA", Optional ByVal nombre_campo_empresa As String = "codempresa", Optional ByVal nombre_campo_prioridad As String = "prioridad") As Boolean
         ser = New BD.ABD
         cnn = ser.Abrir
-        b = Date.Parse(DateAndTime.Now, formato)
+        b = Date.Parse(DateAndTime.Now.ToString(formato), formato)
         strFecha = b
         Try
             sql = ""
@@ -696,7 +696,7 @@ Public Class Funcion
         cnn = New System.Data.SqlClient.SqlConnection
         cnn = ser.Abrir
         If fecha = "no hay" Then
-            b = Date.Parse(DateAndTime.Now, formato)
+            b = Date.Parse(DateAndTime.Now.ToString(formato), formato)
             strFecha = b
             fecha = strFecha
         End If
@@ -951,7 +951,7 @@ Public Class Funcion
         cnn = New System.Data.SqlClient.SqlConnection
         cnn = ser.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(DateAndTime.Now, formato)
+        b = Date.Parse(DateAndTime.Now.ToString(formato), formato)
         strFecha = b
         Dim T As SqlTransaction = cnn.BeginTransaction(IsolationLevel.ReadUncommitted, "UpdateModulo")
         cmd.Connection = cnn

@@ -86,7 +86,7 @@ Public Class ActualizaCheDif
         cnn = a.Abrir
         Dim cmd As SqlClient.SqlCommand
         cmd = cnn.CreateCommand
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = CDate(b)
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "BANCOEliminar")
         cmd.Connection = cnn
@@ -129,7 +129,7 @@ Public Class ActualizaCheDif
         cnn = a.Abrir
         Dim cmd As SqlClient.SqlCommand
         cmd = cnn.CreateCommand
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = CDate(b)
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "BancoModificar")
         cmd.Connection = cnn

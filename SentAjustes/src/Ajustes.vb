@@ -47,9 +47,9 @@ Public Class Ajustes
             codAjuste = 1
         End If
 
-        ' The current time is turned into text with the current culture and parsed back with
-        ' es-PY. strFecha then holds its text form and goes into FECGRA as a literal.
-        b = Date.Parse(Now(), formato)
+        ' The current time is turned into text and parsed back with es-PY. strFecha then holds
+        ' its text form and goes into FECGRA as a literal.
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         Dim myTrans As SqlTransaction
@@ -302,7 +302,7 @@ Public Class Ajustes
         Command.Connection = cnn
         Command.Transaction = myTrans
 
-        b = Date.Parse(Now(), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         Try

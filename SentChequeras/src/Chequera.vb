@@ -155,7 +155,7 @@ Public Class Chequera
         cnn = ser.Abrir
         Dim cmd As SqlCommand
         cmd = cnn.CreateCommand
-        b = DateTime.Parse(Now, formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.RepeatableRead, "ChequeraModificar")
@@ -330,7 +330,7 @@ Public Class Chequera
         cnn = ser.Abrir
         Dim cmd As SqlCommand
         cmd = cnn.CreateCommand
-        b = DateTime.Parse(Now, formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.RepeatableRead, "ChequeraModificar")

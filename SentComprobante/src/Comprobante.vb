@@ -50,7 +50,7 @@ Public Class Comprobante
 
         ' FECGRA is written into the SQL as text, so its format follows the current culture's
         ' Date-to-String conversion, and the server must be able to read that form.
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         ' Val gives 0 for empty or non-numeric text as well as "0", so "", "abc" and "0" all store
         ' no account, while "12" keeps account 12. "NULL" is a marker turned into DBNull at the
@@ -141,7 +141,7 @@ Public Class Comprobante
         cnn = New SqlConnection
         cnn = ser.Abrir
 
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         Try

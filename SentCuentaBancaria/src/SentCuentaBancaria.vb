@@ -31,7 +31,7 @@ Public Class SentCuentaBancaria
         Dim conexionBD As New BD.ABD
         cnn = conexionBD.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = CStr(b)
         
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CuentaBancariaInsertar")
@@ -86,7 +86,7 @@ Public Class SentCuentaBancaria
         Dim conexionBD As New BD.ABD
         cnn = conexionBD.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = CStr(b)
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CuentaBancariaEliminar")
         cmd.Connection = cnn
@@ -129,7 +129,7 @@ Public Class SentCuentaBancaria
         Dim conexionBD As New BD.ABD
         cnn = conexionBD.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = CStr(b)
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "CuentaBancariaModificar")
         cmd.Connection = cnn

@@ -28,7 +28,7 @@ Public Class SentDebitos
         cnn = bd.Abrir
         Dim sqlCommand As SqlCommand = cnn.CreateCommand
         CodDebito = sentfuncion.Maximo("codDebito", "Debitos") + 1
-        b = Date.Parse(Now(), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DebitosInsertar")
         sqlCommand.Connection = cnn
@@ -140,7 +140,7 @@ Public Class SentDebitos
         Dim bd As New BD.ABD
         cnn = bd.Abrir
         Dim sqlCommand As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(Now(), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DebitosEliminar")
         sqlCommand.Connection = cnn
@@ -187,7 +187,7 @@ Public Class SentDebitos
         cnn = bd.Abrir
         Dim sqlCommand As SqlCommand = cnn.CreateCommand
 
-        b = Date.Parse(Now(), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DebitosModificar")
         sqlCommand.Connection = cnn

@@ -69,7 +69,7 @@ Public Class SentDesglose
         Dim abd As New BD.ABD
         cnn = abd.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = DateTime.Parse(CStr(Now), formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoBilleteEliminar")
@@ -118,7 +118,7 @@ Public Class SentDesglose
         Dim abd As New BD.ABD
         cnn = abd.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = DateTime.Parse(CStr(Now), formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoBilleteModificar")
@@ -183,7 +183,7 @@ Public Class SentDesglose
         ' The new code is the current maximum plus one, read before the transaction starts; if the
         ' maximum is 41, the row is inserted as 42 and 42 is returned.
         x = sentFuncion.Maximo("codbillete", "billetes") + 1
-        b = DateTime.Parse(CStr(Now), formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoBilleteInsertar")

@@ -263,7 +263,7 @@ Public Class SentDesgloseBillete
         cnn = abd.Abrir
 
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(Now(), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.Snapshot, "DesgloseBilleteModificar")
         cmd.Connection = cnn

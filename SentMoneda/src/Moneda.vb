@@ -42,7 +42,7 @@ Public Class Moneda
         End If
         ' FECGRA gets text: Now is formatted, parsed back with the es-PY culture, then formatted
         ' again by CStr.
-        b = DateTime.Parse(CStr(Now), formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = CStr(b)
         Catch
             ser.Cerrar(cnn)
@@ -101,7 +101,7 @@ Public Class Moneda
         cnn = New SqlConnection
         cnn = ser.Abrir()
         Try
-        b = DateTime.Parse(CStr(Now), formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = CStr(b)
         If Prioridad = 1 Then
             If sentFuncion.ExistePrioridad("MONEDA", "CODMONEDA", codEmpresa, "codempresa", "prioridad") Then

@@ -45,7 +45,7 @@ Public Class SentTipoDebito
         ' success.
         ID_valor_generado_automaticamente = sentFuncion.Maximo("codTipoDebito", "TipoDebito") + 1
         If ID_valor_generado_automaticamente = 0 Then ID_valor_generado_automaticamente = 1
-        b = DateTime.Parse(Now, formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoDebitoInsertar")
         cmd.Connection = cnn
@@ -124,7 +124,7 @@ Public Class SentTipoDebito
         cnn = ABD.Abrir()
         cmd = cnn.CreateCommand()
 
-        b = DateTime.Parse(Now, formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoDebitoEliminar")
         cmd.Connection = cnn
@@ -170,7 +170,7 @@ Public Class SentTipoDebito
         cnn = New SqlConnection
         cnn = ABD.Abrir
         cmd = cnn.CreateCommand()
-        b = DateTime.Parse(Now, formato)
+        b = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoDebitoModificar")
         cmd.Connection = cnn

@@ -71,7 +71,7 @@ Public Class SentTransferencia
         Dim maximocr As Long = sentfuncion.Maximo("codcredito", "Creditos") + 1
         Dim estadoConci As Integer = 0
         Dim estadoNotaCredito As Integer = 0
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DebitosInsertar")
@@ -187,7 +187,7 @@ Public Class SentTransferencia
         Dim objcnn As New BD.ABD
         cnn = objcnn.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DebitosEliminar")
 
@@ -239,7 +239,7 @@ Public Class SentTransferencia
         Dim objcnn As New BD.ABD
         cnn = objcnn.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DebitosModificar")
         cmd.Connection = cnn

@@ -32,7 +32,7 @@ Public Class Adecuacion
         cnn = New SqlConnection
         cnn = ser.Abrir()
         Dim cmdTrans As SqlCommand = cnn.CreateCommand
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarTablas")
@@ -116,7 +116,7 @@ Public Class Adecuacion
         cnn = ser.Abrir()
 
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "AdecuacionInsertar")
@@ -168,7 +168,7 @@ Public Class Adecuacion
         cnn = New SqlConnection
         cnn = ser.Abrir()
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "AdecuacionEliminar")
         cmdTrans.Connection = cnn
@@ -271,7 +271,7 @@ Public Class Adecuacion
         cnn = ser.Abrir()
 
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarColumnas")
@@ -333,7 +333,7 @@ Public Class Adecuacion
         cnn = ser.Abrir()
 
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DetAdecuacionInsertar")
@@ -380,7 +380,7 @@ Public Class Adecuacion
         cnn = New SqlConnection
         cnn = ser.Abrir()
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DetAdecuacionEliminar")
         cmdTrans.Connection = cnn
@@ -428,7 +428,7 @@ Public Class Adecuacion
         cnn = ser.Abrir()
 
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DetAdecuacionModificar")
@@ -500,7 +500,7 @@ Public Class Adecuacion
         cnn = ser.Abrir()
 
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DetAdecuacion2Insertar")
@@ -548,7 +548,7 @@ Public Class Adecuacion
         cnn = New SqlConnection
         cnn = ser.Abrir()
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DetAdecuacion2Eliminar")
         cmdTrans.Connection = cnn
@@ -588,7 +588,7 @@ Public Class Adecuacion
         cnn = ser.Abrir()
 
         Dim cmdTrans As SqlCommand = cnn.CreateCommand()
-        b = Date.Parse(CStr(Now), formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "DetAdecuacion2Modificar")

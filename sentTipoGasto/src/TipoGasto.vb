@@ -117,7 +117,7 @@ Public Class TipoGasto
         cnn = objBD.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand
 
-        fechaActual = DateTime.Parse(Now(), formato)
+        fechaActual = DateTime.Parse(Now.ToString(formato), formato)
         strFecha = fechaActual
 
         myTrans = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "TipoGastoModificar")
