@@ -48,6 +48,15 @@ Public Class sentAdecuacionTests
         Assert.Equal("0", f.CONTADOR("*", "ADECUACION", "CODEMPRESA = 92"))
     End Sub
 
+    ' A description longer than the table takes: the template is not saved anew, and Modificar
+    ' says so.
+    <Fact>
+    Public Sub Modificar_que_no_guarda_la_plantilla_devuelve_False()
+        Dim codigo = adecuacion.Insertar("BALANCE 1202", 2, 1, 92)
+        Assert.False(adecuacion.Modificar(codigo, New String("X"c, 61), 2, 1, 92))
+        Assert.Equal("0", f.CONTADOR("*", "ADECUACION", "CODEMPRESA = 92"))
+    End Sub
+
     <Fact>
     Public Sub Lineas_y_cuentas_se_graban_juntas_y_una_a_una()
         Dim codigo = adecuacion.Insertar("RESULTADOS 1202", 2, 1, 92)

@@ -242,13 +242,11 @@ Public Class Adecuacion
 
     ''' <summary>
     ''' Eliminar also drops every line and sub-line of the template. Insertar then assigns a fresh
-    ''' code, which is not returned, and runs in its own transaction. True only means the delete
-    ''' committed.
+    ''' code, which is not returned, and runs in its own transaction. True means both committed.
     ''' </summary>
     Public Function Modificar(ByVal Codigo_De_Adecuacion As Integer, ByVal Descripcion_De_Adecuacion As String, ByVal Columnas As Integer, ByVal Codigo_De_Usuario As Long, ByVal Codigo_De_Empresa As Long) As Boolean
         If Me.Eliminar(Codigo_De_Adecuacion) Then
-            Me.Insertar(Descripcion_De_Adecuacion, Columnas, Codigo_De_Usuario, Codigo_De_Empresa)
-            Return True
+            Return Me.Insertar(Descripcion_De_Adecuacion, Columnas, Codigo_De_Usuario, Codigo_De_Empresa) <> 0
         End If
         Return False
     End Function

@@ -217,8 +217,7 @@ Public Class Adecuacion
         '-----------------------------------------------------------------------------------------------------------
 
         If Eliminar(Codigo_De_Adecuacion) = True Then
-            Insertar(Descripcion_De_Adecuacion, Columnas, Codigo_De_Usuario, Codigo_De_Empresa)
-            Return True
+            Return Insertar(Descripcion_De_Adecuacion, Columnas, Codigo_De_Usuario, Codigo_De_Empresa) <> 0
         Else
             Return False
         End If
