@@ -15,7 +15,12 @@ Public Class sentColorTests
         Assert.Equal("ROJO OSCURO", colores.DsRecorrerDescripcion("C1201", 92).Tables(0).Rows(0)("DesColor"))
         ' A colour that does not fit its column leaves no row.
         Assert.False(colores.Insertar("C1202", New String("A"c, 61), 1, 92))
-        Assert.True(colores.Eliminar("C1201"))
+        ' The same code in another company stays when this company's is deleted.
+        Assert.True(colores.Insertar("C1201", "ROJO", 1, 93))
+        Assert.True(colores.Eliminar("C1201", 92))
         Assert.Equal("0", f.CONTADOR("*", "COLOR", "CODEMPRESA = 92"))
+        Assert.Equal("1", f.CONTADOR("*", "COLOR", "CODEMPRESA = 93"))
+        Assert.True(colores.Eliminar("C1201", 93))
+        Assert.Equal("0", f.CONTADOR("*", "COLOR", "CODEMPRESA = 93"))
     End Sub
 End Class

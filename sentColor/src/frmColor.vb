@@ -55,7 +55,7 @@ Public Class frmColor
 			ser.Cerrar(cnn)
 		End Try
 	End Function
-	Public Function Eliminar(ByVal Codigo_Del_Color As String) As Boolean
+	Public Function Eliminar(ByVal Codigo_Del_Color As String, ByVal Codigo_De_Empresa As Long) As Boolean
 		cnn = New SqlConnection
 		cnn = ser.Abrir
 		Dim myCommand As SqlCommand = cnn.CreateCommand
@@ -64,10 +64,10 @@ Public Class frmColor
 		myCommand.Transaction = myTrans
 		Try
 			sql = ""
-			' Matches on the colour code alone, so that code is removed for every company.
-			sql = "DELETE FROM COLOR WHERE NUMCOLOR = @NumColor"
+			sql = "DELETE FROM COLOR WHERE NUMCOLOR = @NumColor and CodEmpresa = @CodEmpresa"
 			myCommand.CommandText = sql
 			myCommand.Parameters.AddWithValue("@NumColor", If(Codigo_Del_Color, ""))
+			myCommand.Parameters.AddWithValue("@CodEmpresa", Codigo_De_Empresa)
 			myCommand.ExecuteNonQuery()
 			myTrans.Commit()
 			Return True
