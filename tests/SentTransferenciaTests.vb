@@ -109,6 +109,9 @@ Public Class SentTransferenciaTests
             Assert.True(transferencias.ModificarUbicacion(cod, "9101", "BANCO 1321", "1321-01", "PROVEEDOR DOS", "5000", "15/12/2026", "GUARANIES", "1", "1", 1, 1, "1321"))
             Assert.Equal("1321", f.ExecuteScalar("SELECT CODUBICACION FROM DEBITOS WHERE CODDEBITO = " & cod))
             Assert.Equal("1", f.CONTADOR("CODIGO", "AUDITORIAMOVIMIENTOS", "MOVIMIENTO = 'Modifica Ubicacion de Cheque' AND NUMERO = '9101'"))
+            ' Marked as printed.
+            Assert.True(transferencias.MarcaImpresion("1321-01", "9101", 1))
+            Assert.Equal("1", f.ExecuteScalar("SELECT ESTADOIMPRESION FROM DEBITOS WHERE CODDEBITO = " & cod))
 
             Assert.Equal(5000D, CDec(transferencias.SaldoOrdenPagoCheque(1321, 0, 1)))
             Assert.True(transferencias.Anular(cod, "9101", "BANCO 1321", "1321-01", "PROVEEDOR DOS", "5000", "15/12/2026", "GUARANIES", "1", "1", 1, 1))

@@ -39,7 +39,7 @@ Public Class SentTransferencia
             cmd.Parameters.AddWithValue("@NroCuenta", NroCuenta & " ")
             cmd.Parameters.AddWithValue("@NroCheque", If(NroCheque, ""))
             cmd.ExecuteNonQuery()
-
+            Return True
         Catch ex As Exception
             MsgBox(ex.ToString)
             Try
