@@ -62,7 +62,10 @@ Public Class SentAjustesTests
         Assert.True(ajustes.Modificar(codigo, 1, 1, 92, 1201, 1203, "A1201", "16/12/2026", "7300,50", "1", 1201, "2", "15000000", Lineas(1201, "1.200,00")))
         Assert.Equal("800", Stock(1201))
         Assert.Equal("0", Stock(1202))
-        Assert.True(ajustes.eliminar(codigo, 1201, Lineas(1201, "1.200,00"), "2"))
+        ' Moved to branch 1202: the lines are undone at 1201, where they were applied.
+        Assert.True(ajustes.Modificar(codigo, 1, 1, 92, 1202, 1203, "A1201", "16/12/2026", "7300,50", "1", 1201, "2", "15000000", Lineas(1201, "1.200,00")))
+        Assert.Equal("2000", Stock(1201))
+        Assert.True(ajustes.eliminar(codigo, 1202, Lineas(1201, "1.200,00"), "2"))
         Assert.Equal("2000", Stock(1201))
         Assert.Equal("0", f.CONTADOR("*", "AJUSTE", "CODEMPRESA = 92"))
         Assert.Equal("0", f.CONTADOR("*", "AJUSTEDETALLE", "CODAJUSTE = " & codigo))
@@ -70,7 +73,7 @@ Public Class SentAjustesTests
         Assert.Equal(0L, ajustes.insertar(1, 1, 1, 92, 1201, 1203, "A1202", "15/12/2026", "1", "1", 1201, "1", "0", Lineas(1202, "3,00", 1201, "tres")))
         Assert.Equal("0", f.CONTADOR("*", "AJUSTE", "CODEMPRESA = 92"))
         Assert.Equal("0", Stock(1202))
-        Assert.True(f.Insertar("DELETE FROM PRODUCTOSUCURSAL WHERE CODSUCURSAL = 1201 DELETE FROM PRODUCTOS WHERE CODEMPRESA = 92 " & _
+        Assert.True(f.Insertar("DELETE FROM PRODUCTOSUCURSAL WHERE CODSUCURSAL IN (1201, 1202) DELETE FROM PRODUCTOS WHERE CODEMPRESA = 92 " & _
             "DELETE FROM CONCEPTO WHERE CODEMPRESA = 92 DELETE FROM TIPOCOMPROBANTE WHERE CODEMPRESA = 92 DELETE FROM SUCURSAL WHERE CODSUCURSAL = 1201"))
     End Sub
 End Class

@@ -350,6 +350,7 @@ Public Class Ajustes
             Dim i As Integer
 
             'actualizando stock
+            Command.Parameters.AddWithValue("@codajuste", cod_Ajuste)
             For i = 0 To detanterior.Rows.Count - 1
 
                 ' Cantidad is stored as text and converted here with the current culture, then
@@ -360,13 +361,13 @@ Public Class Ajustes
 
                 sql = ""
                 If detanterior.Rows(i).Item("TipoAjuste") = 1 Then
-                    ' Stock is restored at the codigo_sucursal passed in, not at the branch stored
-                    ' on the header.
+                    ' Stock is restored at the branch stored on the header, where it was applied;
+                    ' the header takes codigo_sucursal only below.
                     sql = "UPDATE PRODUCTOSUCURSAL SET CANTIDAD = CANTIDAD - " & "'" & Cadenas.Reemplazar(cantidad, ",", ".") & "' " & _
-                           "WHERE CODSUCURSAL = " & codigo_sucursal & " AND CODPRODUCTO = " & detanterior.Rows(i).Item("Codproducto") & ""
+                           "WHERE CODSUCURSAL = (SELECT CODSUCURSAL FROM AJUSTE WHERE CODAJUSTE = @codajuste) AND CODPRODUCTO = " & detanterior.Rows(i).Item("Codproducto") & ""
                 Else
                     sql = "UPDATE PRODUCTOSUCURSAL SET CANTIDAD = CANTIDAD + " & "'" & Cadenas.Reemplazar(cantidad, ",", ".") & "' " & _
-                           "WHERE CODSUCURSAL = " & codigo_sucursal & " AND CODPRODUCTO = " & detanterior.Rows(i).Item("Codproducto") & ""
+                           "WHERE CODSUCURSAL = (SELECT CODSUCURSAL FROM AJUSTE WHERE CODAJUSTE = @codajuste) AND CODPRODUCTO = " & detanterior.Rows(i).Item("Codproducto") & ""
                 End If
 
 
