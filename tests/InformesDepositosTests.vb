@@ -90,6 +90,19 @@ Public Class InformesDepositosTests
         End Try
     End Sub
 
+    ' In dollars with the rate box empty (no rate for the day): the error is shown, not a report
+    ' without its heading.
+    <Fact>
+    Public Sub InfResumenDepositosRealizados_sin_cotizacion_muestra_el_error()
+        Sembrar()
+        Try
+            informes.InfResumenDepositosRealizados(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL", "DEP", "DEP", "01/03/2026", "31/03/2026", "", 2, "2", "DOLARES", 2, Marzo, "DEPOSITO", "DEPOSITO")
+            Assert.Single(Mensajes)
+        Finally
+            Borrar()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub InfDepositosFechaVenta_filtra_y_muestra_la_fecha_de_venta()
         Sembrar()

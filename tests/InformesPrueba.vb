@@ -4,6 +4,7 @@ Imports Xunit
 ' the program reads it, the statements that put in and remove the rows of company 95, and the
 ' tables of the DataSet a report gives.
 Public MustInherit Class InformesPrueba
+    Inherits CierraMensajes
     ' The company whose rows the tests put in, as the reports head it.
     Protected Const Empresa As String = "EMPRESA 95"
 

@@ -324,6 +324,7 @@ Partial Public Class Informes
                 dr.Item("Numero1") = numFilas
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -385,6 +386,7 @@ Partial Public Class Informes
                 dr.Item("Numero1") = numFilas
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()

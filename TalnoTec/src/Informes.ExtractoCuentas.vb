@@ -276,6 +276,7 @@ Partial Public Class Informes
                 dr.Item("Campo2") = numMoneda
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()

@@ -161,6 +161,7 @@ Partial Public Class Informes
                 Ins.Tables("Cabecera").Rows.Add(dr)
 
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -270,6 +271,7 @@ Partial Public Class Informes
                     Acum = Acum + 1
                 End While
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()

@@ -86,6 +86,7 @@ Partial Public Class Informes
                 ds.Tables("Cabecera").Rows.Add(row)
 
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -320,6 +321,7 @@ Partial Public Class Informes
                 ds.Tables("Cabecera").Rows.Add(row)
 
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -535,12 +537,14 @@ Partial Public Class Informes
                 ds.Tables("Cabecera").Rows.Add(row)
 
             Catch ex As Exception
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
                 ser.Cerrar(cnn)
             End Try
         Catch ex As Exception
+            Throw
         Finally
 
         End Try
