@@ -307,6 +307,23 @@ Public Class InformesContabilidadTests
         End Try
     End Sub
 
+    ' The adapted balance (layout 1): a line that sums account 101 shows its balance, 1.300.000.
+    <Fact>
+    Public Sub AdecuacionBalanceGeneral_da_el_saldo_de_cada_linea()
+        Sembrar()
+        Ejecutar("INSERT INTO DETADECUACION (CODADECUACION, COLADECUACION, DESCRIPCION, LINEA, SIMBOLO) VALUES (1, 1, 'DISPONIBILIDADES', 1, '') " &
+                 "INSERT INTO DET2ADECUACION (ACCION, CODADECUACION, COLADECUACION, CUENTA, DESCRIPCION, LINEA, SIMBOLO, SUBLINEA) VALUES ('S', 1, 1, '101', 'DISPONIBILIDADES', 1, '', 1)")
+        Try
+            Dim ds = informes.AdecuacionBalanceGeneral(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL", "01/01/2026", "31/03/2026", "01/01/2026", "31/12/2026", "1", "2", "3")
+            Dim fila = Assert.Single(Detalle(ds))
+            Assert.Equal("101", fila("Campo1"))
+            Assert.Equal(1300000D, CDec(fila("Numero1")))
+        Finally
+            Ejecutar("DELETE FROM DET2ADECUACION WHERE CODADECUACION = 1 DELETE FROM DETADECUACION WHERE CODADECUACION = 1")
+            Borrar()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub InfBalanceImpositivo_da_sumas_y_saldos_por_rubro_con_el_resultado()
         Sembrar()

@@ -387,9 +387,10 @@ Partial Public Class Informes
             End Try
 
             ' Tags Dr, the last row created, which comes from an earlier line when this one added
-            ' none. Numero10 is 100 before the Pasivo header and 101 after it. Errors here,
-            ' including Dr still being Nothing or Activo not being numeric, are caught and
-            ' ignored, and the loop moves to the next line.
+            ' none. Numero10 is 100 before the Pasivo header and 101 after it; Numero1 becomes 1
+            ' only on a row that holds no amount of its own. Errors here, including Dr still being
+            ' Nothing or Activo not being numeric, are caught and ignored, and the loop moves to
+            ' the next line.
             Try
                 If ((Val(AdecuacionCabeceraCuenta) <> Activo) And ((Val(AdecuacionCabeceraCuenta) <> Pasivo)) And (flag)) Then
                     If Not Grupo Then
@@ -401,7 +402,7 @@ Partial Public Class Informes
                     Dr.Item("Numero9") = ContadorClave
                     Dr.Item("Campo10") = Descripcion
                     Dr.Item("Campo11") = Cuenta
-                    Dr.Item("Numero1") = 1
+                    If IsDBNull(Dr.Item("Numero1")) Then Dr.Item("Numero1") = 1
                     Dr.Item("Numero2") = 2
 
                 End If
