@@ -133,6 +133,10 @@ Public Class PlanillaOrdenTrabajoExcel2Tests
 
             pantalla = New PlanillaOrdenTrabajoExcel2
             pantalla.Show()
+            ' Buscar, the import chosen by its number: it is shown with its lines.
+            Assert.Equal(1, Respondiendo(Of BuscadoresGrilla)(Elegir("OP2211"), Sub() Pulsar("cmdBuscar")))
+            Assert.Equal("2211-01", C("TextBox2").Text)
+            Assert.Equal("CANTIDAD DE REGISTROS IMPORTADOS 1", C("Label5").Text)
             Nuevo("20/12/2026")
             Planilla({"1", "8201", #12/16/2026#, "DEPOSITO", 800, 0}, {"2", "8202", #12/17/2026#, "DEPOSITO", 900, 0})
             Cargar_planilla()

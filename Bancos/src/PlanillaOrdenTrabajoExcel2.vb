@@ -1267,7 +1267,7 @@ Public Class PlanillaOrdenTrabajoExcel2
         ' A zero key means the search was closed without a choice.
         If CDbl(Campo_clave_tablas) <> 0 Then
             TextBox4.Tag = Campo_clave_tablas
-            TextBox4.Text = funcion.Descripcion_Tabla("NUMOPERACION", "IMPORTARDATOS", "CODOPERACION", TextBox4.Tag, EmpCodigo)
+            TextBox4.Text = Campo_clave_tablas
             AsignarDataBindsBuscar()
             ' The list position was not moved by the search, so force a reload on the next
             ' navigation.
