@@ -34,6 +34,11 @@ Public Class SentTipoCuentaTests
         Assert.Equal("1103", f.ExecuteScalar(Predeterminado))
         Assert.Equal(-1, tipos.Modificar("1102", "PRIMERO", "1", 1, 91))
         Assert.Equal("1102", f.ExecuteScalar(Predeterminado))
+        ' A default type that the table refuses leaves the company's default as it was.
+        Assert.Equal(0, tipos.Insertar("1104", New String("X"c, 61), "1", 1, 91))
+        Assert.Equal("1102", f.ExecuteScalar(Predeterminado))
+        Assert.Equal(0, tipos.Modificar("1103", New String("X"c, 61), "1", 1, 91))
+        Assert.Equal("1102", f.ExecuteScalar(Predeterminado))
         Assert.True(tipos.Eliminar(primero, "1102", "PRIMERO", "1", "91"))
         Assert.True(tipos.Eliminar(segundo, "1103", "SEGUNDO", "1", "91"))
     End Sub

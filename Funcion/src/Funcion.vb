@@ -568,21 +568,30 @@ Public Class Funcion
         Finally
         End Try
     End Function
-    Public Function EstablerPrioridad(ByVal nombre_tabla As String, ByVal codigo_usuario As Long, ByVal codigo_empresa As Integer, Optional ByVal nombre_campo_usuario As String = "CODUSUARIO", Optional ByVal nombre_campo_fecha_de_grabacion As String = "FECGRA", Optional ByVal nombre_campo_empresa As String = "codempresa", Optional ByVal nombre_campo_prioridad As String = "prioridad") As Boolean
-        ser = New BD.ABD
-        cnn = ser.Abrir
+    Public Function EstablerPrioridad(ByVal nombre_tabla As String, ByVal codigo_usuario As Long, ByVal codigo_empresa As Integer, Optional ByVal nombre_campo_usuario As String = "CODUSUARIO", Optional ByVal nombre_campo_fecha_de_grabacion As String = "FECGRA", Optional ByVal nombre_campo_empresa As String = "codempresa", Optional ByVal nombre_campo_prioridad As String = "prioridad", Optional ByVal comando As SqlClient.SqlCommand = Nothing) As Boolean
+        ' Given the caller's command, the reset runs on its connection and transaction, so the
+        ' caller's rollback undoes it too.
+        If comando Is Nothing Then
+            ser = New BD.ABD
+            cnn = ser.Abrir
+        End If
         b = Date.Parse(DateAndTime.Now.ToString(formato), formato)
         strFecha = b
         Try
             sql = ""
             sql = "UPDATE " & nombre_tabla & " SET " & nombre_campo_usuario & " = " & codigo_usuario & ", " & nombre_campo_fecha_de_grabacion & " = GETDATE(), " & nombre_campo_prioridad & " = 0 WHERE " & nombre_campo_empresa & " = " & codigo_empresa & " "
-            cmd = New SqlClient.SqlCommand(sql, cnn)
+            If comando Is Nothing Then
+                cmd = New SqlClient.SqlCommand(sql, cnn)
+            Else
+                cmd = comando
+                cmd.CommandText = sql
+            End If
             cmd.ExecuteNonQuery()
         Catch
             EstablerPrioridad = False
             Exit Function
         Finally
-            ser.Cerrar(cnn)
+            If comando Is Nothing Then ser.Cerrar(cnn)
         End Try
         EstablerPrioridad = True
     End Function

@@ -44,7 +44,7 @@ Public Class SentTipoCheque
         ' caller instead of returning 0.
         If CDbl(prioridad) = 1 Then 'SI PRIORIDAD = 1 CAMBIA A CERO
             If sentFuncion.ExistePrioridad("TIPOCHEQUE", "CODTIPOCHEQUE", codempresa, "codempresa", "prioridad") Then
-                sentFuncion.EstablerPrioridad("TIPOCHEQUE", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                sentFuncion.EstablerPrioridad("TIPOCHEQUE", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", cmd)
             End If
         End If
 
@@ -148,7 +148,7 @@ Public Class SentTipoCheque
         Try
             If CDbl(prioridad) = 1 Then 'SI PRIORIDAD = 1 CAMBIA A CERO
                 If sentFuncion.ExistePrioridad("TIPOCHEQUE", "CODTIPOCHEQUE", codempresa, "codempresa", "prioridad") Then
-                    sentFuncion.EstablerPrioridad("TIPOCHEQUE", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                    sentFuncion.EstablerPrioridad("TIPOCHEQUE", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", cmd)
                 End If
             End If
 

@@ -58,11 +58,11 @@ Public Class SentTipoCredito
         comando.Transaction = myTrans
 
         Try
-        ' Only one type per company may carry priority 1. These calls run before the insert and
-        ' are handed neither comando nor myTrans.
+        ' Only one type per company may carry priority 1. The reset runs before the insert, on
+        ' comando and inside myTrans.
         If CDbl(prioridad) = 1 Then
             If sentFuncion.ExistePrioridad("TipoCredito", "CODTipoCredito", codempresa, "codempresa", "prioridad") = True Then
-                sentFuncion.EstablerPrioridad("TipoCredito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                sentFuncion.EstablerPrioridad("TipoCredito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", comando)
             End If
         End If
 
@@ -177,11 +177,11 @@ Public Class SentTipoCredito
         comando.Transaction = myTrans
 
         Try
-        ' This clears the company's current priority before the update, outside myTrans, exactly
+        ' This clears the company's current priority before the update, inside myTrans, exactly
         ' as in Insertar.
         If CDbl(prioridad) = 1 Then
             If sentFuncion.ExistePrioridad("TIPOCREDITO", "CODTIPOCREDITO", codempresa, "codempresa", "prioridad") = True Then
-                sentFuncion.EstablerPrioridad("TipoCredito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                sentFuncion.EstablerPrioridad("TipoCredito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", comando)
             End If
         End If
 

@@ -55,7 +55,7 @@ Public Class SentTipoCuenta
         ' priority type, that one is reset first, so only one priority type per company remains.
         If CDbl(prioridad) = 1 Then
             If sentFuncion.ExistePrioridad("TipoCuenta", "CODTipoCuenta", codempresa, "codempresa", "prioridad") Then
-                sentFuncion.EstablerPrioridad("TipoCuenta", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                sentFuncion.EstablerPrioridad("TipoCuenta", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", sqlins)
             End If
         End If
             sql = ""
@@ -162,7 +162,7 @@ Public Class SentTipoCuenta
         If CDbl(prioridad) = 1 Then
 
             If sentFuncion.ExistePrioridad("TipoCuenta", "CODTipoCuenta", codempresa, "codempresa", "prioridad") Then
-                sentFuncion.EstablerPrioridad("TipoCuenta", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                sentFuncion.EstablerPrioridad("TipoCuenta", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", sqlmod)
             End If
         End If
             sql = ""

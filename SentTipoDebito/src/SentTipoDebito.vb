@@ -53,10 +53,9 @@ Public Class SentTipoDebito
         ' prioridad must hold numeric text. CDbl runs before the Try block, so a conversion error
         ' goes straight to the caller.
         If CDbl(prioridad) = 1 Then
-            ' These calls receive neither cmd nor myTrans, so the reset of the company's current
-            ' priority type stays in place even if the insert below rolls back.
+            ' The reset runs on cmd, inside myTrans, so a rollback of the insert below undoes it.
             If sentFuncion.ExistePrioridad("TipoDebito", "CODTipoDebito", codempresa, "codempresa", "prioridad") = True Then
-                sentFuncion.EstablerPrioridad("TipoDebito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                sentFuncion.EstablerPrioridad("TipoDebito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", cmd)
             End If
         End If
         ' Only "0" means no ledger account here, while Modificar also treats an empty string that
@@ -176,10 +175,9 @@ Public Class SentTipoDebito
         cmd.Connection = cnn
         cmd.Transaction = myTrans
         If CDbl(prioridad) = 1 Then
-            ' As in Insertar, the priority reset runs outside this transaction and stays even if
-            ' the update rolls back.
+            ' As in Insertar, the priority reset runs inside this transaction.
             If sentFuncion.ExistePrioridad("TipoDebito", "CODTipoDebito", codempresa, "codempresa", "prioridad") = True Then
-                sentFuncion.EstablerPrioridad("TipoDebito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad")
+                sentFuncion.EstablerPrioridad("TipoDebito", usugra, codempresa, "CODUSUARIO", "FECGRA", "codempresa", "prioridad", cmd)
             End If
         End If
         Try

@@ -35,7 +35,7 @@ Public Class frmVentasConfig
             'el valor de Control_Sistema es true 'entonces establecera prioridad para que no
             'hpaya dos o mas con el mismo valor
             If sentFuncion.ExistePrioridad("VentasConfig", "CODCONFIG", Codigo_De_Empresa, "CODEMPRESA", "Controllimite") Then
-                sentFuncion.EstablerPrioridad("VentasConfig", Codigo_De_Usuario, CInt(Codigo_De_Empresa), "CODUSUARIO", "FECGRA", "CODEMPRESA", "Controllimite")
+                sentFuncion.EstablerPrioridad("VentasConfig", Codigo_De_Usuario, CInt(Codigo_De_Empresa), "CODUSUARIO", "FECGRA", "CODEMPRESA", "Controllimite", cmd1)
             End If
         End If
         'armando la sentenca sql
