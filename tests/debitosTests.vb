@@ -228,6 +228,27 @@ Public Class debitosTests
         End Try
     End Sub
 
+    ' A click on the grid below its lines chooses none: the next order is added, not written
+    ' over a line.
+    <Fact>
+    Public Sub Un_clic_fuera_de_las_lineas_no_cambia_la_orden_que_se_agrega()
+        Sembrar()
+        Dim ventana As New debitos
+        Try
+            ventana.Show()
+            Cabecera(ventana)
+            Orden(ventana, "2101")
+            Dim grilla = Caja(ventana, "DataGrid1")
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grilla, {New MouseEventArgs(MouseButtons.Left, 1, 5, grilla.Height - 5, 0)})
+            Orden(ventana, "2102")
+            Assert.Equal({"2101", "2102"}, Lineas(ventana).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("NRORDEN"))))
+            Assert.Empty(Mensajes)
+        Finally
+            ventana.Close()
+            Limpiar()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub OP_carga_las_ordenes_del_proveedor_elegido_en_su_busqueda()
         Sembrar()

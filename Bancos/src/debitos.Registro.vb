@@ -172,6 +172,8 @@ Partial Public Class debitos
 
         ' Get the HitTest info.
             myHitInfo = myGrid.HitTest(e.X, e.Y)
+            ' A click off the rows (blank area or header) leaves the line being edited as it was.
+            If myHitInfo.Row < 0 Then Exit Sub
             ' Linea is stored 1-based to match MakeDataset, which writes back to row Linea - 1.
             ' EstadoDetalle 2 makes that write an overwrite instead of an append.
             Linea = myHitInfo.Row + 1
