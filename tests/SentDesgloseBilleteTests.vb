@@ -34,16 +34,18 @@ Public Class SentDesgloseBilleteTests
         Assert.False(desgloses.Modificar("1103-01", "1103", 1, 1, lineas, "1", "1101", codigo, "BANCO DESGLOSE", "GUARANIES", "0"))
         Assert.Single(Mensajes)
         Assert.Equal("3", f.ExecuteScalar("SELECT CANTIDAD FROM DESGLOSEBILLETEDET WHERE CODDESGLOSE = " & codigo))
-        linea("Cantidad") = 1
-        lineas.Select("CODBILLETE = " & cincuenta)(0)("Cantidad") = 2
+        linea("Cantidad") = 0
+        lineas.Select("CODBILLETE = " & cincuenta)(0)("Cantidad") = 4
         Assert.True(desgloses.Modificar("1103-01", "1103", 1, 1, lineas, "1", "1101", codigo, "BANCO DESGLOSE", "GUARANIES", "200.000"))
+        ' Read back for editing, the slip lists every note of its currency, those left at 0 too.
         Dim guardadas As New DataTable
         guardadas.Load(desgloses.drDesgloseBillete(codigo))
         Dim total = 0D
         For Each guardada As DataRow In guardadas.Rows
             total += CDec(guardada("CANTIDAD")) * CDec(Val(guardada("MONTO")))
         Next
-        Assert.Equal(2, guardadas.Rows.Count)
+        Assert.Equal(lineas.Rows.Count, guardadas.Rows.Count)
+        Assert.Equal(0D, CDec(guardadas.Select("CODBILLETE = '" & cien & "'")(0)("CANTIDAD")))
         Assert.Equal(200000D, total)
         Assert.True(desgloses.Eliminar(codigo, "1101", "BANCO DESGLOSE", "GUARANIES", "200.000", "1103-01", 1, 1))
         Assert.Equal("0", f.CONTADOR("CODDESGLOSE", "DESGLOSEBILLETEDET", "CODDESGLOSE = " & codigo))
