@@ -43,7 +43,8 @@ Public Class SentTransferencia
         Catch ex As Exception
             MsgBox(ex.ToString)
             Try
-                myTrans.Rollback("DebitosInsertar")
+                ' The update runs in no transaction; only one still open is rolled back.
+                If myTrans IsNot Nothing AndAlso myTrans.Connection IsNot Nothing Then myTrans.Rollback("DebitosInsertar")
             Catch ex2 As SqlException
                 If Not myTrans.Connection Is Nothing Then
                     Return False
