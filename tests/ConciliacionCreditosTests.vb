@@ -44,12 +44,13 @@ Public Class ConciliacionCreditosTests
             Dim grilla = Control(Of DataGrid)(ventana, "dgDetalle")
             Dim celda = grilla.GetCellBounds(0, 0)
             Dim clic As New MouseEventArgs(MouseButtons.Left, 1, celda.X + celda.Width \ 2, celda.Y + celda.Height \ 2, 0)
-            Assert.Equal(1, Respondiendo(Of Form)(Sub(pregunta)
-                                                      pregunta.Controls.OfType(Of TextBox)().Single().Text = "31122026"
-                                                      pregunta.AcceptButton.PerformClick()
-                                                  End Sub,
-                                                  Sub() GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grilla, {clic}),
-                                                  Function(d) d.Text = "Asignar Fecha Conciliacion"))
+            Dim marcar = Function() Respondiendo(Of Form)(Sub(pregunta)
+                                                              pregunta.Controls.OfType(Of TextBox)().Single().Text = "31122026"
+                                                              pregunta.AcceptButton.PerformClick()
+                                                          End Sub,
+                                                          Sub() GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grilla, {clic}),
+                                                          Function(d) d.Text = "Asignar Fecha Conciliacion")
+            Assert.Equal(1, marcar())
             Assert.Equal({"¿Desea Actualizar Fecha de Conciliacion ?"}, Mensajes)
             Assert.Equal("31/12/2026", Lineas(ventana)(0)("FECHACONCILIACION1"))
             Assert.Equal(1, Respondiendo(Of frmMensaje)(Contestar(True), Sub() Pulsar(ventana, "cmdGrabar")))
@@ -59,7 +60,13 @@ Public Class ConciliacionCreditosTests
             Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM CREDITOS WHERE CODCREDITO = 3022 AND FECHACONCILIACION IS NULL"))
             Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM AUDITORIAMOVIMIENTOS WHERE EMPRESA = 79 AND MOVIMIENTO = 'Conciliación de Depósitos' " &
                 "AND COMPROBANTE = 'Banco = BANCO 3021 Cuenta = 3021-01' AND DETALLE = '1'"))
-            Assert.Single(Mensajes)
+            ' Marked, then Cancelar: Procesar has nothing left to send.
+            Assert.Equal(1, marcar())
+            Pulsar(ventana, "cmdCancelar")
+            Assert.Equal(0, Respondiendo(Of frmMensaje)(Contestar(True), Sub() Pulsar(ventana, "cmdGrabar")))
+            Assert.Equal("No Existen Depositos a Conciliar", Aviso(ventana))
+            Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM CREDITOS WHERE CODCREDITO = 3022 AND FECHACONCILIACION IS NULL"))
+            Assert.Equal(2, Mensajes.Count)
         Finally
             ventana.Close()
             Borrar()

@@ -49,6 +49,13 @@ Public Class DesconciliacionCreditosTests
             Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM CREDITOS WHERE CODCREDITO = 3012 AND FECHACONCILIACION = '31/12/2026'"))
             Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM AUDITORIAMOVIMIENTOS WHERE EMPRESA = 79 AND MOVIMIENTO = 'Desconciliación de Depósitos' " &
                 "AND COMPROBANTE = 'Banco = BANCO 3011 Cuenta = 3011-01' AND DETALLE = '1'"))
+            ' Marked, then Cancelar: Procesar has nothing left to send.
+            Caja(ventana, "TextBox4").Text = "30112"
+            Tecla(ventana, "TextBox4", ChrW(13))
+            Control(Of Button)(ventana, "cmdCancelar").Focus()
+            Pulsar(ventana, "cmdCancelar")
+            Assert.Equal(0, Respondiendo(Of frmMensaje)(Contestar(True), Sub() Pulsar(ventana, "cmdGrabar")))
+            Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM CREDITOS WHERE CODCREDITO = 3012 AND FECHACONCILIACION = '31/12/2026'"))
             Assert.Empty(Mensajes)
         Finally
             ventana.Close()

@@ -485,6 +485,8 @@ Public Class ConciliacionCreditos
     End Sub
     Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Limpiar()
+        ' The deposits listed and their ticks go too, so Procesar has none to send.
+        detConci.Rows.Clear()
     End Sub
     Private Function funFecha() As String
         ' Always returns day and month zero-padded and a four-digit year, separated by "/".

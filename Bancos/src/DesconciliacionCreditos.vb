@@ -492,6 +492,8 @@ Public Class DesconciliacionCreditos
 
     Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Limpiar()
+        ' The deposits listed and their ticks go too, so Procesar has none to send.
+        detConci.Rows.Clear()
     End Sub
 #End Region
    
