@@ -569,6 +569,27 @@ Public Class InformesContabilidadTests
         End Try
     End Sub
 
+    ' A group opened inside another starts from zero: its subtotal is the balance of its own line.
+    <Fact>
+    Public Sub FlujoEfectivo_da_al_grupo_anidado_solo_sus_lineas()
+        Sembrar()
+        Dim linea = "INSERT INTO DETADECUACION (CODADECUACION, COLADECUACION, LINEA, DESCRIPCION, SIMBOLO) VALUES (1501, 1, "
+        Dim sublinea = "INSERT INTO DET2ADECUACION (CODADECUACION, COLADECUACION, LINEA, SUBLINEA, CUENTA, ACCION, DESCRIPCION, SIMBOLO) VALUES (1501, 1, "
+        Ejecutar("INSERT INTO ADECUACION (CODADECUACION, COLADECUACION, DESADECUACION, CODEMPRESA) VALUES (1501, 1, 'FLUJO ANIDADO', 95) " &
+                 linea & "1, 'ABRE', '(') " & linea & "2, 'COBROS', '+') " & linea & "3, 'ABRE', '(') " & linea & "4, 'PAGOS', '+') " &
+                 linea & "5, 'CIERRA', ')') " & linea & "6, 'SUBTOTAL', 'T') " &
+                 sublinea & "2, 1, '4', 'Actual', 'VENTAS', '+') " & sublinea & "4, 1, '5', 'Actual', 'SUELDOS', '+')")
+        Try
+            Dim ds = informes.FlujoEfectivo(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL", 1, "01/03/2026", "31/03/2026", "01/01/2026", "28/02/2026", "01/01/2025", "31/12/2025",
+                                            1501, "1", "2", "4", "5", "6", "3")
+            Dim subtotal = Detalle(ds).Single(Function(r) Convert.ToString(r("Campo2")) = "SUBTOTAL")
+            Assert.Equal(200000D, CDec(subtotal("Numero3")))
+        Finally
+            BorrarAdecuacion(1501)
+            Borrar()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AdecuacionBalanceGeneral_da_las_lineas_del_modelo_de_balance_con_sus_saldos()
         Sembrar()

@@ -90,6 +90,9 @@ Partial Public Class Informes
         Dim i As Long
 
         For i = 0 To detalle.Rows.Count - 1
+            ' A group just opened has no totals yet, and starts from zero.
+            total = 0
+            total2 = 0
             Try
                 total = detalle.Rows(i).Item("Total")
                 total2 = detalle.Rows(i).Item("Total2")
