@@ -39,20 +39,24 @@ Public Class ConciliacionCreditosTests
             Escribir(ventana, "TextBox2", "3021-01")
             Caja(ventana, "TextBox4").Text = "05/01/2027"
             Escribir(ventana, "TextBox3", "31/12/2026")
-            Assert.Equal({"30211", "30212"}, Lineas(ventana).Select(Function(r) CStr(r("NUMBOLETA"))))
-            ' A click on the first deposit; its date is typed as the box asks it (ddmmyyyy).
+            ' The query sets no order, so the deposits are found by number.
+            Assert.Equal({"30211", "30212"}, Lineas(ventana).Select(Function(r) CStr(r("NUMBOLETA"))).OrderBy(Function(n) n))
+            Dim fila = Array.FindIndex(Lineas(ventana), Function(r) CStr(r("NUMBOLETA")) = "30211")
+            ' A click on deposit 30211; its date is typed as the box asks it (ddmmyyyy).
             Dim grilla = Control(Of DataGrid)(ventana, "dgDetalle")
-            Dim celda = grilla.GetCellBounds(0, 0)
-            Dim clic As New MouseEventArgs(MouseButtons.Left, 1, celda.X + celda.Width \ 2, celda.Y + celda.Height \ 2, 0)
-            Dim marcar = Function() Respondiendo(Of Form)(Sub(pregunta)
-                                                              pregunta.Controls.OfType(Of TextBox)().Single().Text = "31122026"
-                                                              pregunta.AcceptButton.PerformClick()
-                                                          End Sub,
-                                                          Sub() GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grilla, {clic}),
-                                                          Function(d) d.Text = "Asignar Fecha Conciliacion")
-            Assert.Equal(1, marcar())
+            Dim marcar = Function(linea As Integer)
+                             Dim celda = grilla.GetCellBounds(linea, 0)
+                             Dim clic As New MouseEventArgs(MouseButtons.Left, 1, celda.X + celda.Width \ 2, celda.Y + celda.Height \ 2, 0)
+                             Return Respondiendo(Of Form)(Sub(pregunta)
+                                                             pregunta.Controls.OfType(Of TextBox)().Single().Text = "31122026"
+                                                             pregunta.AcceptButton.PerformClick()
+                                                         End Sub,
+                                                         Sub() GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grilla, {clic}),
+                                                         Function(d) d.Text = "Asignar Fecha Conciliacion")
+                         End Function
+            Assert.Equal(1, marcar(fila))
             Assert.Equal({"¿Desea Actualizar Fecha de Conciliacion ?"}, Mensajes)
-            Assert.Equal("31/12/2026", Lineas(ventana)(0)("FECHACONCILIACION1"))
+            Assert.Equal("31/12/2026", Lineas(ventana)(fila)("FECHACONCILIACION1"))
             Assert.Equal(1, Respondiendo(Of frmMensaje)(Contestar(True), Sub() Pulsar(ventana, "cmdGrabar")))
             Assert.Equal("Proceso realizado correctamente", Aviso(ventana))
             Assert.Equal("30212", CStr(Assert.Single(Lineas(ventana))("NUMBOLETA")))
@@ -61,7 +65,7 @@ Public Class ConciliacionCreditosTests
             Assert.Equal("1", f.ExecuteScalar("SELECT COUNT(*) FROM AUDITORIAMOVIMIENTOS WHERE EMPRESA = 79 AND MOVIMIENTO = 'Conciliación de Depósitos' " &
                 "AND COMPROBANTE = 'Banco = BANCO 3021 Cuenta = 3021-01' AND DETALLE = '1'"))
             ' Marked, then Cancelar: Procesar has nothing left to send.
-            Assert.Equal(1, marcar())
+            Assert.Equal(1, marcar(0))
             Pulsar(ventana, "cmdCancelar")
             Assert.Equal(0, Respondiendo(Of frmMensaje)(Contestar(True), Sub() Pulsar(ventana, "cmdGrabar")))
             Assert.Equal("No Existen Depositos a Conciliar", Aviso(ventana))
