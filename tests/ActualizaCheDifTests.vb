@@ -54,7 +54,7 @@ Public Class ActualizaCheDifTests
     ' 3002-01 in January. The company is cleared afterwards.
     Private Sub EnLaPantalla(ByVal prueba As Action(Of ActualizaCheDif))
         Dim borrar = "DELETE FROM DEBITOS WHERE CODEMPRESA = 79 DELETE FROM TIPOCHEQUE WHERE CODEMPRESA = 79 DELETE FROM TIPODEBITO WHERE CODEMPRESA = 79 " &
-                     "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 79 DELETE FROM BANCO WHERE CODEMPRESA = 79"
+                     "DELETE FROM CUENTABANCARIA WHERE CODEMPRESA = 79 DELETE FROM BANCO WHERE CODEMPRESA = 79 DELETE FROM MODULOUSUARIO WHERE CODEMPRESA IN (78, 79)"
         Assert.True(f.Insertar(borrar))
         Principal.EmpCodigo = 79
         Principal.UsuCodigo = 1
@@ -108,7 +108,10 @@ Public Class ActualizaCheDifTests
     <Fact>
     Public Sub Mostrar_lista_los_diferidos_que_Procesar_actualizaria()
         EnLaPantalla(Sub(ventana)
-                         ' Shown as MDIBancos shows it to admin, who has the module's report right.
+                         ' Shown as MDIBancos shows it to admin, who has the module's report right in company 79;
+                         ' that he has none in company 78 does not count here.
+                         Assert.True(f.Insertar("INSERT INTO MODULOUSUARIO (CODUSUARIO, CODEMPRESA, CODMODULO, [PRINT]) VALUES (1, 79, 1, 1) " &
+                             "INSERT INTO MODULOUSUARIO (CODUSUARIO, CODEMPRESA, CODMODULO) VALUES (1, 78, 1)"))
                          Assert.True(f.Otorgarpermisos_reportes("ActualizaCheDif", "BANCOS", 1, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", Control(Of Button)(ventana, "cmdActualiza"), 79))
                          Enero(ventana, "3001", "3001-01")
                          Pulsar(ventana, "cmdActualiza")

@@ -1217,10 +1217,11 @@ Public Class Funcion
         Dim Anular As Integer
         Try
 
-            sql = "SELECT M.CODMODULO, S.CODSISTEMAS, MU.CODUSUARIO, (MU.[SELECT])AS S, (MU.[INSERT])AS I , (MU.[UPDATE])AS U, (MU.[DELETE]) AS D, (MU.[PRINT])AS P, (MU.VENCIDAS)AS V, (MU.LIMITECREDITO)AS L, (MU.[DESC])AS D,(MU.ANULAR)AS A FROM MODULOS M, SISTEMAS S, MODULOUSUARIO MU WHERE S.NUMSISTEMAS = @numsistemas AND MU.CODUSUARIO = " & Codigo_De_Usuario & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS "
+            sql = "SELECT M.CODMODULO, S.CODSISTEMAS, MU.CODUSUARIO, (MU.[SELECT])AS S, (MU.[INSERT])AS I , (MU.[UPDATE])AS U, (MU.[DELETE]) AS D, (MU.[PRINT])AS P, (MU.VENCIDAS)AS V, (MU.LIMITECREDITO)AS L, (MU.[DESC])AS D,(MU.ANULAR)AS A FROM MODULOS M, SISTEMAS S, MODULOUSUARIO MU WHERE S.NUMSISTEMAS = @numsistemas AND MU.CODUSUARIO = " & Codigo_De_Usuario & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS AND MU.CODEMPRESA = @codempresa "
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@numsistemas", If(Num_De_Sistemas, ""))
             cmd.Parameters.AddWithValue("@desmodulo", If(Descripcion_De_Modulo, ""))
+            cmd.Parameters.AddWithValue("@codempresa", Codigo_De_Empresa)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Error" & vbCrLf & ex.Message)
@@ -1305,10 +1306,11 @@ Public Class Funcion
         Dim DescCredito As Integer
         Dim Anular As Integer
         Try
-            sql = "SELECT M.CODMODULO, S.CODSISTEMAS, MU.CODUSUARIO, (MU.[SELECT])AS S, (MU.[INSERT])AS I , (MU.[UPDATE])AS U, (MU.[DELETE]) AS D, (MU.[PRINT])AS P, (MU.VENCIDAS)AS V, (MU.LIMITECREDITO)AS L, (MU.[DESC])AS D,(MU.ANULAR)AS A FROM MODULOS M, SISTEMAS S, MODULOUSUARIO MU WHERE S.NUMSISTEMAS = @numsistemas AND MU.CODUSUARIO = " & Codigo_De_Usuario & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS "
+            sql = "SELECT M.CODMODULO, S.CODSISTEMAS, MU.CODUSUARIO, (MU.[SELECT])AS S, (MU.[INSERT])AS I , (MU.[UPDATE])AS U, (MU.[DELETE]) AS D, (MU.[PRINT])AS P, (MU.VENCIDAS)AS V, (MU.LIMITECREDITO)AS L, (MU.[DESC])AS D,(MU.ANULAR)AS A FROM MODULOS M, SISTEMAS S, MODULOUSUARIO MU WHERE S.NUMSISTEMAS = @numsistemas AND MU.CODUSUARIO = " & Codigo_De_Usuario & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS AND MU.CODEMPRESA = @codempresa "
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@numsistemas", If(Num_De_Sistemas, ""))
             cmd.Parameters.AddWithValue("@desmodulo", If(Descripcion_De_Modulo, ""))
+            cmd.Parameters.AddWithValue("@codempresa", Codigo_De_Empresa)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Error" & vbCrLf & ex.Message)
@@ -1369,10 +1371,11 @@ Public Class Funcion
         Dim Anular As Integer
 
         Try
-            sql = "SELECT M.CODMODULO, S.CODSISTEMAS, MU.CODUSUARIO, (MU.[SELECT])AS S, (MU.[INSERT])AS I , (MU.[UPDATE])AS U, (MU.[DELETE]) AS D, (MU.[PRINT])AS P, (MU.VENCIDAS)AS V, (MU.LIMITECREDITO)AS L, (MU.[DESC])AS D,(MU.ANULAR)AS A FROM MODULOS M, SISTEMAS S, MODULOUSUARIO MU WHERE S.NUMSISTEMAS = @numsistemas AND MU.CODUSUARIO = " & Codigo_De_Usuario & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS "
+            sql = "SELECT M.CODMODULO, S.CODSISTEMAS, MU.CODUSUARIO, (MU.[SELECT])AS S, (MU.[INSERT])AS I , (MU.[UPDATE])AS U, (MU.[DELETE]) AS D, (MU.[PRINT])AS P, (MU.VENCIDAS)AS V, (MU.LIMITECREDITO)AS L, (MU.[DESC])AS D,(MU.ANULAR)AS A FROM MODULOS M, SISTEMAS S, MODULOUSUARIO MU WHERE S.NUMSISTEMAS = @numsistemas AND MU.CODUSUARIO = " & Codigo_De_Usuario & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS AND MU.CODEMPRESA = @codempresa "
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@numsistemas", If(Num_De_Sistemas, ""))
             cmd.Parameters.AddWithValue("@desmodulo", If(Descripcion_De_Modulo, ""))
+            cmd.Parameters.AddWithValue("@codempresa", Codigo_De_Empresa)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Error" & vbCrLf & ex.Message)
@@ -1489,10 +1492,11 @@ Public Class Funcion
         Try
 
             sql = "SELECT M.CODMODULO, S.CODSISTEMAS, MU.CODUSUARIO, (MU.[SELECT])AS S, (MU.[INSERT])AS I , (MU.[UPDATE])AS U, (MU.[DELETE]) AS D, (MU.[PRINT])AS P, (MU.VENCIDAS)AS V, (MU.LIMITECREDITO)AS L, (MU.[DESC])AS D,(MU.ANULAR)AS A FROM MODULOS M, SISTEMAS S, MODULOUSUARIO MU WHERE S.NUMSISTEMAS = @numsistemas AND MU.CODUSUARIO = " & Codigo_De_Usuario & "" _
-            & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS "
+            & " AND M.DESMODULO = @desmodulo AND M.CODMODULO = MU.CODMODULO AND M.CODSISTEMAS = S.CODSISTEMAS AND MU.CODEMPRESA = @codempresa "
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@numsistemas", If(Num_De_Sistemas, ""))
             cmd.Parameters.AddWithValue("@desmodulo", If(Descripcion_De_Modulo, ""))
+            cmd.Parameters.AddWithValue("@codempresa", Codigo_De_Empresa)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Error" & vbCrLf & ex.Message)
