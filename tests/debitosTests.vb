@@ -228,6 +228,31 @@ Public Class debitosTests
         End Try
     End Sub
 
+    ' A date that is no date is told and nothing is saved; a cheque left without its due date is
+    ' saved.
+    <Fact>
+    Public Sub Una_fecha_mal_escrita_se_avisa_y_sin_vencimiento_se_graba()
+        Sembrar()
+        Dim ventana As New debitos
+        Try
+            ventana.Show()
+            Cabecera(ventana)
+            Escribir(ventana, "TxtMoneda1", "300.000", "TextBox12")
+            Caja(ventana, "TextBox4").Text = "31/02/2026"
+            Pulsar(ventana, "cmdGrabar")
+            Assert.Equal("La fecha introducida está mal escrita", Aviso(ventana))
+            Assert.Equal("0", f.CONTADOR("CODDEBITO", "DEBITOS", "CODEMPRESA = 81"))
+            Caja(ventana, "TextBox4").Text = "15/12/2026"
+            Caja(ventana, "TextBox16").Text = ""
+            Pulsar(ventana, "cmdGrabar")
+            Assert.Equal("Registro guardado correctamente", Aviso(ventana))
+            Assert.Equal("1", f.CONTADOR("CODDEBITO", "DEBITOS", "CODEMPRESA = 81"))
+        Finally
+            ventana.Close()
+            Limpiar()
+        End Try
+    End Sub
+
     ' A click on the grid below its lines chooses none: the next order is added, not written
     ' over a line.
     <Fact>

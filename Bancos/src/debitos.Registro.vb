@@ -200,11 +200,11 @@ Partial Public Class debitos
     ''' Reloads row Linea - 1 of detordenpago into the entry fields.
     ''' </summary>
     Private Sub CargarLinea()
-        Me.TextBox17.Tag = Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("Numproveedor")
+        Me.TextBox17.Text = Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("Numproveedor")
         Me.TextBox18.Text = Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("desProveedor")
         Me.TextBox19.Text = Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("Nrorden")
 
-        Me.TxtMoneda4.Text = Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("Importe")
+        Me.TxtMoneda4.Text = Me.detordenpago.Rows(Convert.ToInt32(Linea - 1))("IMPORTEPAGO")
         Me.TextBox17.Focus()
         ' Makes the next MakeDataset overwrite row Linea - 1 instead of appending.
         EstadoDetalle = 2
@@ -364,8 +364,8 @@ Partial Public Class debitos
 
         Dim GrabaFecha As Integer = 0
         ' GrabaFecha is 1 when the payment order date is later than the debit date, and 0
-        ' otherwise. CDate throws if either text is not a date.
-        If CDate(TextBox16.Text) > CDate(TextBox4.Text) Then
+        ' otherwise, also when either text is not a date.
+        If IsDate(TextBox16.Text) AndAlso IsDate(TextBox4.Text) AndAlso CDate(TextBox16.Text) > CDate(TextBox4.Text) Then
             GrabaFecha = 1
         Else
             GrabaFecha = 0
@@ -376,6 +376,7 @@ Partial Public Class debitos
         Else
             Mensaje("La fecha introducida está mal escrita")
             Me.TextBox4.Focus()
+            Exit Sub
         End If
 
         ' The caption decides between insert and update.
