@@ -120,6 +120,32 @@ Public Class PlanillaOrdenTrabajoExcel2Tests
         End Try
     End Sub
 
+    ' While the import is changed, a click on a repeated voucher marks its first line in the detail.
+    <Fact>
+    Public Sub Un_comprobante_repetido_marca_su_linea_del_detalle()
+        Sembrar()
+        Try
+            pantalla = New PlanillaOrdenTrabajoExcel2
+            pantalla.Show()
+            Nuevo("20/12/2026")
+            Planilla({"1", "8201", #12/16/2026#, "DEPOSITO", 800, 0}, {"2", "601", #12/18/2026#, "CHEQUE", 0, 1500.5}, {"3", "601", #12/18/2026#, "CHEQUE", 0, 1500.5})
+            Cargar_planilla()
+            Pulsar("cmdGrabar")
+            Pulsar("cmdUltimo")
+            Pulsar("cmdModificar")
+            Pulsar("cmdverificar")
+            Dim repetidos As DataGrid = C("DgDetalle2")
+            Dim celda = repetidos.GetCellBounds(0, 0)
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(repetidos, {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 2, celda.Y + 2, 0)})
+            Dim detalle As DataGrid = C("dgdetalle")
+            Assert.True(detalle.IsSelected(1))
+            Assert.False(detalle.IsSelected(2))
+            Assert.Equal({"Esta seguro de modificar los datos?"}, Mensajes)
+        Finally
+            Limpiar()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Comprobante_ya_importado_y_sin_conciliar_no_se_carga_otra_vez()
         Sembrar()

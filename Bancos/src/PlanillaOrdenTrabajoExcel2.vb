@@ -933,7 +933,7 @@ Public Class PlanillaOrdenTrabajoExcel2
                 DgDetalle2.Select(hti.Row)
                 For i = 1 To dtDetalle.Rows.Count
                     If LTrim(fila.Trim) = LTrim(dtDetalle.Rows(i - 1)("Comprobante")).Trim Then
-                        dgdetalle.Select(i)
+                        dgdetalle.Select(i - 1)
 
                         ' Store the 1-based line so EliminarLinea can subtract one to index
                         ' dtDetalle.
