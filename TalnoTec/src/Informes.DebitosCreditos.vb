@@ -76,7 +76,7 @@ Partial Public Class Informes
                 dr("Numero1") = contador
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -162,7 +162,7 @@ Partial Public Class Informes
                 dr("Numero1") = contador
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -237,7 +237,7 @@ Partial Public Class Informes
                 dr("Numero1") = contador
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -321,7 +321,7 @@ Partial Public Class Informes
                 dr("Numero1") = contador
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -384,7 +384,7 @@ Partial Public Class Informes
                 dr("Numero1") = contador
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -465,7 +465,7 @@ Partial Public Class Informes
                 dr("Numero1") = contador
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -557,7 +557,7 @@ Partial Public Class Informes
                 dr("Numero1") = contador
                 ds.Tables("Cabecera").Rows.Add(dr)
             Catch ex As Exception
-
+                Throw
             Finally
                 dar.Close()
                 cnn.Close()
@@ -567,7 +567,7 @@ Partial Public Class Informes
 
 
         Catch ex As Exception
-
+            Throw
         Finally
 
 

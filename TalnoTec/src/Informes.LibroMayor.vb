@@ -456,9 +456,8 @@ Partial Public Class Informes
                                 'no siempre da error, asi que lo pongo dentro del try/catch
                                 Cuenta_Auxiliar = dar("NUMPLANCUENTA")
                                 ' The rubro is the first Len(Activo) characters of the account
-                                ' number. If the number is shorter, this throws and the outer
-                                ' Catch ends this account's movement loop early. The Finally block
-                                ' still runs.
+                                ' number. If the number is shorter, this throws and the report
+                                ' stops with that error.
                                 Orden = Val(Cuenta_Auxiliar.Substring(0, Len(Activo)))
 
                                 ' Groups are tested in the order Activo, Pasivo, Patrimonio,
@@ -545,7 +544,8 @@ FinCuenta:
                         Loop
 
                     Catch
-                        'tampoco hago nada, solo es el asunto de cuando no llega a sumar porque no hay movimientos en el mes del transporte
+                        ' A movement that cannot be read stops the report with its error.
+                        Throw
                     Finally
 
                         ' importeD and importeH hold the last movement read, or "0" when the
