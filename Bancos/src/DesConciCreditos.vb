@@ -168,8 +168,9 @@ Public Class DesConciCreditos
     End Sub
 
     ''' <summary>
-    ''' Writes the window state and colours back into the entries keyed Creditos, CreditosColor1 and
-    ''' CreditosColor2, then saves over the same OndaNet.xml.
+    ''' Writes the window state and colours back into the entries keyed DesConciCreditos,
+    ''' DesConciCreditosColor1 and DesConciCreditosColor2, which Load reads, then saves over the same
+    ''' OndaNet.xml.
     ''' </summary>
     Private Sub Creditos_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim assem As System.Reflection.Assembly
