@@ -166,6 +166,8 @@ Public Class InformesCatalogosTests
             ' A code that is no number stops the listing with its error, not with a listing cut short.
             Ejecutar("UPDATE PRODUCTOS SET CODIGOBARRA = 'YB-15' WHERE CODPRODUCTO = 1500")
             Assert.ThrowsAny(Of Exception)(Function() informes.InfMovimientoProducto(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL"))
+            ' So does a query that fails: an order by a column the listing does not have.
+            Assert.ThrowsAny(Of Exception)(Function() informes.InfMovimientoProducto(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL", "", "FECHA"))
         Finally
             Ejecutar("DELETE FROM VENTASDETALLE WHERE CODVENTA = 1500 DELETE FROM VENTAS WHERE CODVENTA = 1500 DELETE FROM CLIENTES WHERE CODCLIENTE = 1500 " &
                      "DELETE FROM TIPOCOMPROBANTE WHERE CODCOMPROBANTE = 1500 DELETE FROM SUCURSAL WHERE CODSUCURSAL = 1500 DELETE FROM PRODUCTOS WHERE CODEMPRESA = 95")

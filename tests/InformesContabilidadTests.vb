@@ -220,6 +220,8 @@ Public Class InformesContabilidadTests
             Assert.Equal("Desde Fecha 01/03/2026", cab("Campo1"))
             Assert.Equal("Hasta Nº Compra 20", cab("Campo6"))
             Assert.True(IsDBNull(cab("Campo3")))
+            ' A date that does not exist stops the report with its error, not with a report without heading.
+            Assert.ThrowsAny(Of Exception)(Function() informes.InfLibroCompraControl(xsd, 95, "EMPRESA 95", 1, "CASA CENTRAL", "31/02/2026", "31/03/2026", 0, 0, 0, 0, "", "", 0))
         Finally
             BorrarComprasVentas()
             Borrar()
